@@ -1,0 +1,9 @@
+namespace SampleCustomizedDatagrid
+{
+	public class Placeholder
+	{
+		public Placeholder()
+		{
+		}
+	}
+}
