@@ -2,13 +2,13 @@ Imports ICSharpCode
 Imports ICSharpCode.SharpZipLib.Zip
 Module Main
     Sub Main(ByVal args As String())
-        Dim form As Form1
+        Dim form As Form1_192
         Try
 
             If args(0).ToString = "" OrElse args(1).ToString = "" Then
                 Exit Sub
             End If
-            form = New Form1(args(0), args(1))
+            form = New Form1_192(args(0), args(1))
 
             form.ShowDialog()
         Catch ex As Exception
