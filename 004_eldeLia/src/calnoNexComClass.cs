@@ -9,7 +9,7 @@ namespace eldeLia
     [TypeLibType(TypeLibTypeFlags.FCanCreate)]
     [ClassInterface(ClassInterfaceType.None)]
     [ComSourceInterfaces("eldeLia._IcalnoNexComEvents\0\0")]
-    public class calnoNexComClass : IcalnoNexCom, calnoNexCom, _IcalnoNexComEvents_Event
+    public partial class calnoNexComClass : IcalnoNexCom, calnoNexCom, _IcalnoNexComEvents_Event
     {
         [MethodImpl(MethodImplOptions.InternalCall)]
         [SpecialName]
