@@ -33,7 +33,6 @@ Partial Public Class frmAddIn
         End Property
     End Class
     Private Delegate Sub DlgTest()
-    Private Delegate Sub dlgUpload(ByVal OutputDirPath As String)
     Public Delegate Sub GetDataFromNameListForm(ByVal str1 As String, ByVal str2 As String, ByVal str3 As String)
     Private Delegate Sub dlgUpdate_UI(ByVal str As String, ByVal color As Color)
     Public Delegate Sub ViewQueueFromAddinForm(ByVal flag As Boolean)

@@ -146,7 +146,7 @@ Partial Public Class frmAddIn
             ' closes.
             Helper.SecurityManager1.DisableOOMWarnings = False
             Helper.SecurityManager1.DisableCDOWarnings = False
-        Catch ex As Exception
+        Catch ex As System.Exception
 
         End Try
 

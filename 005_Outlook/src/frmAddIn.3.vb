@@ -43,7 +43,7 @@ Partial Public Class frmAddIn
                 ' there is none, so the error is ignored and CreateObject below starts one
                 ' instead.
                 app = GetObject(, "Outlook.Application")
-            Catch ex As Exception
+            Catch ex As System.Exception
 
             End Try
 
@@ -716,12 +716,12 @@ Partial Public Class frmAddIn
                     Next
                 Next
                 WriteLog("Checking Completed " & vbCrLf, "")
-            Catch ex As Exception
+            Catch ex As System.Exception
                 ToolStripStatusLabel1.ForeColor = Color.Red
                 ToolStripStatusLabel1.Text = ex.Message & " (Please email the log file by clicking on 'Email Log' button)"
                 WriteLog(vbCrLf & Now & vbCrLf & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace, "")
             End Try
-        Catch ex As Exception
+        Catch ex As System.Exception
             WriteLog(vbCrLf & Now & vbCrLf & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace, "")
             MessageBox.Show(ex.Message)
         Finally

@@ -1,4 +1,4 @@
-Imports CustomizedDataGrid
+Imports SampleCustomizedDataGrid
 
 Partial Public Class frmAddIn
     Inherits System.Windows.Forms.Form
@@ -293,7 +293,7 @@ Partial Public Class frmAddIn
     End Sub
 
     Private Sub RadioColumnStyle_Click(ByVal e As RadioButtonColumnEventArgs)
-        CurrentRowIndex = e.RowIndex
+        CurrentRowIndex = e.Row
         ' Work happens on alternate calls only. A call that acts sets the flag, and the next call
         ' just clears it and returns, so every second Click is ignored. CurrentRowIndex is still
         ' updated on the ignored call.
@@ -301,13 +301,13 @@ Partial Public Class frmAddIn
 
             Dim dsTmp As DataTable = CType(dgAttachments.DataSource, DataTable)
             'Set the boolean value of the clicked radio button to true and the rest to false
-            If (e.RowIndex > -1) And (e.RowIndex < dsTmp.Rows.Count) Then
-                Dim strType As String = dsTmp.Rows(e.RowIndex).Item("Report").ToString()
+            If (e.Row > -1) And (e.Row < dsTmp.Rows.Count) Then
+                Dim strType As String = dsTmp.Rows(e.Row).Item("Report").ToString()
                 Dim dtrTmp As DataRow
 
                 ' When the body option is 3 or higher and the same row is clicked again, the other
                 ' rows keep their Report values and that row is not turned off below.
-                If Not (cmbEmailBodyOptions.SelectedIndex >= 3 And e.RowIndex = PrevRowIndex) Then
+                If Not (cmbEmailBodyOptions.SelectedIndex >= 3 And e.Row = PrevRowIndex) Then
                     For Each dtrTmp In dsTmp.Rows
                         dtrTmp.Item("Report") = "N"
                     Next
@@ -317,8 +317,8 @@ Partial Public Class frmAddIn
                 ' report and includes it. Clicking the selected row clears it and makes the email
                 ' body the report instead.
                 If strType = "N" Then
-                    dsTmp.Rows(e.RowIndex).Item("Report") = "Y"
-                    dsTmp.Rows(e.RowIndex).Item("Include") = 1
+                    dsTmp.Rows(e.Row).Item("Report") = "Y"
+                    dsTmp.Rows(e.Row).Item("Include") = 1
                     chkIncludeEmailBodyAsReport.Checked = False
                     chkIncludeEmailBodyAsAttachment.Enabled = True
                     ' This commits the edits so far, so the table has no pending row changes
@@ -330,7 +330,7 @@ Partial Public Class frmAddIn
                     If cmbUploadMethods.SelectedIndex = 0 Then
                         Dim dtrTmp2 As DataRow
                         For Each dtrTmp2 In dsTmp.Rows
-                            If dsTmp.Rows.IndexOf(dtrTmp2) = e.RowIndex Then
+                            If dsTmp.Rows.IndexOf(dtrTmp2) = e.Row Then
                                 dtrTmp2.Item("PDF") = "True"
                             Else
                                 dtrTmp2.Item("PDF") = "False"
@@ -341,9 +341,9 @@ Partial Public Class frmAddIn
                     ' Picking an attachment as the report resets the email body option to its
                     ' first entry.
                     cmbEmailBodyOptions.SelectedIndex = 0
-                ElseIf Not (cmbEmailBodyOptions.SelectedIndex >= 3 And e.RowIndex = PrevRowIndex) Then
-                    dsTmp.Rows(e.RowIndex).Item("Report") = "N"
-                    dsTmp.Rows(e.RowIndex).Item("Include") = 0
+                ElseIf Not (cmbEmailBodyOptions.SelectedIndex >= 3 And e.Row = PrevRowIndex) Then
+                    dsTmp.Rows(e.Row).Item("Report") = "N"
+                    dsTmp.Rows(e.Row).Item("Include") = 0
                     chkIncludeEmailBodyAsReport.Checked = True
                     chkIncludeEmailBodyAsAttachment.Enabled = False
                     cmbEmailBodyOptions.SelectedIndex = 1
@@ -352,7 +352,7 @@ Partial Public Class frmAddIn
 
             End If
             flagClickCalled = True
-            PrevRowIndex = e.RowIndex
+            PrevRowIndex = e.Row
         Else
             flagClickCalled = False
         End If

@@ -1,4 +1,4 @@
-Imports CustomizedDataGrid
+Imports SampleCustomizedDataGrid
 Imports System.IO
 Imports System.Xml
 Imports WeOnlyDo.Client.FTP

@@ -47,13 +47,13 @@ Partial Public Class frmAddIn
 
                     Dim sFileSavePath As String
                     Dim sAttachmentDir As String = QueueSubDir + "\Attachments\"
-                    Dim sAttachmentName As String = Path.GetFileName(dtAttachmentList.Rows(dgAttachments.CurrentRowIndex).Item("AttachmentList").ToString)
-                    sFileSavePath = Path.Combine(sAttachmentDir, sAttachmentName)
+                    Dim sAttachmentName As String = IO.Path.GetFileName(dtAttachmentList.Rows(dgAttachments.CurrentRowIndex).Item("AttachmentList").ToString)
+                    sFileSavePath = IO.Path.Combine(sAttachmentDir, sAttachmentName)
                     ' Path.GetFileName has already removed any directory part. This check also
                     ' refuses an empty name and any path whose full form does not lie inside the
                     ' Attachments folder, compared case-insensitively. The IOException ends in the
                     ' Catch below and is shown in the status bar.
-                    If sAttachmentName = "" OrElse Not Path.GetFullPath(sFileSavePath).StartsWith(Path.GetFullPath(sAttachmentDir), StringComparison.OrdinalIgnoreCase) Then
+                    If sAttachmentName = "" OrElse Not IO.Path.GetFullPath(sFileSavePath).StartsWith(IO.Path.GetFullPath(sAttachmentDir), StringComparison.OrdinalIgnoreCase) Then
                         Throw New IOException("Invalid attachment file name: " & dtAttachmentList.Rows(dgAttachments.CurrentRowIndex).Item("AttachmentList").ToString)
                     End If
                     ' An existing file of that name is opened as-is and not overwritten from the

@@ -545,12 +545,12 @@ Partial Public Class frmAddIn
                     End If
 
                 Next
-                strFTPClientDirPath = Path.Combine(objFTP.RemotePath, ClientFolder)
+                strFTPClientDirPath = IO.Path.Combine(objFTP.RemotePath, ClientFolder)
                 ' hh is a 12-hour clock and the trailing "ms" repeats minute and second without
                 ' padding, so at 2:07:09 PM the time part is "02070979".
-                strFTPEntryIDPath = Path.Combine(strFTPClientDirPath, Format(Now, "ddMMMyy_hhmmssms"))
+                strFTPEntryIDPath = IO.Path.Combine(strFTPClientDirPath, Format(Now, "ddMMMyy_hhmmssms"))
                 Helper.FTPUploadDir = strFTPEntryIDPath
-                strFTPAttachmentPath = Path.Combine(strFTPEntryIDPath, "Attachments")
+                strFTPAttachmentPath = IO.Path.Combine(strFTPEntryIDPath, "Attachments")
                 ' If the account folder is missing, state stays 2 and the DoneEvent of MakeDir
                 ' runs CreateEntryIdDir. If it exists, state jumps to 4 and the entry folder is
                 ' made here instead, which skips step 2.

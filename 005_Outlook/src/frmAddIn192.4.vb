@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports System.Data.OleDb
 Imports System
 Imports System.Configuration
-Imports CustomizedDataGrid
+Imports SampleCustomizedDataGrid
 Imports Microsoft.Win32
 Imports System.Collections
 
@@ -369,9 +369,9 @@ Partial Public Class frmAddIn192
     End Sub
 #End Region
 
-    Private Sub RadioColumnStyle_Click(ByVal e As Global.CustomizedDataGrid.RadioButtonColumnEventArgs)
+    Private Sub RadioColumnStyle_Click(ByVal e As Global.SampleCustomizedDataGrid.RadioButtonColumnEventArgs)
 
-        CurrentRowIndex = e.RowIndex
+        CurrentRowIndex = e.Row
 
         ' Work happens only on alternate calls. A call with the flag clear updates the rows and
         ' sets the flag, and the next call only clears it. Without the toggle a second pass on the
@@ -381,25 +381,25 @@ Partial Public Class frmAddIn192
 
             ' Clicks outside the table's rows change no data, but they still flip the flag and
             ' record their index as PrevRowIndex, which can therefore be -1.
-            If e.RowIndex > -1 And e.RowIndex < oDatatable.Rows.Count Then
+            If e.Row > -1 And e.Row < oDatatable.Rows.Count Then
                 ' This is read before the reset loop below sets every row to "N", so it must stay
                 ' above that loop to tell a select from a deselect.
-                Dim selectedIndex As String = oDatatable.Rows(e.RowIndex)("Report").ToString()
+                Dim selectedIndex As String = oDatatable.Rows(e.Row)("Report").ToString()
 
                 ' With body option 3 or higher and the same row as the previous acted-on click,
                 ' the existing Report marks are kept. The deselect branch below is skipped as
                 ' well.
-                If Not (cmbEmailBodyOptions.SelectedIndex >= 3 And e.RowIndex = PrevRowIndex) Then
+                If Not (cmbEmailBodyOptions.SelectedIndex >= 3 And e.Row = PrevRowIndex) Then
                     For Each row As DataRow In oDatatable.Rows
                         row("Report") = "N"
                     Next
                 End If
 
                 If selectedIndex = "N" Then
-                    oDatatable.Rows(e.RowIndex)("Report") = "Y"
+                    oDatatable.Rows(e.Row)("Report") = "Y"
                     ' A row marked as the report is always included. The Boolean column stores 1
                     ' as True.
-                    oDatatable.Rows(e.RowIndex)("Include") = 1
+                    oDatatable.Rows(e.Row)("Include") = 1
                     chkIncludeEmailBodyAsReport.Checked = False
                     chkIncludeEmailBodyAsAttachment.Enabled = True
 
@@ -409,7 +409,7 @@ Partial Public Class frmAddIn192
                     ' row's PDF flag is cleared. The strings are stored as Boolean values.
                     If cmbUploadMethods.SelectedIndex = 0 Then
                         For Each row As DataRow In oDatatable.Rows
-                            If oDatatable.Rows.IndexOf(row) = e.RowIndex Then
+                            If oDatatable.Rows.IndexOf(row) = e.Row Then
                                 row("PDF") = "True"
                             Else
                                 row("PDF") = "False"
@@ -419,11 +419,11 @@ Partial Public Class frmAddIn192
 
                     ' If the report is checked then set the extraction method option to 'Report Only''
                     cmbEmailBodyOptions.SelectedIndex = 0 'MODE 0 BODY AS REPORT
-                ElseIf Not (cmbEmailBodyOptions.SelectedIndex >= 3 And e.RowIndex = PrevRowIndex) Then
+                ElseIf Not (cmbEmailBodyOptions.SelectedIndex >= 3 And e.Row = PrevRowIndex) Then
                     ' Deselecting the report row excludes it, makes the body the report again in
                     ' mode 1, and disables the body-as-attachment checkbox.
-                    oDatatable.Rows(e.RowIndex)("Report") = "N"
-                    oDatatable.Rows(e.RowIndex)("Include") = 0
+                    oDatatable.Rows(e.Row)("Report") = "N"
+                    oDatatable.Rows(e.Row)("Include") = 0
                     chkIncludeEmailBodyAsReport.Checked = True
                     chkIncludeEmailBodyAsAttachment.Enabled = False
                     cmbEmailBodyOptions.SelectedIndex = 1 'MODE 1 BODY AS PDF
@@ -434,7 +434,7 @@ Partial Public Class frmAddIn192
             End If
 
             flagClickCalled = True
-            PrevRowIndex = e.RowIndex
+            PrevRowIndex = e.Row
         Else
             flagClickCalled = False
         End If

@@ -314,7 +314,7 @@ ByVal e As System.EventArgs) Handles BtnGetEnsuredName.Click
 
 
                 ' The queue folder path is DirPath\<store location>\<AcId>_<timestamp>.
-                QueueMainDir = Path.Combine(DirPath, GetStroreLocationNew(strStoreId))
+                QueueMainDir = IO.Path.Combine(DirPath, GetStroreLocationNew(strStoreId))
 
                 If Directory.Exists(QueueMainDir) = False Then
                     Directory.CreateDirectory(QueueMainDir)
@@ -324,7 +324,7 @@ ByVal e As System.EventArgs) Handles BtnGetEnsuredName.Click
                 ' the trailing "ms" is minutes and seconds again, not milliseconds. So 14:05:09
                 ' gives "02050959". Two submits in the same second share one folder, because the
                 ' Exists checks reuse it.
-                Dim strSubDir As String = Path.Combine(QueueMainDir, AcId & "_" & Format(Now(), "ddMMMyy_hhmmssms"))
+                Dim strSubDir As String = IO.Path.Combine(QueueMainDir, AcId & "_" & Format(Now(), "ddMMMyy_hhmmssms"))
                 currentAttachmentDir = strSubDir
 
 
@@ -356,7 +356,7 @@ ByVal e As System.EventArgs) Handles BtnGetEnsuredName.Click
 
 
                 ' Only the path is built here; this method does not create the Attachments folder.
-                strAttachmentPath = Path.Combine(QueueSubDir, "Attachments")
+                strAttachmentPath = IO.Path.Combine(QueueSubDir, "Attachments")
                 ToolStripStatusLabel1.Text = "Connecting to the FTP"
                 ' The action buttons stay disabled after this handler returns, and nothing in this
                 ' method turns them back on.
@@ -452,13 +452,13 @@ ByVal e As System.EventArgs) Handles BtnGetEnsuredName.Click
             End If
 
 
-            QueueMainDir = Path.Combine(DirPath, GetStroreLocationNew(strStoreId))
+            QueueMainDir = IO.Path.Combine(DirPath, GetStroreLocationNew(strStoreId))
 
             If Directory.Exists(QueueMainDir) = False Then
                 Directory.CreateDirectory(QueueMainDir)
             End If
 
-            Dim newFolder As String = Path.Combine(QueueMainDir, AcId & "_" & Format(Now(), "ddMMMyy_hhmmssms"))
+            Dim newFolder As String = IO.Path.Combine(QueueMainDir, AcId & "_" & Format(Now(), "ddMMMyy_hhmmssms"))
             currentAttachmentDir = newFolder
 
 
@@ -489,7 +489,7 @@ ByVal e As System.EventArgs) Handles BtnGetEnsuredName.Click
             End If
 
 
-            strAttachmentPath = Path.Combine(QueueSubDir, "Attachments")
+            strAttachmentPath = IO.Path.Combine(QueueSubDir, "Attachments")
             ToolStripStatusLabel1.Text = "Connecting to the FTP"
             SetDefaultFTPSettings()
             btnAddToQueue.Enabled = False

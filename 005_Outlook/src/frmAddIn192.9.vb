@@ -4,7 +4,6 @@ Imports System.Data
 Imports System.Runtime.InteropServices.Marshal
 Imports System.Windows.Forms
 Imports System.Collections.Generic
-Imports Outlook = Microsoft.Office.Interop.Outlook
 Imports Office = Microsoft.Office.Core
 Imports System.Threading.Thread
 Imports System.Transactions
@@ -53,7 +52,7 @@ Partial Public Class frmAddIn192
                                 ' meaning is reversed.
                                 FileExt = True
                                 For Each item In strTypes
-                                    Dim strFileExt As String = Path.GetExtension(strAttachment)
+                                    Dim strFileExt As String = IO.Path.GetExtension(strAttachment)
                                     ' Drops the leading dot. A name with no extension gives an
                                     ' empty string, so Substring(1) throws, and the Catch below
                                     ' returns True.
@@ -68,7 +67,7 @@ Partial Public Class frmAddIn192
                                     strInvalidAttachments &= strAttachment & vbNewLine
                                     ' GetFullPath resolves relative names against the current
                                     ' directory. This path text is only written to the log.
-                                    strInvalidAttachmentsPath &= Path.GetFullPath(strAttachment) & vbNewLine
+                                    strInvalidAttachmentsPath &= IO.Path.GetFullPath(strAttachment) & vbNewLine
                                     flgInvalidAttachments = True
                                 End If
                             End If
@@ -92,7 +91,7 @@ Partial Public Class frmAddIn192
                                 Helper.WriteLog("FileName - " & strAttachment & vbNewLine, "")
                                 FileExt = False
                                 For Each item In strTypes
-                                    Dim strFileExt As String = Path.GetExtension(strAttachment)
+                                    Dim strFileExt As String = IO.Path.GetExtension(strAttachment)
                                     strFileExt = strFileExt.Substring(1)
                                     If item.ToUpper = strFileExt.ToUpper Then
                                         FileExt = True
@@ -100,7 +99,7 @@ Partial Public Class frmAddIn192
                                 Next
                                 If FileExt Then
                                     strInvalidAttachments &= strAttachment & vbNewLine
-                                    strInvalidAttachmentsPath &= Path.GetFullPath(strAttachment) & vbNewLine
+                                    strInvalidAttachmentsPath &= IO.Path.GetFullPath(strAttachment) & vbNewLine
                                     flgInvalidAttachments = True
                                 End If
                             End If
@@ -123,7 +122,7 @@ Partial Public Class frmAddIn192
                                     Helper.WriteLog("FileName - " & strAttachment & vbNewLine, "")
                                     FileExt = True
                                     For Each item In strTypes
-                                        Dim strFileExt As String = Path.GetExtension(strAttachment)
+                                        Dim strFileExt As String = IO.Path.GetExtension(strAttachment)
                                         strFileExt = strFileExt.Substring(1)
                                         If item.ToUpper = strFileExt.ToUpper Then
                                             FileExt = False
@@ -131,7 +130,7 @@ Partial Public Class frmAddIn192
                                     Next
                                     If FileExt Then
                                         strInvalidAttachments &= strAttachment & vbNewLine
-                                        strInvalidAttachmentsPath &= Path.GetFullPath(strAttachment) & vbNewLine
+                                        strInvalidAttachmentsPath &= IO.Path.GetFullPath(strAttachment) & vbNewLine
                                         flgInvalidAttachments = True
                                     End If
                                 End If
@@ -504,13 +503,13 @@ Partial Public Class frmAddIn192
                 Next
                 ' Path.Combine puts a backslash between the parts unless the left part already
                 ' ends in "/" or "\".
-                strFTPClientDirPath = Path.Combine(objFTP.RemotePath, ClientFolder)
+                strFTPClientDirPath = IO.Path.Combine(objFTP.RemotePath, ClientFolder)
                 ' The folder name uses day, culture-dependent short month name, two-digit year,
                 ' then 12-hour hour, minute and second. The trailing "ms" repeats minute and
                 ' second without padding. At 14:07:09 the time part is "02070979".
-                strFTPEntryIDPath = Path.Combine(strFTPClientDirPath, Format(Now, "ddMMMyy_hhmmssms"))
+                strFTPEntryIDPath = IO.Path.Combine(strFTPClientDirPath, Format(Now, "ddMMMyy_hhmmssms"))
                 Helper.FTPUploadDir = strFTPEntryIDPath
-                strFTPAttachmentPath = Path.Combine(strFTPEntryIDPath, "Attachments")
+                strFTPAttachmentPath = IO.Path.Combine(strFTPEntryIDPath, "Attachments")
                 ' A missing client folder is created first. State then stays at 2, so the next
                 ' step creates the entry folder. If the folder exists, state jumps to 4 and the
                 ' entry folder is created here instead.
