@@ -1,0 +1,13 @@
+// Stand-in for the product's OutlookWebServices SOAP web service (.asmx), which can't be had.
+// Settings (command line "--key value" or environment): urls (default http://127.0.0.1:5080),
+// data (default the data folder beside the program), ftproot (default data/settings.xml ftp@UploadDir),
+// state (where uploads.xml is written; default the parent of ftproot).
+using SoapCore;
+
+var builder = WebApplication.CreateBuilder(args);
+builder.WebHost.UseUrls(builder.Configuration["urls"] ?? "http://127.0.0.1:5080");
+builder.Services.AddSoapCore();
+builder.Services.AddSingleton<IOutlookWebServices>(new OutlookWebServices(builder.Configuration));
+var app = builder.Build();
+((IApplicationBuilder)app).UseSoapEndpoint<IOutlookWebServices>("/OutlookWebServices.asmx", new SoapEncoderOptions(), SoapSerializer.XmlSerializer);
+app.Run();
