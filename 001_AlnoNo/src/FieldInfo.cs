@@ -845,7 +845,7 @@ namespace AlnoNo
         {
             get
             {
-                return ToolkitWrapper.APTK_GetPropertyString_Indexed(m_Toolkit, m_FieldInfoPointer, 0, APTK_prop_FI_S_L_ListExport);
+                return ToolkitWrapper.APTK_GetPropertyString_Indexed(m_Toolkit, m_FieldInfoPointer, 0, APTK_prop_FI_S_L_ListDisplay);
             }
         }
 

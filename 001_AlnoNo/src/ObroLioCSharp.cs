@@ -417,7 +417,7 @@ namespace AlnoNo
 		{
 			set
 			{
-				ToolkitWrapper.APTK_SetXMLPropertyLong(m_BarCode, false, "aptk:bc:ShowHRText", (value == true) ? 1 : 0, "");
+				ToolkitWrapper.APTK_SetXMLPropertyLong(m_BarCode, false, "aptk:bc:ShowHRComment", (value == true) ? 1 : 0, "");
 			}
 			
 		}
@@ -725,19 +725,15 @@ namespace AlnoNo
 		{
 			ListItem r = new ListItem();
 			r.InternalUseOnly(m_Toolkit, m_FieldInfoPointer);
-			foreach (DictionaryEntry de in this)
+			int count = ToolkitWrapper.APTK_GetPropertyLong(m_Toolkit, m_FieldInfoPointer, APTK_prop_FI_L_ListCount);
+			for (r.InternalIndex = 0; r.InternalIndex < count; r.InternalIndex++)
 			{
-				if (de.Key.ToString() == key)
+				if (r.DisplayItem == key)
 				{
-					r.DisplayItem = de.Key.ToString();
-					r.ExportValue = de.Value.ToString();
+					return r;
 				}
 			}
-			if (r.DisplayItem == null)
-			{
-				return null;
-			}
-			return r;
+			return null;
 		}
 		//////////////////////////////////////////////////////////////////////////
 		internal void SetPropertyTwoStrings(int	propType, string stringValue1, string stringValue2)

@@ -474,7 +474,7 @@ namespace AlnoNo {
 				buflen = value.Length;
 				buffer = Marshal.AllocHGlobal(buflen);
 				Marshal.Copy(value, 0, buffer, buflen);
-				ToolkitWrapper.APTK_SetInputMemory(m_Toolkit, buffer.ToInt32(), buflen);
+				ToolkitWrapper.APTK_SetInputMemory(m_Toolkit, buffer, buflen);
 				Marshal.FreeHGlobal(buffer);
 			}
 		}
@@ -488,7 +488,7 @@ namespace AlnoNo {
 				int buflen;
 				buflen = value.Length;
 				buffer = Marshal.StringToHGlobalAnsi(value);
-				ToolkitWrapper.APTK_SetInputMemory(m_Toolkit, buffer.ToInt32(), buflen);
+				ToolkitWrapper.APTK_SetInputMemory(m_Toolkit, buffer, buflen);
 				Marshal.FreeHGlobal(buffer);
 			}
 		}
@@ -1183,8 +1183,8 @@ namespace AlnoNo {
 			if (buffer == (IntPtr) 0) {
 				return enc.GetBytes("");
 			} else {
-				String sRet = Marshal.PtrToStringAnsi(buffer, address);
-				byte [] bRet = enc.GetBytes(sRet);
+				byte [] bRet = new byte[address];
+				Marshal.Copy(buffer, bRet, 0, address);
 				ToolkitWrapper.APTK_FreeMemory(m_Toolkit, buffer);
 				return bRet;
 			}
