@@ -1,6 +1,8 @@
 Imports System.Threading
 Imports System.Windows.Forms
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Drives the add-in's forms from a test: the forms live on one STA thread with a message loop,
 ''' and the test thread finds them, acts on them through Invoke, and answers message boxes.
