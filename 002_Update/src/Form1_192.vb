@@ -152,7 +152,8 @@ Public Class Form1_192
                 WriteLog("TargetFile = " & TargetFile)
                 WriteLog("URL = " & strURL)
 
-                My.Computer.Network.DownloadFile(strURL, TargetFile, "", "", True, 10000, True)
+                ' No progress dialog: Mono's VB runtime fails to build it; pnSecond shows the update is under way.
+                My.Computer.Network.DownloadFile(strURL, TargetFile, "", "", False, 10000, True)
                 strLocalConfigTempPath = My.Computer.FileSystem.SpecialDirectories.Temp
                 If Not IO.Directory.Exists(strLocalConfigTempPath) Then
                     IO.Directory.CreateDirectory(strLocalConfigTempPath)
