@@ -142,6 +142,14 @@ namespace Microsoft.Office.Core
         }
     }
 
+    /// <summary>What the host hands an add-in as AddInInst in OnConnection.</summary>
+    public class COMAddIn
+    {
+        public string ProgId { get; set; }
+        public string Description { get; set; }
+        public bool Connect { get; set; }
+    }
+
     public class CommandBarPopup : CommandBarControl
     {
         public override MsoControlType Type { get { return MsoControlType.msoControlPopup; } }

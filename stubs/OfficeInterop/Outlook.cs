@@ -24,6 +24,11 @@ namespace Microsoft.Office.Interop.Outlook
 
     public delegate void ExplorerEvents_10_FolderSwitchEventHandler();
 
+    /// <summary>
+    /// Mono's VB CreateObject("Outlook.Application") makes one: it looks for the class with that ProgId in the
+    /// caller's assembly and the program's folder. (GetObject always fails on Mono; the add-in then calls CreateObject.)
+    /// </summary>
+    [System.Runtime.InteropServices.ProgId("Outlook.Application")]
     public class Application
     {
         private static NameSpace session;
@@ -458,6 +463,12 @@ namespace Microsoft.Office.Interop.Outlook
         public void AddToSelection(object Item)
         {
             selected.Add(Item);
+            SelectionChange?.Invoke();
+        }
+
+        public void RemoveFromSelection(object Item)
+        {
+            selected.Remove(Item);
             SelectionChange?.Invoke();
         }
 
