@@ -151,7 +151,7 @@ Public Class frmLogin
         End Try
     End Sub
     Private Sub CreateTemporaryFile()
-        Dim tempfilePath As String = Helper.PublicDocumentFolder + "\FileTrac Upload Tool\tempfile.txt"
+        Dim tempfilePath As String = Helper.PublicDocumentFolder + "\DraroLor Upload Tool\tempfile.txt"
         If Not IO.File.Exists(tempfilePath) Then
             IO.File.Create(tempfilePath)
         End If
@@ -163,7 +163,7 @@ Public Class frmLogin
     ''' row of the settings file counts. On any error it returns True, so the updater opens.
     ''' </summary>
     Private Function ShowUpdaterDialog() As Boolean
-        Dim settingsFilePath As String = Helper.PublicDocumentFolder + "\FileTrac Upload Tool\OutlookAddinUpdater.xml"
+        Dim settingsFilePath As String = Helper.PublicDocumentFolder + "\DraroLor Upload Tool\OutlookAddinUpdater.xml"
 
         Dim flag As Short
 

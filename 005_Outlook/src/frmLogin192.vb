@@ -161,7 +161,7 @@ Public Class frmLogin192
     End Sub
     Private Sub CreateTemporaryFile()
         Dim path As String
-        path = Helper.PublicDocumentFolder & "\FileTrac Upload Tool\tempfile.txt"
+        path = Helper.PublicDocumentFolder & "\DraroLor Upload Tool\tempfile.txt"
         If File.Exists(path) = False Then
             File.Create(path)
         End If
@@ -171,7 +171,7 @@ Public Class frmLogin192
     ''' decides. Only the last row's "check" counts. An error also returns True.
     ''' </summary>
     Private Function ShowUpdaterDialog() As Boolean
-        Dim path As String = Helper.PublicDocumentFolder & "\FileTrac Upload Tool\OutlookAddinUpdater.xml"
+        Dim path As String = Helper.PublicDocumentFolder & "\DraroLor Upload Tool\OutlookAddinUpdater.xml"
         Dim ds As New DataSet
         Dim dt As New DataTable
         Dim ver As String = ""
@@ -513,6 +513,11 @@ Public Class frmLogin192
     End Sub
 
     Private Sub CheckBox1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkRememberMe.CheckedChanged
+    End Sub
+
+    Private Sub Label2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label2.Click
+        Dim proxysettingfrm As New frmProxySetting192
+        proxysettingfrm.Show()
     End Sub
     ''' <summary>
     ''' Encrypts with DPAPI for the current Windows user only, so local.txt cannot be read under

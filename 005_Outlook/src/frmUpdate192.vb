@@ -122,7 +122,7 @@ Public Class frmUpdate192
         Return sDPI
     End Function
 
-    Private Sub chkDoNotShow_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkDoNotShow_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDoNotShow.CheckedChanged
         Try
             If chkDoNotShow.Checked Then
                 UpdateUpdaterXMLFile(1)
@@ -142,7 +142,7 @@ Public Class frmUpdate192
         Dim objXmlWriter As XmlTextWriter = Nothing
         Try
 
-            Dim FilePath As String = Helper.PublicDocumentFolder & "\FileTrac Upload Tool\OutlookAddinUpdater.xml"
+            Dim FilePath As String = Helper.PublicDocumentFolder & "\DraroLor Upload Tool\OutlookAddinUpdater.xml"
             ' The file is deleted first, so each call writes it fresh with only the current check
             ' value.
             If System.IO.File.Exists(FilePath) Then

@@ -1,0 +1,98 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Outlook
+Imports Outlook.Tests.LoginTests
+
+''' <summary>
+''' The update (A11): the shipped web service has version 1.0.0.0, update date 2099-12-31; an add-in
+''' whose config says 0.9.0.0 is old, so its login opens the update dialog.
+''' </summary>
+Public Class AddinUpdateTests
+    Implements IDisposable
+
+    Private ReadOnly record As String
+
+    Public Sub New()
+        NewSession()
+        UseConfig("0.9.0.0")
+        ' The add-in's installation makes the updater's folder; both programs keep the record there.
+        record = Path.Combine(Helper.PublicDocumentFolder, "DraroLor Upload Tool", "OutlookAddinUpdater.xml")
+        Directory.CreateDirectory(Path.GetDirectoryName(record))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CloseAll()
+        Helper.AddInInstallFolder = InstallFolder
+        Connect.IsUpdate = False
+    End Sub
+
+    Private Shared Function UpdateForm(dpi As String) As Form
+        Return WaitFor(Function(f) f.GetType() Is If(dpi = "192", GetType(frmUpdate192), GetType(frmUpdate)))
+    End Function
+
+    ''' <summary>Arguments after the program of the running process that started this file, Nothing if none.</summary>
+    Private Shared Function RunningWithArguments(program As String, ByRef pid As Integer) As String()
+        For Each procDir As String In Directory.GetDirectories("/proc")
+            If Not Integer.TryParse(Path.GetFileName(procDir), pid) Then Continue For
+            Dim args As String()
+            Try
+                args = File.ReadAllText(Path.Combine(procDir, "cmdline")).TrimEnd(ChrW(0)).Split(ChrW(0))
+            Catch ex As IOException
+                Continue For
+            End Try
+            Dim at = Array.IndexOf(args, program)
+            If at >= 0 Then Return args.Skip(at + 1).ToArray()
+        Next
+        Return Nothing
+    End Function
+
+    <Theory, InlineData("96"), InlineData("192")>
+    Public Sub ProceedStartsTheUpdaterWhenTheAddInDisconnects(dpi As String)
+        Submit(OpenLogin(dpi), "DEMO", "jsmith", "Demo2024")
+        Dim dialog = UpdateForm(dpi)
+        Assert.Equal("2099-12-31", Ctl(Of Label)(dialog, "lblUpdateDate").Text)
+        Ui(Sub() Ctl(Of Button)(dialog, "btnNext").PerformClick())
+        Assert.True(Connect.IsUpdate)
+
+        ' Outlook closes: the host disconnects the add-in, which starts the copied updater.
+        Dim updater = Path.Combine(Helper.PublicDocumentFolder, "Update.exe")
+        Dim custom As Array = Nothing
+        Call New Connect().OnDisconnection(Extensibility.ext_DisconnectMode.ext_dm_HostShutdown, custom)
+        Dim pid As Integer, args As String() = Nothing
+        For i = 1 To 100
+            args = RunningWithArguments(updater, pid)
+            If args IsNot Nothing Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.NotNull(args)
+        Diagnostics.Process.GetProcessById(pid).Kill()
+        Assert.Equal({"http://127.0.0.1:5080/updates/OutlookAddin.zip", "2099-12-31", dpi}, args)
+        Assert.False(Connect.IsUpdate)
+    End Sub
+
+    <Theory, InlineData("96"), InlineData("192")>
+    Public Sub DoNotShowAndCancelPostponeTheDialogUntilTheUpdateDate(dpi As String)
+        Submit(OpenLogin(dpi), "DEMO", "jsmith", "Demo2024")
+        Dim dialog = UpdateForm(dpi)
+        Ui(Sub() Ctl(Of CheckBox)(dialog, "chkDoNotShow").Checked = True)
+        Post(Sub() Ctl(Of Button)(dialog, "btnCancel").PerformClick())
+        ' Closing the dialog opens the upload form (the variant for the screen's DPI).
+        WaitFor(Function(f) TypeOf f Is frmAddIn OrElse TypeOf f Is frmAddIn192)
+        Assert.True(Eventually(Function() Not dialog.Visible))
+        Assert.Equal("1", Xml.Linq.XDocument.Load(record).Descendants("check").Single().Value)
+
+        ' The next login reads the record: no dialog before the service's update date.
+        CloseAll()
+        Helper.Username = "" : Helper.Password = ""
+        Submit(OpenLogin(dpi), "DEMO", "jsmith", "Demo2024")
+        WaitFor(Function(f) f.GetType() Is If(dpi = "192", GetType(frmAddIn192), GetType(frmAddIn)))
+        Assert.False(Ui(Function() Application.OpenForms.OfType(Of frmUpdate).Any() OrElse Application.OpenForms.OfType(Of frmUpdate192).Any()))
+
+        ' A record saying "show" (the box unticked) brings the dialog back.
+        CloseAll()
+        Helper.Username = "" : Helper.Password = ""
+        File.WriteAllText(record, File.ReadAllText(record).Replace("<check>1</check>", "<check>0</check>"))
+        Submit(OpenLogin(dpi), "DEMO", "jsmith", "Demo2024")
+        UpdateForm(dpi)
+    End Sub
+End Class
