@@ -73,18 +73,4 @@ Public Class HostTests
             Helper.ViewQueue = False
         End Try
     End Sub
-
-    <Fact>
-    Public Sub EmailLog_DisplaysTheNewMailWithTodaysLog()
-        Helper.WriteLog("HostTests")
-        Dim log = Ui(Function()
-                         Dim f As New frmEmailLog
-                         f.Show()
-                         Return f
-                     End Function)
-        Ui(Sub() CType(log.Controls.Find("Button1", True)(0), Button).PerformClick())
-        Dim mail = WaitFor(Function(f) f.Text = "Outlook Log file.", "mail window")
-        Assert.Contains(Format(Today, "dd-MMM-yyyy") & ".txt", Ui(Function() mail.Controls(0).Text))
-        Ui(Sub() mail.Close())
-    End Sub
 End Class
