@@ -157,6 +157,18 @@ Public Module Helper
         Return ""
     End Function
 
+    ''' <summary>
+    ''' Opens a file in the program the desktop associates with it: the Windows shell, or on Mono
+    ''' (whose shell execute opens no documents) the freedesktop xdg-open, given the path with "/".
+    ''' </summary>
+    Public Sub OpenFile(ByVal fileName As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start(New ProcessStartInfo("xdg-open", """" & fileName.Replace("\"c, "/"c) & """") With {.UseShellExecute = False})
+        Else
+            Process.Start(fileName)
+        End If
+    End Sub
+
     ''' <summary>This machine's first IPv4 address, "" when it has none.</summary>
     Public Function GetIPAddress() As String
         For Each address As IPAddress In Dns.GetHostEntry(Dns.GetHostName()).AddressList

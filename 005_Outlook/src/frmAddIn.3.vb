@@ -446,6 +446,7 @@ Partial Public Class frmAddIn
                     ' unless the queue sets the flag again.
                     FromQueue = True
                     mOutlookMenu = False
+                    BindAttachmentGrid()
                     FillGridFromQueue()
                 Else
                     ' Queue file per user. Example: DirPath "C:\Q" and username "abc" give
@@ -662,6 +663,7 @@ Partial Public Class frmAddIn
                         ShowUploadOrder()
                     End If
 
+                    BindAttachmentGrid()
                     ' The report date defaults to today in the configured DateFormat, and the name
                     ' labels are cleared for the new selection.
                     dtpReportDate.Value = Date.Today

@@ -111,7 +111,7 @@ Partial Public Class frmAddIn
         ' The grid binds through the table's DefaultView, so this removes the blank append row and
         ' users cannot add attachments in the grid.
         view1.AllowNew = False
-        dgAttachments.DataSource = dtAttachmentList
+        ' The grid is bound by BindAttachmentGrid once the rows are in.
         dgAttachments.TableStyles.Clear()
         dgAttachments.TableStyles.Add(ts1)
 
@@ -141,6 +141,18 @@ Partial Public Class frmAddIn
 
         ShowUploadOrder()
         Helper.WriteLog("FillAttachmentList() completed!", "")
+    End Sub
+
+    ''' <summary>
+    ''' Binds the grid once the load has put its rows in. Mono's DataGrid locks its current cell when
+    ''' the first row is added to a bound empty table, and its check box column writes an unedited
+    ''' False into the first row on the next commit unless that edit is dropped.
+    ''' </summary>
+    Private Sub BindAttachmentGrid()
+        dgAttachments.DataSource = dtAttachmentList
+        If dtAttachmentList.Rows.Count > 0 Then
+            dgAttachments.EndEdit(dgAttachments.TableStyles(0).GridColumnStyles(0), 0, True)
+        End If
     End Sub
 
     Private Sub ShowUploadOrder()

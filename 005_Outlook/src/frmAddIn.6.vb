@@ -69,9 +69,9 @@ Partial Public Class frmAddIn
                         End If
                     End If
 
-                    ' Opens the saved copy with whatever application the Windows shell associates
-                    ' with its extension.
-                    Process.Start(sFileSavePath)
+                    ' Opens the saved copy with whatever application the desktop associates with
+                    ' its extension.
+                    Helper.OpenFile(sFileSavePath)
 
                 Catch ex As Exception
                     ' Errors are reported and logged here, not rethrown, so the grid stays usable.

@@ -95,13 +95,13 @@ Partial Public Class frmAddIn
                         node.ParentNode.RemoveChild(node)
                     End If
                     mydoc.Save(path)
-                    System.IO.Directory.Delete(DirPath + "\" + strFolderName, True)
+                    System.IO.Directory.Delete(DirPath + "\" + Helper.GetStroreLocationNew(StoreIdValue) + "\" + node("FolderPath").InnerText, True)
 
                     Dim di As New IO.DirectoryInfo(DirPath + "\" + Helper.GetStroreLocationNew(StoreIdValue))
                     Dim aryFi As IO.DirectoryInfo() = di.GetDirectories()
                     Dim fi As IO.FileInfo
                     Dim intDirCount As Integer = aryFi.Length
-                    Dim intFileCount As Integer = di.GetDirectories.Length
+                    Dim intFileCount As Integer = di.GetFiles.Length
                     If intDirCount <= 0 AndAlso intFileCount <= 0 Then
                         Directory.Delete(DirPath + "\" + Helper.GetStroreLocationNew(StoreIdValue), True)
                     End If

@@ -583,7 +583,8 @@ Partial Public Class frmAddIn
                 Next
             End If
 
-            If dtEntryId.DefaultView(0)("ReportTitle").ToString() <> "" Then
+            ' The report type and adjuster flag are written only for a Valdevan account.
+            If flagValdevan AndAlso dtEntryId.DefaultView(0)("ReportTitle").ToString() <> "" Then
 
                 ' Defect # 1842 Enclosure misc. populates saved enclosure title after changing the report type
                 If dtEntryId.DefaultView(0)("ReportTypeID").ToString() = "42" Then
@@ -597,7 +598,7 @@ Partial Public Class frmAddIn
             ' Defect 1893 - Upload Dialog Box date reverses
             dtpReportDate.Value = DateValue(dtEntryId.DefaultView(0)("ReportDate").ToString())
             dtpReportDate.CustomFormat = Helper.DateFormat
-            If dtEntryId.DefaultView(0)("AdjusterEmailFlag").ToString() = "True" Then
+            If flagValdevan AndAlso dtEntryId.DefaultView(0)("AdjusterEmailFlag").ToString() = "True" Then
                 chkAdjusterEmail.Checked = True
             End If
             Dim flgCheckAttachment As Boolean = True

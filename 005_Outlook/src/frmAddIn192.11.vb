@@ -637,7 +637,8 @@ Partial Public Class frmAddIn192
                     Next
                 Next
             End If
-            If dtDetails.DefaultView(0)("ReportTitle").ToString <> "" Then
+            ' The report type and adjuster flag are written only for a Valdevan account.
+            If flagValdevan AndAlso dtDetails.DefaultView(0)("ReportTitle").ToString <> "" Then
                 ' The saved title is copied into the enclosure title box only for report type ID
                 ' 42.
                 If dtDetails.DefaultView(0)("ReportTypeID").ToString = "42" Then
@@ -655,7 +656,7 @@ Partial Public Class frmAddIn192
             ' DateValue parses with the current culture and keeps only the date part.
             dtpReportDate.Value = DateValue(dtDetails.DefaultView(0)("ReportDate").ToString)
             dtpReportDate.CustomFormat = Helper.DateFormat
-            If dtDetails.DefaultView(0)("AdjusterEmailFlag").ToString = "True" Then
+            If flagValdevan AndAlso dtDetails.DefaultView(0)("AdjusterEmailFlag").ToString = "True" Then
                 chkAdjusterEmail.Checked = True
             End If
 

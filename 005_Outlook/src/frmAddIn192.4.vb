@@ -137,7 +137,7 @@ Partial Public Class frmAddIn192
 
         Dim view As DataView = dtAttachmentList.DefaultView
         view.AllowNew = False  'We will not allow users to add new row
-        dgAttachments.DataSource = dtAttachmentList
+        ' The grid is bound by BindAttachmentGrid once the rows are in.
         dgAttachments.TableStyles.Clear()
         dgAttachments.TableStyles.Add(tableStyle)
 
@@ -172,6 +172,18 @@ Partial Public Class frmAddIn192
         Helper.WriteLog("FillAttachmentList() completed!", "")
 
     End Sub 'FillAttachmentList()
+
+    ''' <summary>
+    ''' Binds the grid once the load has put its rows in. Mono's DataGrid locks its current cell when
+    ''' the first row is added to a bound empty table, and its check box column writes an unedited
+    ''' False into the first row on the next commit unless that edit is dropped.
+    ''' </summary>
+    Private Sub BindAttachmentGrid()
+        dgAttachments.DataSource = dtAttachmentList
+        If dtAttachmentList.Rows.Count > 0 Then
+            dgAttachments.EndEdit(dgAttachments.TableStyles(0).GridColumnStyles(0), 0, True)
+        End If
+    End Sub
       
 #Region "ControlPositions"
 

@@ -480,8 +480,8 @@ Partial Public Class frmAddIn192
                 dgAttachments.EndEdit(dgAttachments.TableStyles(0).GridColumnStyles(0), dgAttachments.CurrentRowIndex, True)
             End If
         End If
-        ' Column 2 saves the attachment under its Mailindex name and opens it with the program
-        ' Windows associates with that file type.
+        ' Column 2 saves the attachment under its name and opens it with the program the
+        ' desktop associates with that file type.
         If dgAttachments.CurrentCell.ColumnNumber = 2 And (Control.MousePosition.Y > 344) Then
             If dtAttachmentList.Rows.Count > 0 Then
                 Try
@@ -501,20 +501,19 @@ Partial Public Class frmAddIn192
                     If Not Directory.Exists(QueueSubDir & "\" & "Attachments\") Then
                         Directory.CreateDirectory(QueueSubDir & "\" & "Attachments\")
                     End If
-                    strFullPath = QueueSubDir & "\" & "Attachments\" & dtAttachmentList.Rows(dgAttachments.CurrentRowIndex)("Mailindex").ToString()
+                    strFullPath = QueueSubDir & "\" & "Attachments\" & IO.Path.GetFileName(dtAttachmentList.Rows(dgAttachments.CurrentRowIndex)("AttachmentList").ToString())
                     ' The attachment is saved only if no file of that name is already in the
                     ' folder.
                     If Not File.Exists(strFullPath) Then
+                        ' Mailindex is the row's position among the item's attachments, inline
+                        ' images included.
                         If IsMailItem Then
-                            ' Outlook's Attachments collection is 1-based, so grid row n maps
-                            ' to item n + 1. This relies on grid rows staying in attachment
-                            ' order.
-                            Mailitem.Attachments.Item(dgAttachments.CurrentRowIndex + 1).SaveAsFile(strFullPath)
+                            Mailitem.Attachments.Item(dtAttachmentList.Rows(dgAttachments.CurrentRowIndex)("Mailindex")).SaveAsFile(strFullPath)
                         Else
-                            ReportItem.Attachments.Item(dgAttachments.CurrentRowIndex + 1).SaveAsFile(strFullPath)
+                            ReportItem.Attachments.Item(dtAttachmentList.Rows(dgAttachments.CurrentRowIndex)("Mailindex")).SaveAsFile(strFullPath)
                         End If
                     End If
-                    System.Diagnostics.Process.Start(strFullPath)
+                    Helper.OpenFile(strFullPath)
                 Catch ex As Exception
                     ToolStripStatusLabel1.ForeColor = Color.Red
                     ToolStripStatusLabel1.Text = ex.Message & " (Please email the log file by clicking on 'Email Log' button)"

@@ -109,11 +109,11 @@ Partial Public Class frmAddIn192
                     ' The XML is saved before any folders are deleted. A folder deletion that
                     ' throws therefore does not bring the entry back.
                     xdoc.Save(path)
-                    Directory.Delete(DirPath & "\" & strFolderName, True)
-                    ' The store folder is removed only once it has no subfolders left.
+                    Directory.Delete(DirPath & "\" & GetStroreLocationNew(StoreIdValue) & "\" & n("FolderPath").InnerText, True)
+                    ' The store folder is removed only once it has no subfolders and no files left.
                     Dim di As New DirectoryInfo(DirPath & "\" & GetStroreLocationNew(StoreIdValue))
                     Dim nStoreCount As Integer = di.GetDirectories().Length
-                    Dim nEntryCount As Integer = di.GetDirectories().Length
+                    Dim nEntryCount As Integer = di.GetFiles().Length
                     If nStoreCount <= 0 AndAlso nEntryCount <= 0 Then
                         Directory.Delete(DirPath & "\" & GetStroreLocationNew(StoreIdValue), True)
                     End If

@@ -247,6 +247,8 @@ Public Class frmQueue
             arrReportTitle.Clear()
             arrEmailBody.Clear()
             arrFolderPath.Clear()
+            arrReportTypeID.Clear()
+            arrAdjusterEmailFlag.Clear()
             arrReportFileName.Clear()
             arrSelectedReportFileChecked.Clear()
             arrCheckedAttachments.Clear()
@@ -464,9 +466,9 @@ Public Class frmQueue
                             xNode = xmlDoc.SelectSingleNode(strXPath)
                             ' Positions map to columns as follows: 0 to File#, 1 to Claim#, 2 to
                             ' ReportTitle, 3 to UploadOption, 4 to EmailBodyOption, 5 to
-                            ' FolderPath, and 8 to 11 to report file, selected flag, checked
-                            ' attachments and report date. Positions 6 and 7 are read only when
-                            ' IsValdevan is True.
+                            ' FolderPath, then report file, selected flag, checked attachments and
+                            ' report date: 8 to 11 when IsValdevan is True (6 and 7 hold the two
+                            ' Valdevan values), else 6 to 9.
                             Dim strFileClaimNum As String = xNode.ChildNodes(0).InnerText
                             Dim strFileClaimValue As String = xNode.ChildNodes(1).InnerText
                             Dim strclaim As String = xNode.ChildNodes(2).InnerText
@@ -490,10 +492,10 @@ Public Class frmQueue
                                 strCheckedAttachments = xNode.ChildNodes(10).InnerText
                                 strReportDate = xNode.ChildNodes(11).InnerText
                             Else
-                                strReportFileName = xNode.ChildNodes(8).InnerText
-                                strSelectedReportFile = xNode.ChildNodes(9).InnerText
-                                strCheckedAttachments = xNode.ChildNodes(10).InnerText
-                                strReportDate = xNode.ChildNodes(11).InnerText
+                                strReportFileName = xNode.ChildNodes(6).InnerText
+                                strSelectedReportFile = xNode.ChildNodes(7).InnerText
+                                strCheckedAttachments = xNode.ChildNodes(8).InnerText
+                                strReportDate = xNode.ChildNodes(9).InnerText
                             End If
                             dr = dt.NewRow
                             ' Reloaded rows always start unchecked.
@@ -555,11 +557,12 @@ Public Class frmQueue
 
                     If Me.IsValdevan Then
 
-                        DGQueue.Columns("ReportTypeID").Width = 0
+                        ' The narrowest width allowed (.NET raises 0 to it; Mono refuses 0).
+                        DGQueue.Columns("ReportTypeID").Width = DGQueue.Columns("ReportTypeID").MinimumWidth
                         DGQueue.Columns("ReportTypeID").HeaderText = ""
                         DGQueue.Columns("ReportTypeID").Visible = False
 
-                        DGQueue.Columns("AdjusterEmailFlag").Width = 0
+                        DGQueue.Columns("AdjusterEmailFlag").Width = DGQueue.Columns("AdjusterEmailFlag").MinimumWidth
                         DGQueue.Columns("AdjusterEmailFlag").HeaderText = ""
                         DGQueue.Columns("AdjusterEmailFlag").Visible = False
                     End If
@@ -607,9 +610,8 @@ Public Class frmQueue
         Dim strPathNode As String
         Dim xmlDoc As XmlDocument
         Dim StoreNode, EntryNode As XmlNode
-        ' Uses the same "ddMMMyy_hhmmssms" format as the remote folders, built from the current
-        ' time of this call.
-        Dim strEntryValue As String = Helper.AcId & "_" & Format(Now(), "ddMMMyy_hhmmssms")
+        ' The entry's own folder (its FolderPath), where Add to Queue saved the mail.
+        Dim strEntryValue As String
         Try
             xmlDoc = New XmlDocument
             xmlDoc.XmlResolver = Nothing
@@ -619,6 +621,7 @@ Public Class frmQueue
                 strPathNode = "/Root/StoreId[@Value='" & StoreIdValue & "']" & "/EntryId[@IdValue= '" & EntryIdValue & "']"
                 StoreNode = xmlDoc.SelectSingleNode(strPathNode)
                 If Not StoreNode Is Nothing Then
+                    strEntryValue = StoreNode.ChildNodes(5).InnerText
                     EntryNode = StoreNode.ParentNode
                     ' StoreNode holds the EntryId element and EntryNode holds its StoreId parent.
                     If EntryNode.ChildNodes.Count = 1 Then
@@ -1220,7 +1223,9 @@ Public Class frmQueue
                     WriteLog("Report Title - " & arrReportTitle(itemCount).ToString())
                     WriteLog("Report FileName - " & arrReportFileName(itemCount).ToString())
                     WriteLog("Report Date - " & arrReportDate(itemCount).ToString())
-                    WriteLog("Email Adjuster - " & arrAdjusterEmailFlag(itemCount).ToString())
+                    If IsValdevan Then
+                        WriteLog("Email Adjuster - " & arrAdjusterEmailFlag(itemCount).ToString())
+                    End If
                     WriteLog("Folder Path - " & arrFolderPath(itemCount).ToString())
                     WriteLog("Checked Attachments - " & arrCheckedAttachments(itemCount).ToString())
                     WriteLog("Selected Report - " & arrSelectedReportFileChecked(itemCount).ToString())

@@ -552,8 +552,8 @@ Public Class frmQueue192
                             strUploadOption = xmlNode.ChildNodes(3).InnerText 'gets the upload option
                             strEmailBodyOption = xmlNode.ChildNodes(4).InnerText 'Gets the email body format option from the xml file
                             strPath = xmlNode.ChildNodes(5).InnerText 'gets the path where  the file is saved 
-                            ' Children 6 and 7 are read only when IsValdevan is True. Children 8
-                            ' to 11 are read in both cases.
+                            ' Children 6 and 7 hold the two Valdevan values only when IsValdevan is
+                            ' True; without them the next four children are 6 to 9.
                             If IsValdevan Then
                                 strReportType = xmlNode.ChildNodes(6).InnerText
                                 strAdjusterEmail = xmlNode.ChildNodes(7).InnerText
@@ -562,10 +562,10 @@ Public Class frmQueue192
                                 strCheckedAttachments = xmlNode.ChildNodes(10).InnerText
                                 strReportDate = xmlNode.ChildNodes(11).InnerText
                             Else
-                                strReportFileName = xmlNode.ChildNodes(8).InnerText
-                                strSelectedReportFileChecked = xmlNode.ChildNodes(9).InnerText
-                                strCheckedAttachments = xmlNode.ChildNodes(10).InnerText
-                                strReportDate = xmlNode.ChildNodes(11).InnerText
+                                strReportFileName = xmlNode.ChildNodes(6).InnerText
+                                strSelectedReportFileChecked = xmlNode.ChildNodes(7).InnerText
+                                strCheckedAttachments = xmlNode.ChildNodes(8).InnerText
+                                strReportDate = xmlNode.ChildNodes(9).InnerText
                             End If
                             dr = dt.NewRow()
                             dr(0) = False 'Select/Dselect row
@@ -615,10 +615,11 @@ Public Class frmQueue192
                     DGQueue.Columns("FolderPath").Visible = False
                     '' For displaying or hiding Email Adjuster column if it is or not in Valdevan service respectively. 
                     If IsValdevan Then
-                        DGQueue.Columns("ReportTypeID").Width = 0
+                        ' The narrowest width allowed (.NET raises 0 to it; Mono refuses 0).
+                        DGQueue.Columns("ReportTypeID").Width = DGQueue.Columns("ReportTypeID").MinimumWidth
                         DGQueue.Columns("ReportTypeID").HeaderText = ""
                         DGQueue.Columns("ReportTypeID").Visible = False
-                        DGQueue.Columns("AdjusterEmailFlag").Width = 0
+                        DGQueue.Columns("AdjusterEmailFlag").Width = DGQueue.Columns("AdjusterEmailFlag").MinimumWidth
                         DGQueue.Columns("AdjusterEmailFlag").HeaderText = ""
                         DGQueue.Columns("AdjusterEmailFlag").Visible = False
                     End If
@@ -666,7 +667,8 @@ Public Class frmQueue192
     ''' <remarks></remarks>
     Private Sub DeleteFromQueueFile(ByVal StoreIdValue As String, ByVal EntryIdValue As String)
 
-        Dim flip As String = AcId & "_" & Format(Now, "ddMMMyy_hhmmssms")
+        ' The entry's own folder (its FolderPath), where Add to Queue saved the mail.
+        Dim flip As String
         Try
             Dim xmlDoc As New XmlDocument
             Dim strPath As String
@@ -679,6 +681,7 @@ Public Class frmQueue192
                 nodeEntry = xmlDoc.SelectSingleNode(strPath)
                 ' An entry that is not found leaves the file unchanged.
                 If Not nodeEntry Is Nothing Then
+                    flip = nodeEntry.ChildNodes(5).InnerText
                     Dim nodeStoreId As XmlNode
                     nodeStoreId = nodeEntry.ParentNode ' Gets the store Id node
                     ' When the entry is the last one under its store, the whole StoreId node is

@@ -288,6 +288,8 @@ namespace SampleCustomizedDataGrid
         protected override void SetDataGrid(System.Windows.Forms.DataGrid value)
         {
             base.SetDataGrid(value);
+            // Mono calls this from SetDataGridInColumn, also with no grid before the table style is in one.
+            if (value == null) return;
             value.Scroll += new EventHandler(DataGrid_Scroll);
         }
 

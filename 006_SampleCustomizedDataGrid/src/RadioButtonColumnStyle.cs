@@ -125,6 +125,8 @@ namespace SampleCustomizedDataGrid
         protected override void SetDataGridInColumn(System.Windows.Forms.DataGrid value)
         {
             base.SetDataGridInColumn(value);
+            // Mono also calls this with no grid, when the style joins a table style not yet in a grid.
+            if (value == null) return;
             DataGridTableStyle.DataGrid.MouseDown += new System.Windows.Forms.MouseEventHandler(this.DataGrid_MouseDown);
         }
 

@@ -29,14 +29,17 @@ public interface IOutlookWebServices
 public class OutlookWebServices : IOutlookWebServices
 {
     private static readonly object LogLock = new object();
-    private readonly string data, ftpRoot, uploadsLog;
+    private readonly string data, ftpRoot, addInRoot, uploadsLog;
 
+    // ftpRoot is the FTP server's root; the add-in puts its uploads in the AddInFolder there
+    // (<AcID>/<stamp>[/Attachments]).
     public OutlookWebServices(IConfiguration config)
     {
         data = config["data"] ?? Path.Combine(AppContext.BaseDirectory, "data");
         ftpRoot = Path.GetFullPath(config["ftproot"] ?? Setting("ftp").Attr("UploadDir")).TrimEnd('/');
+        addInRoot = Path.Combine(ftpRoot, Setting("ftp").Attr("AddInFolder"));
         uploadsLog = Path.Combine(config["state"] ?? Path.GetDirectoryName(ftpRoot), "uploads.xml");
-        Directory.CreateDirectory(ftpRoot);
+        Directory.CreateDirectory(addInRoot);
     }
 
     // The reply the login form parses: <Root> with one element per value, text as is (the form
@@ -122,7 +125,7 @@ public class OutlookWebServices : IOutlookWebServices
         }
     }
 
-    // Each row's first value names an upload folder under the FTP root (or under an account folder there).
+    // Each row's first value names an upload folder (as Find takes it).
     public bool DeleteSourceDirectories(DataSet SourceDirectories)
     {
         var names = SourceDirectories?.Tables.Cast<DataTable>().SelectMany(t => t.Rows.Cast<DataRow>()).Select(r => Convert.ToString(r[0])).ToList();
@@ -166,15 +169,17 @@ public class OutlookWebServices : IOutlookWebServices
         }
     }
 
-    // A folder the client names ("\" or "/" separated, with or without the account folder in
-    // front), only inside the FTP root.
+    // A folder the client names, "\" or "/" separated: "<AcID>\<stamp>" or "<stamp>" in the
+    // add-in's folder, or its whole FTP path ("/OutlookAddin/<AcID>/<stamp>": what the add-in
+    // sends where Path.Combine joins with "/"); only inside the add-in's folder.
     private string Find(string path, int? acid)
     {
         var p = (path ?? "").Replace('\\', '/').Trim('/');
         if (p == "") return null;
-        var bases = acid != null ? new[] { Path.Combine(ftpRoot, acid.ToString()), ftpRoot } : new[] { ftpRoot }.Concat(Directory.GetDirectories(ftpRoot));
-        return bases.Select(b => Path.GetFullPath(Path.Combine(b, p)))
-            .FirstOrDefault(d => d.StartsWith(ftpRoot + "/") && Directory.Exists(d));
+        var bases = new[] { acid != null ? Path.Combine(addInRoot, acid.ToString()) : null, addInRoot, ftpRoot }
+            .Concat(acid != null ? new string[0] : Directory.GetDirectories(addInRoot));
+        return bases.Where(b => b != null).Select(b => Path.GetFullPath(Path.Combine(b, p)))
+            .FirstOrDefault(d => d.StartsWith(addInRoot + "/") && Directory.Exists(d));
     }
 
     private XElement User(string companyID, string login, string password, int? acid = null) =>

@@ -1,8 +1,12 @@
 // Stand-in for the WeOnlyDo FtpDLX component (WeOnlyDo.Client.FtpDLX), handing the FTP work on
 // to FluentFTP. Each call is queued and run in order in the background; its end is raised as an
-// event on the caller's SynchronizationContext (the form's thread) when there is one. With
-// Blocking set, a call runs to its end first, raises its event on the caller's thread and throws
-// its error. The licence key is only stored: nothing is checked and nothing is granted here.
+// event on the caller's SynchronizationContext (the form's thread) when there is one. A call
+// (but Disconnect) made after Connect and before its ConnectedEvent is refused at once: busy.
+// After that, whether the connection is up or has failed, calls queue and end in their events
+// (failing ones with the error). With Blocking set, a call runs to its end first, raises its event on the caller's
+// thread and throws its error. Disconnect always returns after the calls before it and its own
+// end are done and its event raised (the callers drop the object and go on to report the
+// upload's result). The licence key is only stored: nothing is checked and nothing is granted.
 using System;
 using System.IO;
 using System.Threading;
@@ -39,10 +43,13 @@ namespace WeOnlyDo.Client
         private readonly object sync = new object();
         private Task tail = Task.FromResult(0);
         private int generation;
+        private bool connecting;
         private FtpClient client;
 
         public void Connect()
         {
+            if (connecting && !Blocking) throw Busy();
+            connecting = true;
             Run(States.Connecting, () =>
             {
                 string host = Hostname;
@@ -64,7 +71,11 @@ namespace WeOnlyDo.Client
                     throw;
                 }
                 client = c;
-            }, e => ConnectedEvent?.Invoke(this, new FtpConnectedArgs(e)));
+            }, e =>
+            {
+                connecting = false;
+                ConnectedEvent?.Invoke(this, new FtpConnectedArgs(e));
+            });
         }
 
         public void Disconnect()
@@ -75,7 +86,7 @@ namespace WeOnlyDo.Client
                 client = null;
                 if (c == null) return;
                 try { c.Disconnect(); } finally { c.Dispose(); }
-            }, e => DisconnectedEvent?.Invoke(this, new FtpConnectedArgs(e)));
+            }, e => DisconnectedEvent?.Invoke(this, new FtpConnectedArgs(e)), true);
         }
 
         // Drops the calls still queued, raises no more events for them and closes the connection.
@@ -91,6 +102,7 @@ namespace WeOnlyDo.Client
                     c?.Dispose();
                 }, TaskScheduler.Default);
             }
+            connecting = false;
             State = States.Disconnected;
         }
 
@@ -138,6 +150,11 @@ namespace WeOnlyDo.Client
             }, Done);
         }
 
+        private static Exception Busy()
+        {
+            return new InvalidOperationException("Busy: the connection is still being made.");
+        }
+
         private FtpClient Connected
         {
             get { return client ?? throw new InvalidOperationException("Not connected."); }
@@ -160,9 +177,11 @@ namespace WeOnlyDo.Client
         }
 
         // Queues work behind the calls before it; raise reports its end with the error, if any.
-        private void Run(States busy, Action work, Action<Exception> raise)
+        // wait: the caller waits for the end and gets the event, as with Blocking, but no error.
+        private void Run(States busy, Action work, Action<Exception> raise, bool wait = false)
         {
-            bool blocking = Blocking;
+            if (connecting && busy != States.Connecting && !Blocking && !wait) throw Busy();
+            bool blocking = Blocking || wait;
             var context = SynchronizationContext.Current;
             Exception error = null;
             Task<bool> task;
@@ -186,7 +205,7 @@ namespace WeOnlyDo.Client
             }
             if (!blocking || !task.Result) return;
             raise(error);
-            if (error != null) throw error;
+            if (error != null && Blocking) throw error;
         }
     }
 }
