@@ -378,7 +378,7 @@ Partial Public Class frmAddIn
                         EmailBody = cmbEmailBodyOptions.Text
                 End Select
 
-                strAttachmentPath = IO.Path.Combine(QueueSubDir, "Attachments")
+                strAttachmentPath = QueueSubDir & "\Attachments"
                 ToolStripStatusLabel1.Text = "Connecting to the FTP"
 
                 ' After this the four buttons stay disabled. This method re-enables only two of
@@ -517,7 +517,7 @@ Partial Public Class frmAddIn
                 End Select
 
 
-                strAttachmentPath = IO.Path.Combine(QueueSubDir, "Attachments")
+                strAttachmentPath = QueueSubDir & "\Attachments"
                 ToolStripStatusLabel1.Text = "Connecting to the FTP"
 
 

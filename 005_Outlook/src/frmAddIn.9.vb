@@ -550,7 +550,7 @@ Partial Public Class frmAddIn
                 ' padding, so at 2:07:09 PM the time part is "02070979".
                 strFTPEntryIDPath = IO.Path.Combine(strFTPClientDirPath, Format(Now, "ddMMMyy_hhmmssms"))
                 Helper.FTPUploadDir = strFTPEntryIDPath
-                strFTPAttachmentPath = IO.Path.Combine(strFTPEntryIDPath, "Attachments")
+                strFTPAttachmentPath = strFTPEntryIDPath & "\Attachments"
                 ' If the account folder is missing, state stays 2 and the DoneEvent of MakeDir
                 ' runs CreateEntryIdDir. If it exists, state jumps to 4 and the entry folder is
                 ' made here instead, which skips step 2.

@@ -356,7 +356,7 @@ ByVal e As System.EventArgs) Handles BtnGetEnsuredName.Click
 
 
                 ' Only the path is built here; this method does not create the Attachments folder.
-                strAttachmentPath = IO.Path.Combine(QueueSubDir, "Attachments")
+                strAttachmentPath = QueueSubDir & "\Attachments"
                 ToolStripStatusLabel1.Text = "Connecting to the FTP"
                 ' The action buttons stay disabled after this handler returns, and nothing in this
                 ' method turns them back on.
@@ -489,7 +489,7 @@ ByVal e As System.EventArgs) Handles BtnGetEnsuredName.Click
             End If
 
 
-            strAttachmentPath = IO.Path.Combine(QueueSubDir, "Attachments")
+            strAttachmentPath = QueueSubDir & "\Attachments"
             ToolStripStatusLabel1.Text = "Connecting to the FTP"
             SetDefaultFTPSettings()
             btnAddToQueue.Enabled = False

@@ -509,7 +509,7 @@ Partial Public Class frmAddIn192
                 ' second without padding. At 14:07:09 the time part is "02070979".
                 strFTPEntryIDPath = IO.Path.Combine(strFTPClientDirPath, Format(Now, "ddMMMyy_hhmmssms"))
                 Helper.FTPUploadDir = strFTPEntryIDPath
-                strFTPAttachmentPath = IO.Path.Combine(strFTPEntryIDPath, "Attachments")
+                strFTPAttachmentPath = strFTPEntryIDPath & "\Attachments"
                 ' A missing client folder is created first. State then stays at 2, so the next
                 ' step creates the entry folder. If the folder exists, state jumps to 4 and the
                 ' entry folder is created here instead.

@@ -37,7 +37,7 @@ Public Class UploadTests
     End Function
 
     ''' <summary>Logs in from the host, confirms the File#, includes every attachment and submits.</summary>
-    Private Shared Function Submit(dpi As String, user As String, password As String, fileNo As String) As Form
+    Private Shared Function Submit(dpi As String, user As String, password As String, fileNo As String, Optional method As Integer = 1) As Form
         Forms.NewSession(dpi)
         Forms.SelectMail(False, "a6_one.txt", "a6_two.txt")
         Dim form = Forms.OpenUploadForm(user, password)
@@ -47,22 +47,24 @@ Public Class UploadTests
                For Each row As DataRow In CType(Forms.Ctl(Of DataGrid)(form, "dgAttachments").DataSource, DataTable).Rows
                    row("Include") = True
                Next
-               Forms.Ctl(Of ComboBox)(form, "cmbUploadMethods").SelectedIndex = 1
+               Forms.Ctl(Of ComboBox)(form, "cmbUploadMethods").SelectedIndex = method
            End Sub)
         Return form
     End Function
 
     <Theory>
-    <InlineData("96", "jsmith", "Demo2024", "F1002", "UploadAttachment")>
-    <InlineData("192", "mjones", "Valde2024", "V2002", "UploadAttachmentValdevan")>
-    Public Sub UploadNow_PutsTheFilesOnTheServerAndRecordsTheUpload(dpi As String, user As String, password As String, fileNo As String, operation As String)
+    <InlineData("96", "jsmith", "Demo2024", "F1002", "UploadAttachment", 1, "Attachments/a6_one.txt,Attachments/a6_two.txt,EmailBody.txt")>
+    <InlineData("192", "mjones", "Valde2024", "V2002", "UploadAttachmentValdevan", 1, "Attachments/a6_one.txt,Attachments/a6_two.txt,EmailBody.txt")>
+    <InlineData("96", "jsmith", "Demo2024", "F1001", "UploadAttachment", 3, "a6_one.txt,a6_two.txt")>
+    <InlineData("192", "jsmith", "Demo2024", "F1001", "UploadAttachment", 3, "a6_one.txt,a6_two.txt")>
+    Public Sub UploadNow_PutsTheFilesOnTheServerAndRecordsTheUpload(dpi As String, user As String, password As String, fileNo As String, operation As String, method As Integer, files As String)
         Dim before = Uploads(fileNo).Count
-        Dim form = Submit(dpi, user, password, fileNo)
+        Dim form = Submit(dpi, user, password, fileNo, method)
         Ui(Sub() Forms.Ctl(Of Button)(form, "btnSubmit").PerformClick())
         Assert.Equal("Upload Completed.", WaitStatus(form, Function(s) s.StartsWith("Upload ")))
         Dim record = Uploads(fileNo).Skip(before).Single()
         Assert.Equal(operation, record.Attribute("Operation").Value)
-        Assert.Equal({"Attachments/a6_one.txt", "Attachments/a6_two.txt", "EmailBody.txt"}, record.Elements("file").Select(Function(f) f.Value).OrderBy(Function(f) f).ToArray())
+        Assert.Equal(files.Split(","c), record.Elements("file").Select(Function(f) f.Value).OrderBy(Function(f) f).ToArray())
         If operation = "UploadAttachmentValdevan" Then Assert.Equal("False", record.Attribute("AdjusterEmailFlag").Value)
         ' DeleteSourceDirectories removed the folder from the server; the local copy is gone too.
         Assert.False(Directory.Exists(Path.Combine(FtpRoot, record.Attribute("Folder").Value)))
