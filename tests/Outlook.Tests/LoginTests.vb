@@ -24,23 +24,8 @@ Public Class LoginTests
     Friend Shared Function NewSession() As String
         CloseAll()
         Helper.AddInInstallFolder = InstallFolder
-        Dim folder = Path.Combine(Path.GetTempPath(), "OutlookTests", Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        Helper.PublicDocumentFolder = folder
-        Helper.Username = "" : Helper.Password = "" : Helper.ViewQueue = False
-        Helper.IsAddInFormOpen = False : Helper.IsQueueFormOpen = False
-        Dim app As New OutlookApp()
-        Dim mail = CType(app.Session.GetDefaultFolder(OlDefaultFolders.olFolderInbox).Items.Add(), MailItem)
-        mail.Subject = "Login " & Path.GetFileName(folder)
-        mail.Body = "Body of " & mail.Subject
-        Ui(Sub()
-               Dim addin As New Connect()
-               Dim custom As Array = New Object() {}
-               addin.OnConnection(app, Extensibility.ext_ConnectMode.ext_cm_Startup, Nothing, custom)
-               addin.OnStartupComplete(custom)
-               app.ActiveExplorer().ClearSelection()
-               app.ActiveExplorer().AddToSelection(mail)
-           End Sub)
+        Dim folder = UploadFormTests.NewSession("")
+        UploadFormTests.SelectMail(False)
         Return folder
     End Function
 

@@ -61,15 +61,7 @@ Public Class UploadFormTests
     Friend Shared Function OpenUploadForm(user As String, password As String) As Form
         Dim button = CType(New OutlookApp().ActiveExplorer().CommandBars("Standard").FindControl(Tag:="A unique tag"), Microsoft.Office.Core.CommandBarButton)
         Post(Sub() button.Execute())
-        If Helper.Username = "" Then
-            Dim login = WaitFor(Function(f) f.Name.StartsWith("frmLogin"), "login form")
-            Ui(Sub()
-                   Ctl(Of TextBox)(login, "txtCompanyID").Text = "DEMO"
-                   Ctl(Of TextBox)(login, "txtUsername").Text = user
-                   Ctl(Of TextBox)(login, "txtPassword").Text = password
-               End Sub)
-            Post(Sub() Ctl(Of Button)(login, "btnSubmit").PerformClick())
-        End If
+        If Helper.Username = "" Then LoginTests.Submit(WaitFor(Function(f) f.Name.StartsWith("frmLogin"), "login form"), "DEMO", user, password)
         ' The form's title is set at the end of its load.
         Return WaitFor(Function(f) f.Name.StartsWith("frmAddIn") AndAlso f.Text.StartsWith("FileTrac"), "loaded upload form")
     End Function
