@@ -169,6 +169,17 @@ Public Module Helper
         End If
     End Sub
 
+    ''' <summary>
+    ''' Mono's DataGridView never raises RowHeaderMouseDoubleClick, only the grid's own MouseDoubleClick:
+    ''' for a double click there on a row header under Mono, the arguments RowHeaderMouseDoubleClick would
+    ''' have had; else Nothing (.NET raises the event itself).
+    ''' </summary>
+    Public Function MonoRowHeaderDoubleClick(ByVal grid As DataGridView, ByVal e As MouseEventArgs) As DataGridViewCellMouseEventArgs
+        Dim hit As DataGridView.HitTestInfo = grid.HitTest(e.X, e.Y)
+        If Type.GetType("Mono.Runtime") Is Nothing OrElse hit.Type <> DataGridViewHitTestType.RowHeader Then Return Nothing
+        Return New DataGridViewCellMouseEventArgs(-1, hit.RowIndex, e.X, e.Y, e)
+    End Function
+
     ''' <summary>This machine's first IPv4 address, "" when it has none.</summary>
     Public Function GetIPAddress() As String
         For Each address As IPAddress In Dns.GetHostEntry(Dns.GetHostName()).AddressList

@@ -602,6 +602,12 @@ Public Class frmQueue
         End Try
     End Sub
 
+    ' Mono raises no RowHeaderMouseDoubleClick: a double click on a row header is handed on from here.
+    Private Sub DGQueue_MouseDoubleClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles DGQueue.MouseDoubleClick
+        Dim args As DataGridViewCellMouseEventArgs = Helper.MonoRowHeaderDoubleClick(DGQueue, e)
+        If args IsNot Nothing Then DGQueue_RowHeaderMouseDoubleClick(sender, args)
+    End Sub
+
     ''' <summary>
     ''' Removes one EntryId element. If it was the last entry under its StoreId, the whole StoreId
     ''' element is removed as well.

@@ -720,6 +720,12 @@ Public Class frmQueue192
 
     End Sub
 
+    ' Mono raises no RowHeaderMouseDoubleClick: a double click on a row header is handed on from here.
+    Private Sub DGQueue_MouseDoubleClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles DGQueue.MouseDoubleClick
+        Dim args As DataGridViewCellMouseEventArgs = Helper.MonoRowHeaderDoubleClick(DGQueue, e)
+        If args IsNot Nothing Then DGQueue_RowHeaderMouseDoubleClick(sender, args)
+    End Sub
+
     ''' <summary>
     ''' This methodmakes the rowheader of the grid editable on double click that in turn opens the addin form
     ''' with the values of the selected row(the row that is to be edited)

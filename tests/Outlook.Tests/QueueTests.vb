@@ -76,9 +76,12 @@ Public Class QueueTests
         Assert.Equal({"F1003"}, Column(queue, "File#"))
         ' The deleted entry's saved mail goes with it.
         Assert.Single(Directory.GetDirectories(Helper.GetPath(), "1001_*", SearchOption.AllDirectories))
-        ' A double click on the row header is "Edit".
-        Ui(Sub() Grid(queue).GetType().GetMethod("OnRowHeaderMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid(queue),
-                  {New DataGridViewCellMouseEventArgs(-1, 0, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))}))
+        ' A double click on the row header is "Edit": the grid gets it as a mouse double click at that point.
+        Ui(Sub()
+               Dim row = Grid(queue).GetRowDisplayRectangle(0, False)
+               Grid(queue).GetType().GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid(queue),
+                   {New MouseEventArgs(MouseButtons.Left, 2, Grid(queue).RowHeadersWidth \ 2, row.Top + row.Height \ 2, 0)})
+           End Sub)
         Dim edit = WaitFor(Function(f) f.Name.StartsWith("frmAddIn") AndAlso f.Text.StartsWith("FileTrac"), "edit form")
         Assert.Equal("F1003", Ui(Function() Forms.Ctl(Of TextBox)(edit, "txtFile").Text))
         Assert.Equal("Save", Ui(Function() Forms.Ctl(Of Button)(edit, "btnAddToQueue").Text))
