@@ -166,7 +166,7 @@ Partial Public Class frmAddIn
                             node = Doc.SelectSingleNode("/Root")
                             node = node.AppendChild(Doc.CreateElement("StoreId"))
                             node.Attributes.Append(Doc.CreateAttribute("Value"))
-                            node.Attributes.Item("Value").Value = strStoreId.ToString().Trim
+                            node.Attributes("Value").Value = strStoreId.ToString().Trim
                         End If
                         Dim XmlPath As String = "/Root/StoreId" & "[@Value='" & strStoreId & "']" & "/EntryId" & "[@IdValue= '" & strEntryId & "']"
                         node = Doc.SelectSingleNode(XmlPath)
@@ -305,7 +305,7 @@ Partial Public Class frmAddIn
                             node = Doc.SelectSingleNode("/Root")
                             node = node.AppendChild(Doc.CreateElement("StoreId"))
                             node.Attributes.Append(Doc.CreateAttribute("Value"))
-                            node.Attributes.Item("Value").Value = strStoreId.ToString().Trim
+                            node.Attributes("Value").Value = strStoreId.ToString().Trim
                         End If
                         Dim XmlPath As String = "/Root/StoreId" & "[@Value='" & strStoreId & "']" & "/EntryId" & "[@IdValue= '" & strEntryId & "']"
                         node = Doc.SelectSingleNode(XmlPath)

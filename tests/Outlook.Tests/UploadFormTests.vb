@@ -166,7 +166,9 @@ Public Class UploadFormTests
     <InlineData("96", "jsmith", "Demo2024", "F1002")>
     <InlineData("192", "mjones", "Valde2024", "V2002")>
     Public Sub AddToQueue_WritesTheEntryAndFiles_ViewQueueListsIt(dpi As String, user As String, password As String, fileNo As String)
-        NewSession(dpi)
+        ' The queue file already holds another mail store: this mail's store is added beside it.
+        Directory.CreateDirectory(Path.Combine(NewSession(dpi), "OutlookAddIn"))
+        File.WriteAllText(Path.Combine(Helper.PublicDocumentFolder, "OutlookAddIn", user & "Queue.xml"), "<Root><StoreId Value=""OTHER"" /></Root>")
         Dim mail = SelectMail(True, "a7.txt")
         AddToQueue(OpenUploadForm(user, password), fileNo)
         Dim entry = XDocument.Load(Path.Combine(Helper.PublicDocumentFolder, "OutlookAddIn", user & "Queue.xml")).Descendants("EntryId").Single(Function(e) e.@IdValue = mail.EntryID)
