@@ -10,6 +10,9 @@ using System.Text.RegularExpressions;
 using System.Windows.Forms;
 using Microsoft.Office.Core;
 
+// The host gives the store and the mails it loads the same IDs at every start, as Outlook keeps them.
+[assembly: System.Runtime.CompilerServices.InternalsVisibleTo("OutlookHost")]
+
 namespace Microsoft.Office.Interop.Outlook
 {
     public enum OlBodyFormat { olFormatUnspecified = 0, olFormatPlain = 1, olFormatHTML = 2, olFormatRichText = 3 }
@@ -66,7 +69,7 @@ namespace Microsoft.Office.Interop.Outlook
         }
 
         public Application Application { get; private set; }
-        internal string StoreID { get; private set; }
+        internal string StoreID { get; set; }
 
         /// <summary>Exchange directory entries the session knows (what GetExchangeUser finds).</summary>
         public List<ExchangeUser> ExchangeUsers { get; } = new List<ExchangeUser>();
@@ -155,7 +158,7 @@ namespace Microsoft.Office.Interop.Outlook
         }
 
         public object Parent { get; private set; }
-        public string EntryID { get; private set; }
+        public string EntryID { get; internal set; }
         public string MessageClass { get; set; }
         public string Subject { get; set; }
         public string Body { get; set; }

@@ -41,6 +41,7 @@ namespace OutlookHost
             WinApp.EnableVisualStyles();
 
             var app = new OutlookApp();
+            app.Session.StoreID = StableId(args[0]);
             LoadMails(args[0], app.Session.GetDefaultFolder(OlDefaultFolders.olFolderInbox));
             var window = new ExplorerWindow(app.ActiveExplorer(), app.Session);
 
@@ -71,6 +72,13 @@ namespace OutlookHost
             throw new TypeLoadException("No class with ProgId " + progId + " in " + path);
         }
 
+        /// <summary>An ID in Outlook's form made from a folder's full path, so a queue the add-in keeps finds its mails after a restart.</summary>
+        static string StableId(string path)
+        {
+            using (var md5 = System.Security.Cryptography.MD5.Create())
+                return BitConverter.ToString(md5.ComputeHash(System.Text.Encoding.UTF8.GetBytes(Path.GetFullPath(path).TrimEnd('/')))).Replace("-", "");
+        }
+
         static void LoadMails(string root, MAPIFolder folder)
         {
             foreach (var dir in Directory.GetDirectories(root).OrderBy(d => d, StringComparer.Ordinal))
@@ -83,6 +91,7 @@ namespace OutlookHost
 
                 string value;
                 var item = (OutlookItem)folder.Items.Add(headers.TryGetValue("Class", out value) ? value : "IPM.Note");
+                item.EntryID = StableId(dir);
                 item.Subject = headers.TryGetValue("Subject", out value) ? value : Path.GetFileName(dir);
                 if (headers.TryGetValue("Received", out value))
                     item.ReceivedTime = DateTime.Parse(value, CultureInfo.InvariantCulture);
