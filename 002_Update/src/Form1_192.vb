@@ -175,7 +175,7 @@ Public Class Form1_192
                     UnZipFile(TargetFile, True)
                 End If
                 Dim strMsiFilePath As String
-                strMsiFilePath = TargetFile.Substring(0, TargetFile.LastIndexOf("\") + 1) & "\" & strMsiFileName
+                strMsiFilePath = IO.Path.Combine(IO.Path.GetDirectoryName(TargetFile), strMsiFileName)
                 strMsiFilePath = " /i " & Chr(34) & strMsiFilePath & Chr(34) & " /qb"
                 mProcess = New Process()
                 mProcess.StartInfo.FileName = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.System), "msiexec.exe")

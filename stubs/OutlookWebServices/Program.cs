@@ -2,6 +2,8 @@
 // Settings (command line "--key value" or environment): urls (default http://127.0.0.1:5080),
 // data (default the data folder beside the program), ftproot (default data/settings.xml ftp@UploadDir),
 // state (where uploads.xml is written; default the parent of ftproot).
+// It also serves the update package that data/settings.xml's update URL names: a zip of data/update.
+using System.IO.Compression;
 using SoapCore;
 
 var builder = WebApplication.CreateBuilder(args);
@@ -10,4 +12,10 @@ builder.Services.AddSoapCore();
 builder.Services.AddSingleton<IOutlookWebServices>(new OutlookWebServices(builder.Configuration));
 var app = builder.Build();
 ((IApplicationBuilder)app).UseSoapEndpoint<IOutlookWebServices>("/OutlookWebServices.asmx", new SoapEncoderOptions(), SoapSerializer.XmlSerializer);
+app.MapGet("/updates/OutlookAddin.zip", () =>
+{
+    var zip = new MemoryStream();
+    ZipFile.CreateFromDirectory(Path.Combine(app.Configuration["data"] ?? Path.Combine(AppContext.BaseDirectory, "data"), "update"), zip);
+    return Results.File(zip.ToArray(), "application/zip", "OutlookAddin.zip");
+});
 app.Run();

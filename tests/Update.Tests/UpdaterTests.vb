@@ -1,7 +1,5 @@
-Imports System.Net
 Imports System.Threading
 Imports System.Windows.Forms
-Imports ICSharpCode.SharpZipLib.Zip
 
 ''' <summary>The updater's jobs, through Form1_192 as Main creates it from the command line.</summary>
 Public Class UpdaterTests
@@ -54,37 +52,29 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub ProceedDownloadsReinstallsAndUnzips()
+    Public Sub ProceedDownloadsTheServedPackageReinstallsAndUnzips()
         Dim programFolder = Path.GetDirectoryName(GetType(Global.Update.Form1_192).Assembly.Location)
         File.WriteAllText(Path.Combine(programFolder, "Outlook.dll.config"), "<configuration />")
         Dim msiLog = Path.Combine(Path.GetTempPath(), "msiexec.log")
         File.Delete(msiLog)
-        ' msiexec.exe (the stand-in, built beside the tests) is found on the PATH.
-        Environment.SetEnvironmentVariable("PATH", programFolder & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
-        Dim zip As New MemoryStream()
-        Using z As New ZipOutputStream(zip) With {.IsStreamOwner = False}
-            z.PutNextEntry(New ZipEntry("OutlookSetup.msi"))
-            z.Write(New Byte() {1, 2, 3}, 0, 3)
-        End Using
-        Dim port = New Random().Next(20000, 30000)
-        Using server As New HttpListener()
-            server.Prefixes.Add("http://127.0.0.1:" & port & "/")
-            server.Start()
-            server.BeginGetContext(Sub(ar)
-                                       Dim ctx = server.EndGetContext(ar)
-                                       ctx.Response.OutputStream.Write(zip.ToArray(), 0, CInt(zip.Length))
-                                       ctx.Response.Close()
-                                   End Sub, Nothing)
-            Dim form = StartUpdater("http://127.0.0.1:" & port & "/OutlookAddin.zip", FutureDate)
+        File.Delete(Path.Combine(programFolder, "OutlookSetup.msi"))
+        ' The msiexec stand-in is found on the PATH, as on Windows, from a working folder that does not hold it.
+        Environment.SetEnvironmentVariable("PATH", Path.GetFullPath(Path.Combine(programFolder, "..", "..", "..", "..", "..", "stubs", "msiexec")) & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        Dim workingFolder = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(PublicDocs, "work")).FullName
+        Try
+            ' The package that the web-service stand-in's update details name.
+            Dim form = StartUpdater("http://127.0.0.1:5080/updates/OutlookAddin.zip", FutureDate)
             Post(Sub() form.btnNext.PerformClick())
             Assert.Equal("Update is completed successfully...", Answer())
             WaitClosed(Function(f) f Is form)
-        End Using
+        Finally
+            Environment.CurrentDirectory = workingFolder
+        End Try
         Dim msiCalls = File.ReadAllLines(msiLog)
         Assert.Equal(2, msiCalls.Length)
         Assert.StartsWith("/x {D7515E91-9E7F-4082-92AB-A21D740EE0B2}", msiCalls(0))
-        Assert.Contains("/i", msiCalls(1))
-        Assert.Contains("OutlookSetup.msi", msiCalls(1))
+        Assert.Equal("/i " & Path.Combine(programFolder, "OutlookSetup.msi") & " /qb", msiCalls(1))
         Assert.True(File.Exists(Path.Combine(programFolder, "OutlookSetup.msi")))
         Assert.False(File.Exists(Path.Combine(programFolder, "OutlookAddin.zip")))
     End Sub
