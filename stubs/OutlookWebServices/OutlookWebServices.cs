@@ -31,6 +31,9 @@ public class OutlookWebServices : IOutlookWebServices
     private static readonly object LogLock = new object();
     private readonly string data, ftpRoot, addInRoot, uploadsLog;
 
+    /// <summary>The data folder the service works on (the update package is served from it too).</summary>
+    internal string DataFolder => data;
+
     // ftpRoot is the FTP server's root; the add-in puts its uploads in the AddInFolder there
     // (<AcID>/<stamp>[/Attachments]).
     public OutlookWebServices(IConfiguration config)

@@ -9,13 +9,14 @@ using SoapCore;
 var builder = WebApplication.CreateBuilder(args);
 builder.WebHost.UseUrls(builder.Configuration["urls"] ?? "http://127.0.0.1:5080");
 builder.Services.AddSoapCore();
-builder.Services.AddSingleton<IOutlookWebServices>(new OutlookWebServices(builder.Configuration));
+var service = new OutlookWebServices(builder.Configuration);
+builder.Services.AddSingleton<IOutlookWebServices>(service);
 var app = builder.Build();
 ((IApplicationBuilder)app).UseSoapEndpoint<IOutlookWebServices>("/OutlookWebServices.asmx", new SoapEncoderOptions(), SoapSerializer.XmlSerializer);
 app.MapGet("/updates/OutlookAddin.zip", () =>
 {
     var zip = new MemoryStream();
-    ZipFile.CreateFromDirectory(Path.Combine(app.Configuration["data"] ?? Path.Combine(AppContext.BaseDirectory, "data"), "update"), zip);
+    ZipFile.CreateFromDirectory(Path.Combine(service.DataFolder, "update"), zip);
     return Results.File(zip.ToArray(), "application/zip", "OutlookAddin.zip");
 });
 app.Run();
