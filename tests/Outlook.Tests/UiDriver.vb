@@ -16,19 +16,27 @@ Public Module UiDriver
         If invoker IsNot Nothing Then Return
         SyncLock uiReady
             If invoker IsNot Nothing Then Return
+            Dim failure As Exception = Nothing
             Dim t As New Thread(Sub()
-                                    AddHandler Application.ThreadException, Sub(s, e) UiErrors.Add(e.Exception)
-                                    Dim c As New Control()
-                                    c.CreateControl()
-                                    Dim h = c.Handle
-                                    invoker = c
-                                    uiReady.Set()
-                                    Application.Run()
+                                    Try
+                                        AddHandler Application.ThreadException, Sub(s, e) UiErrors.Add(e.Exception)
+                                        Dim c As New Control()
+                                        c.CreateControl()
+                                        Dim h = c.Handle
+                                        invoker = c
+                                    Catch ex As Exception
+                                        failure = ex
+                                    Finally
+                                        uiReady.Set()
+                                    End Try
+                                    If invoker IsNot Nothing Then Application.Run()
                                 End Sub)
             t.SetApartmentState(ApartmentState.STA)
             t.IsBackground = True
+            uiReady.Reset()
             t.Start()
             uiReady.WaitOne()
+            If invoker Is Nothing Then Throw New InvalidOperationException("The UI thread failed to start.", failure)
         End SyncLock
     End Sub
 
