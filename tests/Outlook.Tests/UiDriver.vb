@@ -10,6 +10,7 @@ Imports System.Windows.Forms
 Public Module UiDriver
     Private ReadOnly uiReady As New ManualResetEvent(False)
     Private invoker As Control
+    Private uiThread As Thread
     Public UiErrors As New List(Of Exception)
 
     Private Sub EnsureStarted()
@@ -37,7 +38,20 @@ Public Module UiDriver
             t.Start()
             uiReady.WaitOne()
             If invoker Is Nothing Then Throw New InvalidOperationException("The UI thread failed to start.", failure)
+            uiThread = t
+            AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf StopUiThread
         End SyncLock
+    End Sub
+
+    ''' <summary>
+    ''' Ends the UI thread before the test assembly's AppDomain unloads. Mono aborts the threads still in it, and an abort
+    ''' that lands between a GDI+ object's native delete and the clearing of its handle (a font disposed while a form
+    ''' paints) makes the unload's finalizers delete that object again: a double free in libgdiplus.
+    ''' Application.ExitThread disposes the thread's forms and ends its message loop.
+    ''' </summary>
+    Private Sub StopUiThread(sender As Object, e As EventArgs)
+        invoker.BeginInvoke(New MethodInvoker(AddressOf Application.ExitThread))
+        uiThread.Join(10000)
     End Sub
 
     ''' <summary>Runs f on the UI thread and returns its result.</summary>
