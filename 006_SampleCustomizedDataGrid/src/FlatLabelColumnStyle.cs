@@ -280,7 +280,9 @@ namespace SampleCustomizedDataGrid
             }//end try
             catch (Exception f)
             {
-                System.Windows.Forms.MessageBox.Show(f.ToString());
+                System.Diagnostics.Debug.WriteLine(f.ToString());
+                g.FillRectangle(Brushes.White, Bounds);
+                g.DrawString(str, myFont, Brushes.Black, Bounds);
             }
 
         }
