@@ -134,7 +134,7 @@ namespace SampleCustomizedDataGrid
         {
             System.Windows.Forms.DataGrid.HitTestInfo hti = this.DataGridTableStyle.DataGrid.HitTest(e.X, e.Y);
 
-            if (hti.Column == 1 && Click != null)
+            if (hti.Column == this.DataGridTableStyle.GridColumnStyles.IndexOf(this) && Click != null)
             {
                 Click(new RadioButtonColumnEventArgs(hti.Row, hti.Column));
             }

@@ -6,8 +6,10 @@ using Xunit;
 
 public class RadioButtonColumnStyleTests
 {
-    [Fact]
-    public void ClickOnTheRadioColumnReportsItsRowAndColumn()
+    [Theory]
+    [InlineData(1)]
+    [InlineData(0)]
+    public void ClickOnTheRadioColumnReportsItsRowAndColumn(int radioColumn)
     {
         var table = new DataTable("Files");
         table.Columns.Add("Name");
@@ -16,8 +18,8 @@ public class RadioButtonColumnStyleTests
         table.Rows.Add("b.txt", "N");
         var radio = new RadioButtonColumnStyle { MappingName = "Pick" };
         var style = new DataGridTableStyle { MappingName = "Files" };
-        style.GridColumnStyles.Add(new DataGridTextBoxColumn { MappingName = "Name" });
-        style.GridColumnStyles.Add(radio);
+        var name = new DataGridTextBoxColumn { MappingName = "Name" };
+        style.GridColumnStyles.AddRange(radioColumn == 0 ? new DataGridColumnStyle[] { radio, name } : new DataGridColumnStyle[] { name, radio });
         var grid = new DataGrid { Dock = DockStyle.Fill };
         grid.TableStyles.Add(style);
         using (var form = new Form())
@@ -27,11 +29,11 @@ public class RadioButtonColumnStyleTests
             form.Show();
             var clicks = new System.Collections.Generic.List<RadioButtonColumnEventArgs>();
             radio.Click += clicks.Add;
-            MouseDownAt(grid, grid.GetCellBounds(0, 0));
-            MouseDownAt(grid, grid.GetCellBounds(1, 1));
+            MouseDownAt(grid, grid.GetCellBounds(0, 1 - radioColumn));
+            MouseDownAt(grid, grid.GetCellBounds(1, radioColumn));
             var click = Assert.Single(clicks);
             Assert.Equal(1, click.Row);
-            Assert.Equal(1, click.Column);
+            Assert.Equal(radioColumn, click.Column);
         }
     }
 
