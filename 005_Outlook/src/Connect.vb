@@ -87,9 +87,7 @@ Partial Public Class Connect
         ' Empty credentials make both toolbar buttons show the login form next time.
         Helper.Password = ""
         Helper.Username = ""
-        'Start Task#: FT00480
         Helper.FileClaimList = Nothing
-        'End Task#: FT00480
         flagOnDisconnect = True
         Helper.WriteLog(vbNewLine & Now & vbNewLine & "OnDisconnection", "")
         ' The updater runs from a copy in the public documents folder, not from the install
@@ -150,12 +148,10 @@ Partial Public Class Connect
         If btnFiletrac IsNot Nothing Then
             btnFiletrac.Delete(True)
         End If
-        'Start Task#: FT00490
         Dim btnViewQueue As CommandBarButton = applicationObject.ActiveExplorer.CommandBars("Standard").FindControl(Type:=MsoControlType.msoControlButton, Id:=System.Type.Missing, Tag:=menuViewQueueTag, Visible:=True, Recursive:=True)
         If btnViewQueue IsNot Nothing Then
             btnViewQueue.Delete(True)
         End If
-        'End Task#: FT00490
     End Sub
     Public Sub ButtonOne_Click(ByVal buttonControl As CommandBarButton, ByRef Cancel As Boolean)
         ' Login is shown only when both values are empty. If just one is empty, the form
@@ -187,7 +183,6 @@ Partial Public Class Connect
             MessageBox.Show("Can not open the form as other form is already opened.", "Upload", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
     End Sub
-    'Start Task#: FT00490
     Public Sub btnViewQueue_Click(ByVal buttonControl As CommandBarButton, ByRef Cancel As Boolean)
         ' Set before the login check, so it is true on every path, including the login form.
         Helper.ViewQueue = True
@@ -213,7 +208,6 @@ Partial Public Class Connect
             MessageBox.Show("Can not open the form as other form is already opened.", "View Queue", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
     End Sub
-    'End Task#: FT00490
     Private Sub ShowLoginForm()
     End Sub
     Private Sub ShowQueueForm()
@@ -227,11 +221,11 @@ Partial Public Class Connect
         ' enables them again.
         If CType(applicationObject.ActiveExplorer, Microsoft.Office.Interop.Outlook._Explorer).Selection.Count > 0 AndAlso count <> 0 Then
             buttonOne.Enabled = True
-            btnViewQueue.Enabled = True 'Task#: FT00490
+            btnViewQueue.Enabled = True
         Else
             count = 1
             buttonOne.Enabled = False
-            btnViewQueue.Enabled = False 'Task#: FT00490
+            btnViewQueue.Enabled = False
         End If
     End Sub
     Public Sub explorer_folderSwitch()

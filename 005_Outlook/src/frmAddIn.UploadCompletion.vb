@@ -321,7 +321,6 @@ Partial Public Class frmAddIn
     ''' set.
     ''' </summary>
     Private Sub cmbEmailBodyOptions_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmbEmailBodyOptions.SelectedIndexChanged
-        ' Defects # 762
         ' "Do not include" falsly allowed even though Report PDF is required
 
         If Not FromQueueForm Then
@@ -353,7 +352,7 @@ Partial Public Class frmAddIn
                     End If
                 End If
             End If
-            ' Defect 1769 - UploadOption - Files as seperate reports:	Report File in email body is not uploaded
+            ' UploadOption - Files as seperate reports:	Report File in email body is not uploaded
             If cmbUploadMethods.SelectedIndex = 3 AndAlso (cmbEmailBodyOptions.SelectedIndex = 3 Or cmbEmailBodyOptions.SelectedIndex = 4) Then
                 If Not flagLoad Then
                     MessageBox.Show("Can not select this option!", Me.Text)
@@ -366,7 +365,7 @@ Partial Public Class frmAddIn
             Else
                 chkIncludeHeader.Enabled = True
             End If
-            ' Defect 762 - "Do not include" falsly allowed even though Report PDF is required
+            ' "Do not include" falsly allowed even though Report PDF is required
             If dtAttachmentList.Rows.Count = 0 And (cmbEmailBodyOptions.SelectedIndex = 0 Or cmbEmailBodyOptions.SelectedIndex = 3 Or cmbEmailBodyOptions.SelectedIndex = 4) Then
                 If Not flagLoad Then
                     MessageBox.Show("Can not select this option!", Me.Text)
@@ -586,7 +585,7 @@ Partial Public Class frmAddIn
             ' The report type and adjuster flag are written only for a Valdevan account.
             If flagValdevan AndAlso dtEntryId.DefaultView(0)("ReportTitle").ToString() <> "" Then
 
-                ' Defect # 1842 Enclosure misc. populates saved enclosure title after changing the report type
+                ' Enclosure misc. populates saved enclosure title after changing the report type
                 If dtEntryId.DefaultView(0)("ReportTypeID").ToString() = "42" Then
                     cmbReportType.SelectedValue = dtEntryId.DefaultView(0)("ReportTypeID").ToString()
                     txtReportEnclosureTitle.Text = dtEntryId.DefaultView(0)("ReportTitle").ToString()
@@ -595,7 +594,7 @@ Partial Public Class frmAddIn
                     cmbReportType.SelectedValue = dtEntryId.DefaultView(0)("ReportTypeID").ToString()
                 End If
             End If
-            ' Defect 1893 - Upload Dialog Box date reverses
+            ' Upload Dialog Box date reverses
             dtpReportDate.Value = DateValue(dtEntryId.DefaultView(0)("ReportDate").ToString())
             dtpReportDate.CustomFormat = Helper.DateFormat
             If flagValdevan AndAlso dtEntryId.DefaultView(0)("AdjusterEmailFlag").ToString() = "True" Then

@@ -110,7 +110,7 @@ Partial Public Class frmAddIn192
         Try
             ' With no checked attachments and no pending embedded images, the method skips
             ' straight to the body/report upload in the final Else branch.
-            If CheckedAttachmentsCnt > 0 Or EmailImagesBK.Count > 0 Then  'This has been handled as part of ticket# 85548.
+            If CheckedAttachmentsCnt > 0 Or EmailImagesBK.Count > 0 Then
                 ' Embedded images are sent before any attachment row, one per call, and only when
                 ' the email body is uploaded (UploadEmailBody <> 1). After each image, Exit Sub
                 ' returns with state 6, so the attachment rows wait until EmailImagesBK is empty.
@@ -195,7 +195,6 @@ Partial Public Class frmAddIn192
                     End If
 
                 Else
-                    'ticket 26285 is added here in this if condition.
                     WriteLog("Checked Attachment list count is: " & CheckedAttachmentsCnt, "")
                     ' Starts at intAttachmentcount rather than 0, so rows handled in earlier calls
                     ' are not uploaded again.
@@ -209,7 +208,7 @@ Partial Public Class frmAddIn192
                             mAttFile = AttFileValidation(dtAttachmentList.Rows(I).Item("AttachmentList").ToString)
                             WriteLog("strAttachmentPath = " & strAttachmentPath, "")
                             WriteLog("mAttFile = " & mAttFile, "")
-                            'ticket 26285 -only attachment name
+                            'only attachment name
                             strAttachmentName = IO.Path.Combine(strAttachmentPath.Replace("\Attachments", ""), mAttFile)
                             WriteLog("strAttachmentName = " & strAttachmentName, "")
 
@@ -389,7 +388,7 @@ Partial Public Class frmAddIn192
                     ' Under option 4 the stored attachment path loses "\Attachments" here too, so
                     ' it matches the entry-id folder the other branches use.
                     If UploadOption = 4 Then
-                        strFTPAttachmentPath = strFTPAttachmentPath.Replace("\Attachments", "") 'ticket 26285 the attachments should should go directly to entry id folder hence removing the attachments from here and below
+                        strFTPAttachmentPath = strFTPAttachmentPath.Replace("\Attachments", "") 'the attachments should should go directly to entry id folder hence removing the attachments from here and below
                     End If
                 Catch ex As Exception
 

@@ -28,13 +28,13 @@ public class AlnoNoTests {
 	}
 
 	[Fact]
-	public void P1_FillsTheFormAndFlattens() {
-		Toolkit tk = Filled(Out("p1.pdf"), Form);
+	public void FillsTheFormAndFlattens() {
+		Toolkit tk = Filled(Out("flattened.pdf"), Form);
 		tk.ParseDataStream("Color=Blue|Other=x", "=", "|", 0);
 		tk.FlattenRemainingFormFields = 1;
 		Assert.Equal(1, tk.CopyForm(0, 0));
 		tk.CloseOutputFile();
-		PdfDocument d = Read(Out("p1.pdf"));
+		PdfDocument d = Read(Out("flattened.pdf"));
 		Assert.Equal(1, d.PageCount);
 		Assert.Equal("Jane", Field(d, "Name").Elements.GetString("/V"));
 		Assert.Equal("Blue", Field(d, "Color").Elements.GetString("/V"));
@@ -42,7 +42,7 @@ public class AlnoNoTests {
 	}
 
 	[Fact]
-	public void P2_ReadsFieldsAndListItemsAlsoWithPasswords() {
+	public void ReadsFieldsAndListItemsAlsoWithPasswords() {
 		PdfDocument d = PdfReader.Open(Form, PdfDocumentOpenMode.Modify);
 		Field(d, "Name").Elements.SetString("/V", "Ann");
 		d.SecuritySettings.UserPassword = "u";
@@ -66,20 +66,20 @@ public class AlnoNoTests {
 	}
 
 	[Fact]
-	public void P3_MergesPages() {
-		Toolkit tk = Filled(Out("p3.pdf"), Form);
+	public void MergesPages() {
+		Toolkit tk = Filled(Out("merged.pdf"), Form);
 		tk.CopyForm(0, 0);
 		Assert.Equal(1, tk.MergeFile(Extra, 2, 2));
 		Assert.Equal(2, tk.MergeFile(Extra, 0, 0));
 		Assert.True(tk.MergeFile(Extra, 3, 3) < 0);
 		tk.CloseOutputFile();
-		Assert.Equal(4, tk.NumPages(Out("p3.pdf")));
-		Assert.Equal("Jane", Field(Read(Out("p3.pdf")), "Name").Elements.GetString("/V"));
+		Assert.Equal(4, tk.NumPages(Out("merged.pdf")));
+		Assert.Equal("Jane", Field(Read(Out("merged.pdf")), "Name").Elements.GetString("/V"));
 	}
 
 	[Fact]
-	public void P4_DocumentInfoLandsInTheOutput() {
-		Toolkit tk = Filled(Out("p4.pdf"), Form);
+	public void DocumentInfoLandsInTheOutput() {
+		Toolkit tk = Filled(Out("docinfo.pdf"), Form);
 		tk.Creator = "Cre";
 		tk.Producer = "Pro";
 		tk.SetInfo("Tit", "Sub", "Aut", "Key");
@@ -87,13 +87,13 @@ public class AlnoNoTests {
 		tk.CopyForm(0, 0);
 		tk.CloseOutputFile();
 		Assert.Equal("Tit", tk.Title);
-		PdfDocumentInformation i = Read(Out("p4.pdf")).Info;
+		PdfDocumentInformation i = Read(Out("docinfo.pdf")).Info;
 		Assert.Equal(new[] { "Tit", "Sub", "Aut", "Key", "Cre", "42" }, new[] { i.Title, i.Subject, i.Author, i.Keywords, i.Creator, i.Elements.GetString("/Claim") });
 		Assert.Contains("Pro", i.Producer);
 	}
 
 	[Fact]
-	public void P5_OutputsToMemory() {
+	public void OutputsToMemory() {
 		Toolkit tk = new Toolkit();
 		tk.InputByteArray = File.ReadAllBytes(Form);
 		tk.OpenOutputFile("MEMORY");
@@ -107,7 +107,7 @@ public class AlnoNoTests {
 	}
 
 	[Fact]
-	public void P6_BarCodeAndFlashAsString() {
+	public void BarCodeAndFlashAsString() {
 		BarCode bc = new BarCode();
 		bc.Value = "12345";
 		bc.BarHeight = 40;

@@ -4,7 +4,7 @@ Imports Outlook
 Imports Outlook.Tests.LoginTests
 
 ''' <summary>
-''' The update (A11): the shipped web service has version 1.0.0.0, update date 2099-12-31; an add-in
+''' The update: the shipped web service has version 1.0.0.0, update date 2099-12-31; an add-in
 ''' whose config says 0.9.0.0 is old, so its login opens the update dialog.
 ''' </summary>
 Public Class AddinUpdateTests

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports Outlook.Tests.UploadFormTests
 
-''' <summary>A9: the upload form's Email Log makes a new mail in the host with the day's log attached.</summary>
+''' <summary>The upload form's Email Log makes a new mail in the host with the day's log attached.</summary>
 Public Class EmailLogTests
     Implements IDisposable
 
@@ -15,7 +15,7 @@ Public Class EmailLogTests
     <InlineData("192")>
     Public Sub EmailLog_RefusesADayWithoutLog_DisplaysANewMailWithTodaysLog(dpi As String)
         NewSession(dpi)
-        SelectMail(False, "a9.txt")
+        SelectMail(False, "email_log.txt")
         Dim form = OpenUploadForm("jsmith", "Demo2024")
         Ui(Sub() Ctl(Of Button)(form, "BtnEmailLog").PerformClick())
         Dim log = WaitFor(Of frmEmailLog)()

@@ -4,7 +4,7 @@ Imports Microsoft.Office.Core
 Imports OutlookApp = Microsoft.Office.Interop.Outlook.Application
 Imports Microsoft.Office.Interop.Outlook
 
-''' <summary>The add-in's start (A1) as the Outlook host stand-in does it.</summary>
+''' <summary>The add-in's start as the Outlook host stand-in does it.</summary>
 Public Class HostTests
     Private Const UploadTag As String = "A unique tag", QueueTag As String = "View Queue"
 

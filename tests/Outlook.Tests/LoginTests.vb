@@ -6,7 +6,7 @@ Imports Microsoft.Office.Interop.Outlook
 Imports Outlook
 Imports OutlookApp = Microsoft.Office.Interop.Outlook.Application
 
-''' <summary>Login (A2) and proxy settings (A3), through the forms as Connect's buttons open them.</summary>
+''' <summary>Login and proxy settings, through the forms as Connect's buttons open them.</summary>
 Public Class LoginTests
     Implements IDisposable
 

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports Forms = Outlook.Tests.UploadFormTests
 
 ''' <summary>
-''' A8 the queue form (frmQueue/192) as the host's View Queue button opens it, over entries the
+''' The queue form (frmQueue/192) as the host's View Queue button opens it, over entries the
 ''' upload form's Add to Queue wrote; its uploads go through the running FTP and web-service
 ''' stand-ins.
 ''' </summary>

@@ -5,7 +5,7 @@ Imports Microsoft.Office.Interop.Outlook
 Imports OutlookApp = Microsoft.Office.Interop.Outlook.Application
 
 ''' <summary>
-''' The upload form (A4 load, A5 File#/Claim# and name matches, A7 add to queue, A10 open an
+''' The upload form (load, File#/Claim# and name matches, add to queue, open an
 ''' attachment) as Connect opens it after the login, against the running web-service stand-in.
 ''' </summary>
 Public Class UploadFormTests
@@ -129,7 +129,7 @@ Public Class UploadFormTests
     <InlineData("192")>
     Public Sub ConfirmAndGetMatches_FillTheNamesOrRefuse(dpi As String)
         NewSession(dpi)
-        SelectMail(False, "a5.txt")
+        SelectMail(False, "lookup.txt")
         Dim form = OpenUploadForm("jsmith", "Demo2024")
         Confirm(form, "F1999")
         Assert.False(Ui(Function() Ctl(Of Button)(form, "btnAddToQueue").Enabled))
@@ -169,13 +169,13 @@ Public Class UploadFormTests
         ' The queue file already holds another mail store: this mail's store is added beside it.
         Directory.CreateDirectory(Path.Combine(NewSession(dpi), "OutlookAddIn"))
         File.WriteAllText(Path.Combine(Helper.PublicDocumentFolder, "OutlookAddIn", user & "Queue.xml"), "<Root><StoreId Value=""OTHER"" /></Root>")
-        Dim mail = SelectMail(True, "a7.txt")
+        Dim mail = SelectMail(True, "queued.txt")
         AddToQueue(OpenUploadForm(user, password), fileNo)
         Dim entry = XDocument.Load(Path.Combine(Helper.PublicDocumentFolder, "OutlookAddIn", user & "Queue.xml")).Descendants("EntryId").Single(Function(e) e.@IdValue = mail.EntryID)
         Assert.Equal(fileNo, entry.<FileNo>.Value)
         Assert.Equal(user = "mjones", entry.<ReportTypeID>.Any())
         Dim saved = Path.Combine(StoreFolder(mail), entry.<FolderPath>.Value, "Attachments")
-        Assert.Equal("content of a7.txt", File.ReadAllText(Path.Combine(saved, "a7.txt")))
+        Assert.Equal("content of queued.txt", File.ReadAllText(Path.Combine(saved, "queued.txt")))
         Assert.Single(Directory.GetFiles(saved, "logo_EmbeddedImage*.png"))
 
         Dim form = OpenUploadForm(user, password)
@@ -201,7 +201,7 @@ Public Class UploadFormTests
         Dim oldPath = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("PATH", bin & ":" & oldPath)
         Try
-            Dim mail = SelectMail(True, "a10.txt")
+            Dim mail = SelectMail(True, "to_open.txt")
             Dim form = OpenUploadForm("jsmith", "Demo2024")
             Confirm(form, "F1001")
             ' The form reacts only below the grid's header (screen Y over 344).
@@ -215,9 +215,9 @@ Public Class UploadFormTests
                 Threading.Thread.Sleep(100)
             End While
             Dim openedFile = File.ReadAllText(opened).Trim()
-            Assert.Equal("a10.txt", Path.GetFileName(openedFile))
+            Assert.Equal("to_open.txt", Path.GetFileName(openedFile))
             Assert.StartsWith(StoreFolder(mail), openedFile)
-            Assert.Equal("content of a10.txt", File.ReadAllText(openedFile))
+            Assert.Equal("content of to_open.txt", File.ReadAllText(openedFile))
         Finally
             Environment.SetEnvironmentVariable("PATH", oldPath)
         End Try
@@ -232,7 +232,7 @@ Public Class UploadFormTests
     <InlineData("192")>
     Public Sub UploadOfAQueuedMail_RemovesOnlyItsEntryAndFolder(dpi As String)
         NewSession(dpi)
-        Dim mail = SelectMail(False, "a6q.txt")
+        Dim mail = SelectMail(False, "queued_upload.txt")
         AddToQueue(OpenUploadForm("jsmith", "Demo2024"), "F1003")
         Dim queueFile = Path.Combine(Helper.PublicDocumentFolder, "OutlookAddIn", "jsmithQueue.xml")
         Dim folder = Path.Combine(StoreFolder(mail), XDocument.Load(queueFile).Descendants("FolderPath").Single().Value)

@@ -4,7 +4,7 @@ Imports System.Xml.Linq
 Imports Forms = Outlook.Tests.UploadFormTests
 
 ''' <summary>
-''' A6 upload now: the upload form's Submit after the login and a confirmed File#, through the FTP
+''' Upload now: the upload form's Submit after the login and a confirmed File#, through the FTP
 ''' stand-in and the web-service stand-in that stubs/start-servers.sh runs.
 ''' </summary>
 Public Class UploadTests
@@ -39,7 +39,7 @@ Public Class UploadTests
     ''' <summary>Logs in from the host, confirms the File#, includes every attachment and submits.</summary>
     Private Shared Function Submit(dpi As String, user As String, password As String, fileNo As String, Optional method As Integer = 1) As Form
         Forms.NewSession(dpi)
-        Forms.SelectMail(False, "a6_one.txt", "a6_two.txt")
+        Forms.SelectMail(False, "upload_one.txt", "upload_two.txt")
         Dim form = Forms.OpenUploadForm(user, password)
         Ui(Sub()
                Forms.Ctl(Of TextBox)(form, "txtFile").Text = fileNo
@@ -53,10 +53,10 @@ Public Class UploadTests
     End Function
 
     <Theory>
-    <InlineData("96", "jsmith", "Demo2024", "F1002", "UploadAttachment", 1, "Attachments/a6_one.txt,Attachments/a6_two.txt,EmailBody.txt")>
-    <InlineData("192", "mjones", "Valde2024", "V2002", "UploadAttachmentValdevan", 1, "Attachments/a6_one.txt,Attachments/a6_two.txt,EmailBody.txt")>
-    <InlineData("96", "jsmith", "Demo2024", "F1001", "UploadAttachment", 3, "a6_one.txt,a6_two.txt")>
-    <InlineData("192", "jsmith", "Demo2024", "F1001", "UploadAttachment", 3, "a6_one.txt,a6_two.txt")>
+    <InlineData("96", "jsmith", "Demo2024", "F1002", "UploadAttachment", 1, "Attachments/upload_one.txt,Attachments/upload_two.txt,EmailBody.txt")>
+    <InlineData("192", "mjones", "Valde2024", "V2002", "UploadAttachmentValdevan", 1, "Attachments/upload_one.txt,Attachments/upload_two.txt,EmailBody.txt")>
+    <InlineData("96", "jsmith", "Demo2024", "F1001", "UploadAttachment", 3, "upload_one.txt,upload_two.txt")>
+    <InlineData("192", "jsmith", "Demo2024", "F1001", "UploadAttachment", 3, "upload_one.txt,upload_two.txt")>
     Public Sub UploadNow_PutsTheFilesOnTheServerAndRecordsTheUpload(dpi As String, user As String, password As String, fileNo As String, operation As String, method As Integer, files As String)
         Dim before = Uploads(fileNo).Count
         Dim form = Submit(dpi, user, password, fileNo, method)
