@@ -276,20 +276,20 @@ Public Class Form1_192
         Dim mDoc As XmlDocument
 
         Dim mServerDoc As XmlDocument
-        Dim xIRoot As XmlNode
+        Dim serverSetting As XmlNode
         Try
             mDoc = New XmlDocument
             mServerDoc = New XmlDocument
             mDoc.Load(OriginalConfig)
             mServerDoc.Load(ConfigOnServer)
-            Dim xRoot_S As XmlNode = mDoc.ChildNodes(1).ChildNodes(1)
-            Dim xIRoot_s As XmlNode = mServerDoc.ChildNodes(1).ChildNodes(1)
-            If xIRoot_s.Name = "appSettings" Then
-                For mIndex = 0 To xIRoot_s.ChildNodes.Count - 1
-                    xIRoot = xIRoot_s.ChildNodes(mIndex)
-                    If xRoot_S.OuterXml.IndexOf(xIRoot.Name) = -1 Then
-                        Dim xr As XmlNode = mDoc.ImportNode(xIRoot, True)
-                        xRoot_S.AppendChild(xr)
+            Dim localAppSettings As XmlNode = mDoc.ChildNodes(1).ChildNodes(1)
+            Dim serverAppSettings As XmlNode = mServerDoc.ChildNodes(1).ChildNodes(1)
+            If serverAppSettings.Name = "appSettings" Then
+                For mIndex = 0 To serverAppSettings.ChildNodes.Count - 1
+                    serverSetting = serverAppSettings.ChildNodes(mIndex)
+                    If localAppSettings.OuterXml.IndexOf(serverSetting.Name) = -1 Then
+                        Dim xr As XmlNode = mDoc.ImportNode(serverSetting, True)
+                        localAppSettings.AppendChild(xr)
                         mIsUpdated = True
 
                     End If

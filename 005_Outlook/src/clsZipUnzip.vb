@@ -7,15 +7,15 @@ Public Class clsZipUnzip
     ''' <summary>
     ''' The first parameter is the file to pack and the second is the archive created.
     ''' </summary>
-    Public Shared Sub CreateZip(ByVal zipFileName As String, ByVal toZip As String)
+    Public Shared Sub CreateZip(ByVal fileToPack As String, ByVal archivePath As String)
         Dim crc As New Crc32()
-        Dim zipStream As New ZipOutputStream(File.Create(toZip))
-        Dim strmFile As FileStream = File.OpenRead(zipFileName)
+        Dim zipStream As New ZipOutputStream(File.Create(archivePath))
+        Dim strmFile As FileStream = File.OpenRead(fileToPack)
         ' The VB array bound is the last index, so Length - 1 gives Length bytes, and an empty
         ' file gives an empty array.
         Dim buffer As Byte() = New Byte(CInt(strmFile.Length - 1)) {}
         strmFile.Read(buffer, 0, buffer.Length)
-        Dim entry As New ZipEntry(Path.GetFileName(zipFileName))
+        Dim entry As New ZipEntry(Path.GetFileName(fileToPack))
         entry.DateTime = DateTime.Now
         entry.Size = strmFile.Length
         strmFile.Close()

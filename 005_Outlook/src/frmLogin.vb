@@ -18,10 +18,10 @@ Public Class frmLogin
     Private Sub btnSubmit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSubmit.Click
         Try
             SetProxyObject()
-            Dim UserQueue As String
-            Dim Owner As String = ""
+            Dim folderPath As String
+            Dim fullFilePath As String = ""
 
-            UserQueue = ""
+            folderPath = ""
 
             If txtCompanyID.Text.Trim() = "" Then
                 errProvider.SetError(txtCompanyID, "Please enter the company id")
@@ -60,9 +60,9 @@ Public Class frmLogin
                 submitClick = True
 
 
-                UserQueue = GetPath()
+                folderPath = GetPath()
                 ' Example: a user "jsmith" gives the file "<queue path>\jsmithQueue.xml".
-                Owner = UserQueue & "\" & Username & "Queue.xml"
+                fullFilePath = folderPath & "\" & Username & "Queue.xml"
 
                 If chkRememberMe.Checked Then
 
@@ -83,10 +83,10 @@ Public Class frmLogin
                     ' still opens after this form has closed.
                     Me.Close()
                 Else
-                    Dim xmpath As String = Helper.PublicDocumentFolder & "\local.txt"
-                    If IO.File.Exists(xmpath) Then
+                    Dim fullPath As String = Helper.PublicDocumentFolder & "\local.txt"
+                    If IO.File.Exists(fullPath) Then
                         '' remove file from path
-                        IO.File.Delete(xmpath)
+                        IO.File.Delete(fullPath)
                     End If
                     Me.Close()
                 End If
@@ -94,7 +94,7 @@ Public Class frmLogin
 
                 ' In queue mode only the queue window opens, and the updater check is skipped.
                 If Helper.ViewQueue = True Then
-                    If IO.File.Exists(Owner) Then
+                    If IO.File.Exists(fullFilePath) Then
                         Dim frmQueue As New frmQueue
                         frmQueue.Show()
                     Else
@@ -169,7 +169,7 @@ Public Class frmLogin
 
         Dim xmlDataSet As New DataSet
         Dim dataTable As New DataTable()
-        Dim sCurrentDate As String = ""
+        Dim ver As String = ""
 
 
         Try
@@ -178,7 +178,7 @@ Public Class frmLogin
                 dataTable = xmlDataSet.Tables(0)
 
                 For Each Row As DataRow In dataTable.Rows
-                    sCurrentDate = Row.Item("ver")
+                    ver = Row.Item("ver")
                     flag = Row.Item("check")
 
                 Next
@@ -479,7 +479,7 @@ Public Class frmLogin
         Dim _strVersion As String = ""
         Dim bapplocal As Boolean = False
         Dim SourcePath As String = AddInInstallFolder & "\Outlook.dll.config"
-        Dim bColimit As Boolean = False
+        Dim versionfound As Boolean = False
         Dim xDoc As XmlDocument
         Try
             xDoc = New XmlDocument
@@ -496,7 +496,7 @@ Public Class frmLogin
                         Dim xNode1 As XmlNode = xNode.FirstChild
 
                         _strVersion = xNode1.InnerText
-                        bColimit = True
+                        versionfound = True
                     End If
                 End If
             End If
@@ -511,7 +511,7 @@ Public Class frmLogin
     End Function
 
 
-    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkRememberMe.CheckedChanged
+    Private Sub chkRememberMe_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkRememberMe.CheckedChanged
 
     End Sub
 

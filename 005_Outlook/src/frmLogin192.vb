@@ -175,19 +175,19 @@ Public Class frmLogin192
         Dim ds As New DataSet
         Dim dt As New DataTable
         Dim ver As String = ""
-        Dim itemid As Short
+        Dim flag As Short
         Try
             If File.Exists(path) Then
                 ds.ReadXml(path)
                 dt = ds.Tables(0)
                 For Each row As DataRow In dt.Rows
                     ver = CStr(row("ver"))
-                    itemid = CShort(row("check"))
+                    flag = CShort(row("check"))
                 Next
-                ' itemid stays 0 when the table has no rows, so an empty file acts like check 0.
-                If itemid = 0 AndAlso IsOldVersion = True Then
+                ' flag stays 0 when the table has no rows, so an empty file acts like check 0.
+                If flag = 0 AndAlso IsOldVersion = True Then
                     Return True
-                ElseIf itemid = 1 AndAlso IsOldVersion = True Then
+                ElseIf flag = 1 AndAlso IsOldVersion = True Then
                     ' check 1 waits until today reaches the update date from the service. CDate
                     ' parses that date with the current culture.
                     If Date.Now.Date >= CDate(Helper.ServiceURLDate) Then
@@ -214,7 +214,7 @@ Public Class frmLogin192
         End Try
     End Function
     Private Function VaildateUser() As Boolean
-        Dim aid As Boolean = False
+        Dim retval As Boolean = False
         Try
             Helper.WriteLog("Connecting to the web serivce for user validation..." + Now(), "")
             web = New OutlookWebServices()
@@ -225,10 +225,10 @@ Public Class frmLogin192
             ' throws, and the login then fails.
             Helper.ServiceURLDate = web.GetUpdateDetails().Rows(0)("UpdateDate").ToString
             Version = GetCurrentVersionValue()
-            Dim sb As String = web.ValidateUserToGetACID(txtCompanyID.Text.Trim, _
+            Dim acdetails As String = web.ValidateUserToGetACID(txtCompanyID.Text.Trim, _
                                 txtUsername.Text.Trim, txtPassword.Text.Trim, _
                                  Version)
-            GetValueFromStringToXML(sb)
+            GetValueFromStringToXML(acdetails)
             Helper.WriteLog(vbCrLf & "--------------------------------------------" + _
                    "VERSION: " + Version & "-------------------------------------------" & _
                    vbCrLf, "")
@@ -239,13 +239,13 @@ Public Class frmLogin192
 
             ' A positive AcId is the only success test. Helper gets the IDs only on success.
             If AcId > 0 Then
-                aid = True
+                retval = True
                 Helper.AcId = AcId
                 Helper.RoleID = RoleID
                 Helper.UserID = UserID
             End If
 
-            If aid = True Then
+            If retval = True Then
                 Helper.WriteLog("Valid User...Login successful." + Now(), "")
                 Helper.WriteLog("Web service URL - " + web.Url, "")
             Else
@@ -261,7 +261,7 @@ Public Class frmLogin192
 
         End Try
 
-        Return aid
+        Return retval
     End Function
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
@@ -375,7 +375,7 @@ Public Class frmLogin192
     End Sub
     Private Sub GetValueFromStringToXML(ByVal rawData As String)
         Dim doc As New XmlDocument
-        Dim objXmlRoot As XmlElement
+        Dim acidElement As XmlElement
         Dim objReportPath As XmlElement
         Dim objAcname As XmlElement
         Dim objUserLname As XmlElement
@@ -400,7 +400,7 @@ Public Class frmLogin192
                 ' Fields are read as children of the document's first node. AcID, RoleID, UserID,
                 ' reppath, systemURL and IsOldVersion must hold text, or a NullReferenceException
                 ' reaches VaildateUser and the login fails. The other fields fall back to "".
-                objXmlRoot = doc.FirstChild.Item("AcID")
+                acidElement = doc.FirstChild.Item("AcID")
                 objAcname = doc.FirstChild.Item("ACname")
                 objUserFname = doc.FirstChild.Item("UserFname")
                 objUserLname = doc.FirstChild.Item("UserLname")
@@ -419,7 +419,7 @@ Public Class frmLogin192
                     objUrl = doc.FirstChild.Item("URL")
                 End If
 
-                AcId = CInt(objXmlRoot.FirstChild.Value.ToString())
+                AcId = CInt(acidElement.FirstChild.Value.ToString())
                 RoleID = CInt(objRoleId.FirstChild.Value.ToString())
                 UserID = CInt(objUserID.FirstChild.Value.ToString())
 
@@ -479,7 +479,7 @@ Public Class frmLogin192
     ''' the layout differs, and rethrows on a parse error.
     ''' </summary>
     Private Function GetCurrentVersionValue() As String
-        Dim fileName As String = ""
+        Dim _strVersion As String = ""
         Dim keyFound As Boolean = False
         Dim path As String = Helper.AddInInstallFolder & "\Outlook.dll.config"
         Dim versionfound As Boolean = False
@@ -493,7 +493,7 @@ Public Class frmLogin192
                     parentNode = xmldoc.ChildNodes(1).ChildNodes(3)
                     If parentNode.Name = "Version" Then
                         Dim con As XmlNode = parentNode.FirstChild
-                        fileName = con.InnerText
+                        _strVersion = con.InnerText
                         versionfound = True
                     End If
                 End If
@@ -505,14 +505,14 @@ Public Class frmLogin192
         Finally
             xmldoc = Nothing
         End Try
-        Return fileName
+        Return _strVersion
     End Function
 
     Public Sub New()
         InitializeComponent()
     End Sub
 
-    Private Sub CheckBox1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkRememberMe.CheckedChanged
+    Private Sub chkRememberMe_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkRememberMe.CheckedChanged
     End Sub
 
     Private Sub Label2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label2.Click

@@ -88,10 +88,10 @@ Public Class frmProxySetting
             xel.InnerText = txt_password.Text
             xdata = xroot.AppendChild(xel)
 
-            Dim cTransform As New XmlTextWriter(path, System.Text.Encoding.UTF8)
-            cTransform.Formatting = Formatting.Indented
-            xd.Save(cTransform)
-            cTransform.Close()
+            Dim writer As New XmlTextWriter(path, System.Text.Encoding.UTF8)
+            writer.Formatting = Formatting.Indented
+            xd.Save(writer)
+            writer.Close()
 
             Return True
 

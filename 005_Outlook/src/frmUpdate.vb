@@ -34,9 +34,9 @@ Public Class frmUpdate
             Connect.IsUpdate = True
             Connect.UpdateURL = strURL
             Connect.UpdateDate = strUpdateDate
-            Dim klass As New Connect
+            Dim connectInstance As New Connect
             ' Each click adds another ApplicationExit handler.
-            AddHandler Application.ApplicationExit, AddressOf klass.AppExit
+            AddHandler Application.ApplicationExit, AddressOf connectInstance.AppExit
             Helper.WriteLog(vbNewLine & Now & vbNewLine & "btnNext_Click : strURL->" & strURL & "strUpdateDate->" & strUpdateDate, "")
             If GetOutlook() = True Then
                 MessageBox.Show("Please close outlook in order to proceed with the update.", "Update", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -76,11 +76,11 @@ Public Class frmUpdate
         ' Only an exact "192" opens the high-DPI window. Any other value, such as 144, gets the
         ' standard one.
         If GetDPI() = "192" Then
-            Dim klass As New frmAddIn192
-            klass.Show()
+            Dim addInForm As New frmAddIn192
+            addInForm.Show()
         Else
-            Dim klass As New frmAddIn
-            klass.Show()
+            Dim addInForm As New frmAddIn
+            addInForm.Show()
         End If
     End Sub
     Private Shared Function GetDPI() As String 'DPI = 96 or 192

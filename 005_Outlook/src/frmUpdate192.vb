@@ -115,8 +115,8 @@ Public Class frmUpdate192
     Private Shared Function GetDPI() As String
 
         ' A null window handle gives the device context of the whole screen.
-        Dim dpiXObj As System.IntPtr = GetDC(Nothing)
-        Dim myGraphics As Graphics = Graphics.FromHdc(dpiXObj)
+        Dim hDC As System.IntPtr = GetDC(Nothing)
+        Dim myGraphics As Graphics = Graphics.FromHdc(hDC)
         Dim sDPI As String
         sDPI = myGraphics.DpiX.ToString
         Return sDPI
@@ -136,9 +136,9 @@ Public Class frmUpdate192
 
 
     Public Sub UpdateUpdaterXMLFile(ByVal mDoNotShowThisMsg As Integer)
-        Dim OutLookPath As String
+        Dim mVersion As String
 
-        OutLookPath = ""
+        mVersion = ""
         Dim objXmlWriter As XmlTextWriter = Nothing
         Try
 
@@ -157,7 +157,7 @@ Public Class frmUpdate192
                 objXmlWriter.WriteStartElement("UpdaterVersion")
 
                 objXmlWriter.WriteStartElement("Version")
-                objXmlWriter.WriteElementString("ver", OutLookPath)
+                objXmlWriter.WriteElementString("ver", mVersion)
                 ' check is 1 when the box is ticked, otherwise 0.
                 objXmlWriter.WriteElementString("check", CStr(mDoNotShowThisMsg))
                 objXmlWriter.WriteEndElement()
