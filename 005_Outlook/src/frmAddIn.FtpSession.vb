@@ -23,7 +23,7 @@ Partial Public Class frmAddIn
         Dim strTypes As String
         Dim arrTypes() As String
         Dim blnReturn As Boolean
-        Dim CheckAttchment As Boolean
+        Dim isInvalid As Boolean
         Dim strAttachmentList As String = ""
         Dim FullPathlist As String = ""
         Try
@@ -49,7 +49,7 @@ Partial Public Class frmAddIn
                                 Helper.WriteLog("FileName - " & AttachmentFileName & vbCrLf, "")
                                 Dim typ As String
                                 Dim Extension As String
-                                CheckAttchment = True
+                                isInvalid = True
                                 For Each typ In arrTypes
                                     ' A file with no extension gives "" here, and Substring(1)
                                     ' then throws, so the catch returns True for the whole check.
@@ -58,10 +58,10 @@ Partial Public Class frmAddIn
                                     ' Extensions match without regard to case and without the
                                     ' leading dot; "Report.PDF" matches "pdf".
                                     If typ.ToUpper() = Extension.ToUpper() Then
-                                        CheckAttchment = False
+                                        isInvalid = False
                                     End If
                                 Next
-                                If CheckAttchment = True Then
+                                If isInvalid = True Then
                                     strAttachmentList = strAttachmentList & AttachmentFileName & vbCrLf
                                     ' GetFullPath resolves the bare file name against the current
                                     ' directory, so this list is only for the log.
@@ -92,15 +92,15 @@ Partial Public Class frmAddIn
                                 Dim extension As String
                                 ' Inverted default: here a match in the list marks the file as
                                 ' invalid.
-                                CheckAttchment = False
+                                isInvalid = False
                                 For Each typ In arrTypes
                                     extension = System.IO.Path.GetExtension(AttachmentFileName)
                                     extension = extension.Substring(1)
                                     If typ.ToUpper() = extension.ToUpper() Then
-                                        CheckAttchment = True
+                                        isInvalid = True
                                     End If
                                 Next
-                                If CheckAttchment = True Then
+                                If isInvalid = True Then
                                     strAttachmentList = strAttachmentList & AttachmentFileName & vbCrLf
                                     FullPathlist = FullPathlist & System.IO.Path.GetFullPath(AttachmentFileName) & vbCrLf
                                     blnReturn = True
@@ -126,15 +126,15 @@ Partial Public Class frmAddIn
                                     Helper.WriteLog("FileName - " & AttachmentFileName & vbCrLf, "")
                                     Dim typ As String
                                     Dim extension As String
-                                    CheckAttchment = True
+                                    isInvalid = True
                                     For Each typ In arrTypes
                                         extension = System.IO.Path.GetExtension(AttachmentFileName)
                                         extension = extension.Substring(1)
                                         If typ.ToUpper() = extension.ToUpper() Then
-                                            CheckAttchment = False
+                                            isInvalid = False
                                         End If
                                     Next
-                                    If CheckAttchment = True Then
+                                    If isInvalid = True Then
                                         strAttachmentList = strAttachmentList & AttachmentFileName & vbCrLf
                                         FullPathlist = FullPathlist & System.IO.Path.GetFullPath(AttachmentFileName) & vbCrLf
                                         blnReturn = True
@@ -316,7 +316,7 @@ Partial Public Class frmAddIn
                                 Helper.WriteLog("Connecting to the webservice for upload. " & Now, "")
                                 ToolStripStatusLabel1.ForeColor = Color.Black
                                 ToolStripStatusLabel1.Text = "Connecting to the webservice for upload"
-                                Test()
+                                UploadToWebService()
                             End If
                             Exit Sub
 
@@ -343,7 +343,7 @@ Partial Public Class frmAddIn
                         Helper.WriteLog("Connecting to the webservice for upload. " & Now, "")
                         ToolStripStatusLabel1.ForeColor = Color.Black
                         ToolStripStatusLabel1.Text = "Connecting to the webservice for upload"
-                        Test()
+                        UploadToWebService()
                     End If
                     SFTPUpload()
                 End If
@@ -371,7 +371,7 @@ Partial Public Class frmAddIn
             Throw ex
         End Try
     End Sub
-    Private Sub ImageCallback(ByVal ar As IAsyncResult)
+    Private Sub StatusUpdateCallback(ByVal ar As IAsyncResult)
     End Sub
     Private Sub UpdateStatus(ByVal str As String, ByVal color As Color)
         ToolStripStatusLabel1.ForeColor = color
@@ -394,7 +394,7 @@ Partial Public Class frmAddIn
         Try
             ' Keeps the last command and server reply for later inspection.
             strCommand = Args.Command
-            strReplyCode = Args.ReplyCode
+            replyCode = Args.ReplyCode
             strReplyText = Args.ReplyText
         Catch ex As Exception
             CallUpdateStatus(ex.Message, Color.Red)
@@ -474,7 +474,7 @@ Partial Public Class frmAddIn
                             objFTP = Nothing
                             Helper.WriteLog("Connecting to the webservice for upload. " & Now, "")
                             CallUpdateStatus("Connecting to the webservice for upload", Color.Black)
-                            Test()
+                            UploadToWebService()
                         End If
 
                         Exit Sub
@@ -503,7 +503,7 @@ Partial Public Class frmAddIn
                     objFTP = Nothing
                     Helper.WriteLog("Connecting to the webservice for upload. " & Now, "")
                     CallUpdateStatus("Connecting to the webservice for upload", Color.Black)
-                    Test()
+                    UploadToWebService()
                 End If
             End If
         Catch ex As Exception
@@ -532,14 +532,14 @@ Partial Public Class frmAddIn
             If Not Items Is Nothing Then
                 Dim cnt As Int32 = Items.Count
                 Dim name As String
-                Dim Dirntry As Int32
-                For Dirntry = 0 To cnt - 1
-                    name = Items(Dirntry).Name
+                Dim itemIndex As Int32
+                For itemIndex = 0 To cnt - 1
+                    name = Items(itemIndex).Name
                     ' Only items of Type 0 are collected and matched against the account folder
                     ' name.
-                    If (Items(Dirntry).Type = 0) Then
-                        arrdirectoreis.Add(Items(Dirntry).Name)
-                        If (Items(Dirntry).Name = ClientFolder) Then
+                    If (Items(itemIndex).Type = 0) Then
+                        arrDirectories.Add(Items(itemIndex).Name)
+                        If (Items(itemIndex).Name = ClientFolder) Then
                             ClientFolderFound = True
                         End If
                     End If

@@ -31,7 +31,7 @@ Partial Public Class frmAddIn
 
 #Region "#declerations#"
     '-----------------------
-    Dim arrdirectoreis As New ArrayList
+    Dim arrDirectories As New ArrayList
     Private blDirectoryCreated As Boolean = False
     Private intAttachmentcount As Integer = 0
     Dim strtempMainDir As String = "C:\testnew\OutlookAddIn\21"

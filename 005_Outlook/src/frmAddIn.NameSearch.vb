@@ -32,7 +32,7 @@ Partial Public Class frmAddIn
             End Set
         End Property
     End Class
-    Private Delegate Sub DlgTest()
+    Private Delegate Sub DlgUploadToWebService()
     Public Delegate Sub GetDataFromNameListForm(ByVal str1 As String, ByVal str2 As String, ByVal str3 As String)
     Private Delegate Sub dlgUpdate_UI(ByVal str As String, ByVal color As Color)
     Public Delegate Sub ViewQueueFromAddinForm(ByVal flag As Boolean)

@@ -19,7 +19,7 @@ Partial Public Class frmAddIn
     ''' via CompleteUpload. When flagValdevan is set, success means a positive EmailLogID; otherwise
     ''' it means the Boolean from UploadAttachment.
     ''' </summary>
-    Private Sub Test()
+    Private Sub UploadToWebService()
         Try
             Helper.SecurityManager1.DisableOOMWarnings = True
             Helper.SecurityManager1.DisableCDOWarnings = True

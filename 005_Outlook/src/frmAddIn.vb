@@ -164,6 +164,6 @@ Partial Public Class frmAddIn
 
     Private strCommand As String
     Private strReplyText As String
-    Private strReplyCode As Integer
+    Private replyCode As Integer
 
 End Class

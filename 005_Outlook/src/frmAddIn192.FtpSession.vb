@@ -40,17 +40,16 @@ Partial Public Class frmAddIn192
                     strTypes = GetTypes(strAttachmentType)
                     If Not strTypes Is Nothing Then
                         For i As Integer = 0 To dtAttachmentList.Rows.Count - 1
-                            Dim FileExt As Boolean
+                            Dim isInvalid As Boolean
                             ' Only rows whose Include text is exactly "True" and whose Report text
                             ' is exactly "N" are checked. "And" evaluates both sides, so both
                             ' columns must exist on every row.
                             If dtAttachmentList.Rows(i)("Include").ToString() = "True" And dtAttachmentList.Rows(i)("Report").ToString() = "N" Then
                                 Dim strAttachment As String = dtAttachmentList.Rows(i)("AttachmentList").ToString()
                                 Helper.WriteLog("FileName - " & strAttachment & vbNewLine, "")
-                                ' Here FileExt means "not found in the allowed list". It starts
-                                ' True and is cleared on a match. In the disallowed branch the
-                                ' meaning is reversed.
-                                FileExt = True
+                                ' isInvalid starts True and is cleared when the extension is in
+                                ' the allowed list.
+                                isInvalid = True
                                 For Each item In strTypes
                                     Dim strFileExt As String = IO.Path.GetExtension(strAttachment)
                                     ' Drops the leading dot. A name with no extension gives an
@@ -60,10 +59,10 @@ Partial Public Class frmAddIn192
                                     ' Case-insensitive match. The loop has no exit, so every type
                                     ' is compared even after a match.
                                     If item.ToUpper = strFileExt.ToUpper Then
-                                        FileExt = False
+                                        isInvalid = False
                                     End If
                                 Next
-                                If FileExt Then
+                                If isInvalid Then
                                     strInvalidAttachments &= strAttachment & vbNewLine
                                     ' GetFullPath resolves relative names against the current
                                     ' directory. This path text is only written to the log.
@@ -85,19 +84,19 @@ Partial Public Class frmAddIn192
                     strTypes = GetTypes(strAttachmentType)
                     If Not strTypes Is Nothing Then
                         For i As Integer = 0 To dtAttachmentList.Rows.Count - 1
-                            Dim FileExt As Boolean
+                            Dim isInvalid As Boolean
                             If dtAttachmentList.Rows(i)("Include").ToString() = "True" And dtAttachmentList.Rows(i)("Report").ToString() = "N" Then
                                 Dim strAttachment As String = dtAttachmentList.Rows(i)("AttachmentList").ToString()
                                 Helper.WriteLog("FileName - " & strAttachment & vbNewLine, "")
-                                FileExt = False
+                                isInvalid = False
                                 For Each item In strTypes
                                     Dim strFileExt As String = IO.Path.GetExtension(strAttachment)
                                     strFileExt = strFileExt.Substring(1)
                                     If item.ToUpper = strFileExt.ToUpper Then
-                                        FileExt = True
+                                        isInvalid = True
                                     End If
                                 Next
-                                If FileExt Then
+                                If isInvalid Then
                                     strInvalidAttachments &= strAttachment & vbNewLine
                                     strInvalidAttachmentsPath &= IO.Path.GetFullPath(strAttachment) & vbNewLine
                                     flgInvalidAttachments = True
@@ -116,19 +115,19 @@ Partial Public Class frmAddIn192
                         strTypes = GetTypes(strAttachmentType)
                         If Not strTypes Is Nothing Then
                             For i As Integer = 0 To dtAttachmentList.Rows.Count - 1
-                                Dim FileExt As Boolean
+                                Dim isInvalid As Boolean
                                 If dtAttachmentList.Rows(i)("Include").ToString() = "True" And dtAttachmentList.Rows(i)("Report").ToString() = "N" And dtAttachmentList.Rows(i)("PDF").ToString() = "True" Then
                                     Dim strAttachment As String = dtAttachmentList.Rows(i)("AttachmentList").ToString()
                                     Helper.WriteLog("FileName - " & strAttachment & vbNewLine, "")
-                                    FileExt = True
+                                    isInvalid = True
                                     For Each item In strTypes
                                         Dim strFileExt As String = IO.Path.GetExtension(strAttachment)
                                         strFileExt = strFileExt.Substring(1)
                                         If item.ToUpper = strFileExt.ToUpper Then
-                                            FileExt = False
+                                            isInvalid = False
                                         End If
                                     Next
-                                    If FileExt Then
+                                    If isInvalid Then
                                         strInvalidAttachments &= strAttachment & vbNewLine
                                         strInvalidAttachmentsPath &= IO.Path.GetFullPath(strAttachment) & vbNewLine
                                         flgInvalidAttachments = True
@@ -299,7 +298,7 @@ Partial Public Class frmAddIn192
                             Helper.WriteLog("Connecting to the webservice for upload. " & Now, "")
                             ToolStripStatusLabel1.ForeColor = Color.Black
                             ToolStripStatusLabel1.Text = "Connecting to the webservice for upload"
-                            Test()
+                            UploadToWebService()
                         End If
                     Case 6
                         state = 3
@@ -321,7 +320,7 @@ Partial Public Class frmAddIn192
                             Helper.WriteLog("Connecting to the webservice for upload. " & Now, "")
                             ToolStripStatusLabel1.ForeColor = Color.Black
                             ToolStripStatusLabel1.Text = "Connecting to the webservice for upload"
-                            Test()
+                            UploadToWebService()
                         End If
                         SFTPUpload()
 
@@ -339,8 +338,8 @@ Partial Public Class frmAddIn192
             If Me.InvokeRequired Then
                 Dim du As New dlgUpdate_UI(AddressOf UpdateStatus)
                 ' Off the form's thread, the update is started asynchronously through the delegate
-                ' with ImageCallback as its completion. The caller does not wait for it.
-                du.BeginInvoke(StatusMessage, fontcolor, AddressOf ImageCallback, du)
+                ' with StatusUpdateCallback as its completion. The caller does not wait for it.
+                du.BeginInvoke(StatusMessage, fontcolor, AddressOf StatusUpdateCallback, du)
             Else
                 UpdateStatus(StatusMessage, fontcolor)
             End If
@@ -349,7 +348,7 @@ Partial Public Class frmAddIn192
         End Try
     End Sub
 
-    Private Sub ImageCallback(ByVal ar As IAsyncResult)
+    Private Sub StatusUpdateCallback(ByVal ar As IAsyncResult)
 
     End Sub
 
@@ -373,7 +372,7 @@ Partial Public Class frmAddIn192
     Private Sub objSFTP_FtpReplyEvent(ByVal Sender As [Object], ByVal Args As FtpReplyArgs)
         Try
             strCommand = Args.Command
-            strReplyCode = Args.ReplyCode
+            replyCode = Args.ReplyCode
             strReplyText = Args.ReplyText
         Catch ex As Exception
             CallUpdateStatus(ex.Message, Color.Red)
@@ -439,7 +438,7 @@ Partial Public Class frmAddIn192
                             objFTP = Nothing
                             Helper.WriteLog("Connecting to the webservice for upload. " & Now, "")
                             CallUpdateStatus("Connecting to the webservice for upload", Color.Black)
-                            Test()
+                            UploadToWebService()
                         End If
                     Case 6
                         state = 3
@@ -455,7 +454,7 @@ Partial Public Class frmAddIn192
                             objFTP = Nothing
                             Helper.WriteLog("Connecting to the webservice for upload. " & Now, "")
                             CallUpdateStatus("Connecting to the webservice for upload", Color.Black)
-                            Test()
+                            UploadToWebService()
                         End If
                 End Select
             Else
@@ -495,7 +494,7 @@ Partial Public Class frmAddIn192
                 For index As Integer = 0 To Items.Count - 1
                     strName = Items(index).Name
                     If Items(index).Type = DirItemTypes.Directory Then
-                        arrdirectoreis.Add(Items(index).Name)
+                        arrDirectories.Add(Items(index).Name)
                         If Items(index).Name = ClientFolder Then
                             ClientFolderFound = True
                         End If

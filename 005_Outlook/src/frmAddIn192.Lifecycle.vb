@@ -14,7 +14,7 @@ Partial Public Class frmAddIn192
     Dim flag As Boolean = False
     Dim ClientFolder As String = ""
     Dim ClientFolderFound As Boolean = False
-    Dim arrdirectoreis As New ArrayList
+    Dim arrDirectories As New ArrayList
 
     Dim blDirectoryCreated As Boolean = False
     Dim intAttachmentcount As Integer = 0

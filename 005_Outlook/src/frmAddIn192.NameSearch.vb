@@ -150,7 +150,7 @@ Partial Public Class frmAddIn192
 
     Private Delegate Sub dlgUpdate_UI(ByVal str As String, ByVal color As System.Drawing.Color)
 
-    Private Delegate Sub DlgTest()
+    Private Delegate Sub DlgUploadToWebService()
 
     Private Delegate Sub dlgUpload(ByVal OutputDirPath As String)
 

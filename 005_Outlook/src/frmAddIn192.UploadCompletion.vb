@@ -15,7 +15,7 @@ Partial Public Class frmAddIn192
     Inherits Form
 
 
-    Private Sub Test()
+    Private Sub UploadToWebService()
         Try
             Helper.SecurityManager1.DisableOOMWarnings = True
             Helper.SecurityManager1.DisableCDOWarnings = True

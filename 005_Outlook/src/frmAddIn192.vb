@@ -154,5 +154,5 @@ Partial Public Class frmAddIn192
     ''' <summary>
     ''' Typed Integer, so any reply text stored here must be numeric or the conversion throws.
     ''' </summary>
-    Private strReplyCode As Integer
+    Private replyCode As Integer
 End Class

@@ -65,7 +65,7 @@ Public Class frmQueue
     Private blIsUploadCompleted As Boolean = False
     Private intAttachmentcount As Integer = 0
     Private itemCount As Integer = 0
-    Private arrdirectoreis As New ArrayList
+    Private arrDirectories As New ArrayList
     Private arrDirList As New ArrayList
     Private arrFileList As New ArrayList
     ''' <summary>
@@ -103,7 +103,7 @@ Public Class frmQueue
     Private UpdateMsg As String
     Private strFailedUploads As String = ""
     ''' <summary>
-    ''' Set by Test. Complete WebService Call deletes remote source folders only when it is True.
+    ''' Set by UploadToWebService. Complete WebService Call deletes remote source folders only when it is True.
     ''' </summary>
     Private flagCurrentUploadSuccess As Boolean = True
 
@@ -267,7 +267,7 @@ Public Class frmQueue
                         arrFileClaimField.Add("FILE")
                         arrFileClaimValue.Add(Convert.ToString(DGQueue.Rows(i).Cells("File#").Value))
                     End If
-                    ' Raw cell values are stored as they are. Upload and Test convert them with
+                    ' Raw cell values are stored as they are. Upload and UploadToWebService convert them with
                     ' ToString.
                     arrUploadOption.Add(DGQueue.Rows(i).Cells("UploadOption").Value)
                     arrReportTitle.Add(Convert.ToString(DGQueue.Rows(i).Cells("ReportTitle").Value))
@@ -476,8 +476,8 @@ Public Class frmQueue
                             strEmailBodyOption = xNode.ChildNodes(4).InnerText
                             Dim strPath As String = xNode.ChildNodes(5).InnerText
 
-                            Dim AdjusterEmailFlag As String = Nothing
-                            Dim strReportTypeID As String = Nothing
+                            Dim strReportType As String = Nothing
+                            Dim strAdjusterEmail As String = Nothing
 
                             Dim strReportFileName As String = Nothing
                             Dim strSelectedReportFile As String = Nothing
@@ -485,8 +485,8 @@ Public Class frmQueue
                             Dim strReportDate As String = Nothing
 
                             If Me.IsValdevan Then
-                                AdjusterEmailFlag = xNode.ChildNodes(6).InnerText
-                                strReportTypeID = xNode.ChildNodes(7).InnerText
+                                strReportType = xNode.ChildNodes(6).InnerText
+                                strAdjusterEmail = xNode.ChildNodes(7).InnerText
                                 strReportFileName = xNode.ChildNodes(8).InnerText
                                 strSelectedReportFile = xNode.ChildNodes(9).InnerText
                                 strCheckedAttachments = xNode.ChildNodes(10).InnerText
@@ -509,8 +509,8 @@ Public Class frmQueue
                             dr(7) = strEmailBodyOption
                             dr(8) = strPath
                             If Me.IsValdevan Then
-                                dr(9) = AdjusterEmailFlag
-                                dr(10) = strReportTypeID
+                                dr(9) = strReportType
+                                dr(10) = strAdjusterEmail
 
                                 dr(11) = strReportFileName
                                 dr(12) = strSelectedReportFile
@@ -615,7 +615,7 @@ Public Class frmQueue
     Private Sub DeleteFromQueueFile(ByVal StoreIdValue As String, ByVal EntryIdValue As String)
         Dim strPathNode As String
         Dim xmlDoc As XmlDocument
-        Dim StoreNode, EntryNode As XmlNode
+        Dim nodeEntry, nodeStoreId As XmlNode
         ' The entry's own folder (its FolderPath), where Add to Queue saved the mail.
         Dim strEntryValue As String
         Try
@@ -625,15 +625,14 @@ Public Class frmQueue
             If File.Exists(strQueueFilePath) Then
                 xmlDoc.Load(strQueueFilePath)
                 strPathNode = "/Root/StoreId[@Value='" & StoreIdValue & "']" & "/EntryId[@IdValue= '" & EntryIdValue & "']"
-                StoreNode = xmlDoc.SelectSingleNode(strPathNode)
-                If Not StoreNode Is Nothing Then
-                    strEntryValue = StoreNode.ChildNodes(5).InnerText
-                    EntryNode = StoreNode.ParentNode
-                    ' StoreNode holds the EntryId element and EntryNode holds its StoreId parent.
-                    If EntryNode.ChildNodes.Count = 1 Then
-                        EntryNode.ParentNode.RemoveChild(EntryNode)
+                nodeEntry = xmlDoc.SelectSingleNode(strPathNode)
+                If Not nodeEntry Is Nothing Then
+                    strEntryValue = nodeEntry.ChildNodes(5).InnerText
+                    nodeStoreId = nodeEntry.ParentNode
+                    If nodeStoreId.ChildNodes.Count = 1 Then
+                        nodeStoreId.ParentNode.RemoveChild(nodeStoreId)
                     Else
-                        StoreNode.ParentNode.RemoveChild(StoreNode)
+                        nodeEntry.ParentNode.RemoveChild(nodeEntry)
                     End If
                     ' Saved before any folder cleanup, so the queue file is updated even if the
                     ' cleanup below throws.
@@ -758,7 +757,7 @@ Public Class frmQueue
         Try
             If InvokeRequired Then
                 Dim D As New dlgUpdate_UI(AddressOf UpdateStatus)
-                D.BeginInvoke(StatusMessage, fontcolor, AddressOf ImageCallback, D)
+                D.BeginInvoke(StatusMessage, fontcolor, AddressOf StatusUpdateCallback, D)
             Else
                 UpdateStatus(StatusMessage, fontcolor)
             End If
@@ -772,7 +771,7 @@ Public Class frmQueue
         ToolStripStatusLabel1.Text = strMessage
     End Sub
 
-    Private Sub ImageCallback(ByVal ar As IAsyncResult)
+    Private Sub StatusUpdateCallback(ByVal ar As IAsyncResult)
 
     End Sub
 
@@ -933,7 +932,7 @@ Public Class frmQueue
                 For i = 0 To Items.Count - 1
                     strName = Items(i).Name
                     If Items(i).Type = DirItemTypes.Dir Then
-                        arrdirectoreis.Add(Items(i).Name)
+                        arrDirectories.Add(Items(i).Name)
                         If Items(i).Name = ClientFolder Then
                             IsClientFolderFound = True
                         End If
@@ -1102,7 +1101,7 @@ Public Class frmQueue
                     End If
                     Exit Select
                 Case "Call Webservice"
-                    Dim dlgCall As New DlgTest(AddressOf Test)
+                    Dim dlgCall As New DlgUploadToWebService(AddressOf UploadToWebService)
                     dlgCall.BeginInvoke(Nothing, Nothing)
                     ToolStripStatusLabel1.Text = "Processing of mail completed."
                     Me.StatusStrip1.Refresh()
@@ -1141,7 +1140,7 @@ Public Class frmQueue
                     IsActionDisconnect = True
                     WriteLog("Connecting to the webservice for upload. " & Now)
                     ToolStripStatusLabel1.Text = "Connecting to the webservice for upload"
-                    Dim dlgCall As New DlgTest(AddressOf Test)
+                    Dim dlgCall As New DlgUploadToWebService(AddressOf UploadToWebService)
                     dlgCall.BeginInvoke(Nothing, Nothing)
                 Case "Upload Complete"
                     Uploaded = True
@@ -1407,7 +1406,7 @@ Public Class frmQueue
 
                     ' Runs the web call synchronously, then falls straight through to the
                     ' completion step.
-                    Test()
+                    UploadToWebService()
                     Action = "Complete WebService Call"
                     Upload()
                 Case "Complete WebService Call"
@@ -1459,7 +1458,7 @@ Public Class frmQueue
                     IsActionDisconnect = True
                     WriteLog("Connecting to the webservice for upload. " & Now)
                     CallUpdateStatus("Connecting to the webservice for upload", Color.Black)
-                    Test()
+                    UploadToWebService()
                     Action = "Complete WebService Call"
                     Upload()
                 Case "Upload Complete"
@@ -1536,7 +1535,7 @@ Public Class frmQueue
     ''' Registers the current item (itemCount) with the web service. It records the outcome in
     ''' flagCurrentUploadSuccess and appends the title of a failed item to strFailedUploads.
     ''' </summary>
-    Private Sub Test()
+    Private Sub UploadToWebService()
         Try
             web = New Outlook.Outlookservice.OutlookWebServices()
             web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
@@ -1634,7 +1633,7 @@ Public Class frmQueue
             btnEmailLog.Enabled = True
         End Try
     End Sub
-    Private Delegate Sub DlgTest()
+    Private Delegate Sub DlgUploadToWebService()
 
     Private Sub UploadStub()
         Try
@@ -1656,7 +1655,7 @@ Public Class frmQueue
     ''' <summary>
     ''' Handles btnEmailLog.Click despite its name.
     ''' </summary>
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEmailLog.Click
+    Private Sub btnEmailLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEmailLog.Click
         Dim ReadLog As frmEmailLog = New frmEmailLog()
         ReadLog.Show()
     End Sub

@@ -71,7 +71,7 @@ Public Class frmQueue192
     Private blIsUploadCompleted As Boolean = False
     Private intAttachmentcount As Integer = 0
     Private itemCount As Integer = 0 'To store the value of the items in the array
-    Private arrdirectoreis As New ArrayList
+    Private arrDirectories As New ArrayList
     Private arrDirList As New ArrayList 'To store the entry id, client and attachment folder directory path of FTP'
     Private arrFileList As New ArrayList 'Not Used'
     Private arrStore As New ArrayList ' store store id
@@ -530,15 +530,15 @@ Public Class frmQueue192
                     dc = Nothing
 
                     Dim xmlNodeStoreID As XmlNode
-                    For Snumb As Integer = 0 To xNode.ChildNodes.Count - 1
+                    For icount As Integer = 0 To xNode.ChildNodes.Count - 1
                         ' Attributes(0) is taken as the store value, so it must be the first
                         ' attribute on each StoreId node.
-                        stStoreID = xNode.ChildNodes(Snumb).Attributes(0).Value 'gets the StoreID
+                        stStoreID = xNode.ChildNodes(icount).Attributes(0).Value 'gets the StoreID
 
                         xmlNodeStoreID = xDoc.SelectSingleNode("/Root/StoreId[@Value='" & stStoreID & "']") ' Locates the particular storeid
 
-                        For innerSntumb As Integer = 0 To xmlNodeStoreID.ChildNodes.Count - 1
-                            stEntryId = xmlNodeStoreID.ChildNodes(innerSntumb).Attributes(0).Value ' gets the Entry key attached to the particular storeid
+                        For jcount As Integer = 0 To xmlNodeStoreID.ChildNodes.Count - 1
+                            stEntryId = xmlNodeStoreID.ChildNodes(jcount).Attributes(0).Value ' gets the Entry key attached to the particular storeid
 
                             'Selects the particular entry id 
                             strXMLPath = "/Root/StoreId[@Value='" & stStoreID & "']/EntryId[@IdValue= '" & stEntryId & "']"
@@ -597,9 +597,9 @@ Public Class frmQueue192
                     Next
                     DGQueue.DataSource = dt
                     DGQueue.RowHeadersWidth = 75
-                    Dim Sno1 As Integer = 0
-                    For Sno1 = 0 To DGQueue.Rows.Count - 1
-                        DGQueue.Rows(Sno1).HeaderCell.Value = "Edit"
+                    Dim j As Integer = 0
+                    For j = 0 To DGQueue.Rows.Count - 1
+                        DGQueue.Rows(j).HeaderCell.Value = "Edit"
                     Next
                     DGQueue.Columns("Select").Width = 35
                     DGQueue.Columns("Select").HeaderText = ""
@@ -668,7 +668,7 @@ Public Class frmQueue192
     Private Sub DeleteFromQueueFile(ByVal StoreIdValue As String, ByVal EntryIdValue As String)
 
         ' The entry's own folder (its FolderPath), where Add to Queue saved the mail.
-        Dim flip As String
+        Dim strEntryValue As String
         Try
             Dim xmlDoc As New XmlDocument
             Dim strPath As String
@@ -681,7 +681,7 @@ Public Class frmQueue192
                 nodeEntry = xmlDoc.SelectSingleNode(strPath)
                 ' An entry that is not found leaves the file unchanged.
                 If Not nodeEntry Is Nothing Then
-                    flip = nodeEntry.ChildNodes(5).InnerText
+                    strEntryValue = nodeEntry.ChildNodes(5).InnerText
                     Dim nodeStoreId As XmlNode
                     nodeStoreId = nodeEntry.ParentNode ' Gets the store Id node
                     ' When the entry is the last one under its store, the whole StoreId node is
@@ -697,8 +697,8 @@ Public Class frmQueue192
                     ' in the cleanup does not bring the entry back.
                     xmlDoc.Save(path) ' saves the xml file
 
-                    If Directory.Exists(Dirpath & "\" & GetStroreLocationNew(StoreIdValue) & "\" & flip) Then
-                        Directory.Delete(Dirpath & "\" & GetStroreLocationNew(StoreIdValue) & "\" & flip, True)
+                    If Directory.Exists(Dirpath & "\" & GetStroreLocationNew(StoreIdValue) & "\" & strEntryValue) Then
+                        Directory.Delete(Dirpath & "\" & GetStroreLocationNew(StoreIdValue) & "\" & strEntryValue, True)
                     End If
                     ' The store's local folder is deleted once it holds no files or subfolders.
                     Dim dirInfo As New System.IO.DirectoryInfo(Dirpath & "\" & GetStroreLocationNew(StoreIdValue))
@@ -854,10 +854,10 @@ Public Class frmQueue192
     Private Sub CallUpdateStatus(ByVal StatusMessage As String, ByVal fontcolor As Color)
         Try
             ' Called from FTP event handlers as well as from the UI. Off the UI thread the update
-            ' is started asynchronously, and ImageCallback is its empty completion callback.
+            ' is started asynchronously, and StatusUpdateCallback is its empty completion callback.
             If Me.InvokeRequired Then
                 Dim dlg As New dlgUpdate_UI(AddressOf UpdateStatus)
-                dlg.BeginInvoke(StatusMessage, fontcolor, AddressOf ImageCallback, dlg)
+                dlg.BeginInvoke(StatusMessage, fontcolor, AddressOf StatusUpdateCallback, dlg)
             Else
                 UpdateStatus(StatusMessage, fontcolor)
             End If
@@ -872,7 +872,7 @@ Public Class frmQueue192
 
     End Sub
 
-    Private Sub ImageCallback(ByVal ar As IAsyncResult)
+    Private Sub StatusUpdateCallback(ByVal ar As IAsyncResult)
     End Sub
 
     Private Sub UpdateControls(ByVal Enable As Boolean)
@@ -1027,14 +1027,14 @@ Public Class frmQueue192
     ''' <remarks></remarks>
     Private Function IsClientFolderFound(ByVal Items As WeOnlyDo.Client.DirItemsCollection, ByVal ClientFolder As String) As Boolean
         ' Returns False when Items is Nothing or no directory entry matches exactly. Every
-        ' directory name seen is also added to arrdirectoreis.
+        ' directory name seen is also added to arrDirectories.
         Dim clntFolder As String
         Try
             If Not Items Is Nothing Then
                 For i As Integer = 0 To Items.Count - 1
                     clntFolder = Items(i).Name
                     If Items(i).Type = WeOnlyDo.Client.DirItemTypes.Directory Then
-                        arrdirectoreis.Add(Items(i).Name)
+                        arrDirectories.Add(Items(i).Name)
                         If Items(i).Name = ClientFolder Then
                             IsClientFolderFound = True
                         End If
@@ -1224,7 +1224,7 @@ Public Class frmQueue192
                     End If
 
                 Case "Call Webservice"
-                    Dim d As New DlgTest(AddressOf Test)
+                    Dim d As New DlgUploadToWebService(AddressOf UploadToWebService)
                     d.BeginInvoke(Nothing, Nothing)
                     ToolStripStatusLabel1.Text = "Processing of mail completed."
                     StatusStrip1.Refresh()
@@ -1268,7 +1268,7 @@ Public Class frmQueue192
                     IsActionDisconnect = True
                     WriteLog("Connecting to the webservice for upload. " & Now, "")
                     ToolStripStatusLabel1.Text = "Connecting to the webservice for upload"
-                    Dim dlg As New DlgTest(AddressOf Test)
+                    Dim dlg As New DlgUploadToWebService(AddressOf UploadToWebService)
                     dlg.BeginInvoke(Nothing, Nothing)
 
                 Case "Upload Complete"
@@ -1347,7 +1347,7 @@ Public Class frmQueue192
                         strAdjusterEmailFlag = arrAdjusterEmailFlag(itemCount).ToString()
                     End If
 
-                    ' The FTP paths join with backslashes after a slash-style root. Test and the
+                    ' The FTP paths join with backslashes after a slash-style root. UploadToWebService and the
                     ' dtEntryId row depend on the first backslash coming right after
                     ' "/OutlookAddin", so changing the separator here changes what the web service
                     ' receives.
@@ -1382,7 +1382,7 @@ Public Class frmQueue192
                     tempRow = dtEntryId.NewRow
                     ' Keeps only the part after the first backslash. With an empty strFTPRootPath
                     ' and AcId 42, "/OutlookAddin\42\<stamp>" is stored as "42\<stamp>", the same
-                    ' relative form that Test sends to the web service.
+                    ' relative form that UploadToWebService sends to the web service.
                     tempRow(0) = strFTPEntryIDPath.Substring(strFTPEntryIDPath.IndexOf("\") + 1)
                     dtEntryId.Rows.Add(tempRow)
                     ' Filled only when empty, so a list still being worked through is not
@@ -1531,13 +1531,13 @@ Public Class frmQueue192
                         objFTP.ListDir(objFTP.RemotePath)
                     End If
 
-                ' Test runs synchronously on this thread. The web service step then continues at
+                ' UploadToWebService runs synchronously on this thread. The web service step then continues at
                 ' once through the recursive Upload call, not through an FTP event.
                 Case "Call Webservice"
                     CallUpdateStatus("Processing of mail completed.", Color.Black)
                     WriteLog("Connecting to the webservice for upload. " & Now, "")
                     CallUpdateStatus("Connecting to the webservice for upload", Color.Black)
-                    Test()
+                    UploadToWebService()
                     Action = "Complete WebService Call"
                     Upload()
                 Case "Complete WebService Call"
@@ -1565,7 +1565,7 @@ Public Class frmQueue192
                     dtEntryId.Rows.Clear()
                     web.Dispose()
                     web = Nothing
-                    ' The finished email is marked for removal from the queue whatever Test
+                    ' The finished email is marked for removal from the queue whatever UploadToWebService
                     ' returned. Only the server-side source cleanup above depends on
                     ' flagCurrentUploadSuccess.
                     blProcessed = True
@@ -1595,7 +1595,7 @@ Public Class frmQueue192
                     IsActionDisconnect = True
                     WriteLog("Connecting to the webservice for upload. " & Now, "")
                     CallUpdateStatus("Connecting to the webservice for upload", Color.Black)
-                    Test()
+                    UploadToWebService()
                     Action = "Complete WebService Call"
                     Upload()
                 Case "Upload Complete"
@@ -1676,7 +1676,7 @@ Public Class frmQueue192
         Return False
     End Function
 
-    Private Sub Test()
+    Private Sub UploadToWebService()
         Try
             web = New Outlookservice.OutlookWebServices
             web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
@@ -1759,7 +1759,7 @@ Public Class frmQueue192
         End Try
     End Sub
 
-    Private Delegate Sub DlgTest()
+    Private Delegate Sub DlgUploadToWebService()
 
     Private Sub UploadStub()
         Try
@@ -1795,7 +1795,7 @@ Public Class frmQueue192
 #End Region
 
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEmailLog.Click
+    Private Sub btnEmailLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEmailLog.Click
         ' Opens the log form without blocking this one.
         Dim dlg As New frmEmailLog
         dlg.Show()
