@@ -56,12 +56,12 @@ Partial Public Class frmAddIn
             If flagValdevan = True Then
                 If cmbReportType.Text.Trim = "Miscellaneous" Then
                     If txtReportEnclosureTitle.Text.Trim = "" Then
-                        Dim IsRepAttThere As Integer
-                        IsRepAttThere = findSelectedReportAttachment()
-                        If IsRepAttThere = -1 Then
+                        Dim selectedrow As Integer
+                        selectedrow = findSelectedReportAttachment()
+                        If selectedrow = -1 Then
                             Element.InnerText = "EmailBody"
                         Else
-                            Element.InnerText = dtAttachmentList.Rows(IsRepAttThere)("ReportTitle").ToString
+                            Element.InnerText = dtAttachmentList.Rows(selectedrow)("ReportTitle").ToString
                         End If
                     Else
                         Element.InnerText = txtReportEnclosureTitle.Text
@@ -196,12 +196,12 @@ Partial Public Class frmAddIn
             If flagValdevan = True Then
                 If cmbReportType.Text.Trim = "Miscellaneous" Then
                     If txtReportEnclosureTitle.Text.Trim = "" Then
-                        Dim IsRepAttThere As Integer
-                        IsRepAttThere = findSelectedReportAttachment()
-                        If IsRepAttThere = -1 Then
+                        Dim selectedrow As Integer
+                        selectedrow = findSelectedReportAttachment()
+                        If selectedrow = -1 Then
                             Element.InnerText = "EmailBody"
                         Else
-                            Element.InnerText = dtAttachmentList.Rows(IsRepAttThere)("ReportTitle").ToString
+                            Element.InnerText = dtAttachmentList.Rows(selectedrow)("ReportTitle").ToString
                         End If
                     Else
                         Element.InnerText = txtReportEnclosureTitle.Text
@@ -297,18 +297,18 @@ Partial Public Class frmAddIn
     Private Sub OverWriteNode(ByVal doc As XmlDocument)
         Try
             'Get the parent node off current selected node.
-            Dim childNode As Xml.XmlNode
+            Dim xnodeStore As Xml.XmlNode
             ' On entry, node must already point at the EntryId element being replaced. Its parent
             ' is the StoreId element.
-            childNode = node.ParentNode
+            xnodeStore = node.ParentNode
 
-            'Check that, ChildNode contains only one node or not. if contains then remove
+            'Check that, xnodeStore contains only one node or not. if contains then remove
             'the complete node in to the xml file. if contains more then one node then remove the single node.
-            If childNode.ChildNodes.Count() = 1 Then
+            If xnodeStore.ChildNodes.Count() = 1 Then
                 ' When this EntryId is the only child, the whole StoreId element is removed and a
                 ' new one is added at the end of Root. Otherwise only the EntryId is removed and
                 ' its StoreId stays where it is.
-                childNode.ParentNode.RemoveChild(childNode)
+                xnodeStore.ParentNode.RemoveChild(xnodeStore)
                 node = doc.SelectSingleNode("/Root")
                 node = node.AppendChild(doc.CreateElement("StoreId"))
                 node.Attributes.Append(doc.CreateAttribute("Value"))
@@ -350,12 +350,12 @@ Partial Public Class frmAddIn
             If flagValdevan = True Then
                 If cmbReportType.Text.Trim = "Miscellaneous" Then
                     If txtReportEnclosureTitle.Text.Trim = "" Then
-                        Dim IsRepAttThere As Integer
-                        IsRepAttThere = findSelectedReportAttachment()
-                        If IsRepAttThere = -1 Then
+                        Dim selectedrow As Integer
+                        selectedrow = findSelectedReportAttachment()
+                        If selectedrow = -1 Then
                             Element.InnerText = "EmailBody"
                         Else
-                            Element.InnerText = dtAttachmentList.Rows(IsRepAttThere)("ReportTitle").ToString
+                            Element.InnerText = dtAttachmentList.Rows(selectedrow)("ReportTitle").ToString
                         End If
                     Else
                         Element.InnerText = txtReportEnclosureTitle.Text
@@ -472,13 +472,13 @@ Partial Public Class frmAddIn
 
             'this part of the code is saving the images added on body for outlook mail message
             flagIsImageAddedInHTMLBody = False
-            Dim empimg As DictionaryEntry
+            Dim obj As DictionaryEntry
             For i As Integer = 0 To EmailImagesBK.Count - 1
                 If EmailImages.Count <> 0 Then
                     ' An image whose name is already a key in EmailImages has been saved before
                     ' and is skipped. The flag is reset after each image.
-                    For Each empimg In EmailImages
-                        If empimg.Key.ToString() = EmailImagesBK(i).ToString() Then
+                    For Each obj In EmailImages
+                        If obj.Key.ToString() = EmailImagesBK(i).ToString() Then
                             flagIsImageAddedInHTMLBody = True
                             Exit For
                         End If

@@ -65,18 +65,18 @@ Partial Public Class frmAddIn
                 Dim strIP As String = GetIPAddress()
                 Dim EmailLogID As Integer = 0
                 Dim ReportTitle1 As String
-                Dim intFileExists As Integer
+                Dim index As Integer
                 ' Miscellaneous reports take the enclosure title. If that is empty, they take the
                 ' selected report attachment's ReportTitle, or "EmailBody" when no report
                 ' attachment is found (-1). Every other type uses the report type name as the
                 ' title.
                 If strReportType = "Miscellaneous" Then
                     If strReportEnclosureTitle = "" Then
-                        intFileExists = findSelectedReportAttachment()
-                        If intFileExists = -1 Then
+                        index = findSelectedReportAttachment()
+                        If index = -1 Then
                             ReportTitle1 = "EmailBody"
                         Else
-                            ReportTitle1 = dtAttachmentList.Rows(intFileExists)("ReportTitle").ToString()
+                            ReportTitle1 = dtAttachmentList.Rows(index)("ReportTitle").ToString()
                         End If
                     Else
                         ReportTitle1 = strReportEnclosureTitle
@@ -399,15 +399,15 @@ Partial Public Class frmAddIn
         ' only the rows read from the queue file.
         Dim dtEntryId As DataTable
 
-        Dim strOption, firstChildString As String
+        Dim pdfList, uploadOrderList As String
 
-        firstChildString = ""
-        strOption = ""
+        uploadOrderList = ""
+        pdfList = ""
         Dim strEnclosureTitlesList As String
         Dim hash_order As Hashtable
-        Dim hash_tiltles As Hashtable
+        Dim hash_titles As Hashtable
         hash_order = New Hashtable()
-        hash_tiltles = New Hashtable()
+        hash_titles = New Hashtable()
 
 
         qds.ReadXml(queuefile)
@@ -459,15 +459,15 @@ Partial Public Class frmAddIn
             dtEntryId.DefaultView(0)("CheckedAttachments") = dtEntryId.DefaultView(0)("CheckedAttachments").ToString().Replace("PDFATTACHMENT", "")
         End If
         If dtEntryId.DefaultView.Count > 0 Then
-            ' For example, "a.pdf,UploadOrder,x.doc_1,y.pdf_2" gives strOption "a.pdf," and pairs
+            ' For example, "a.pdf,UploadOrder,x.doc_1,y.pdf_2" gives pdfList "a.pdf," and pairs
             ' ",x.doc_1,y.pdf_2". The split then starts with an empty element, which is why the
             ' loop begins at 1.
             If dtEntryId.DefaultView(0)("CheckedAttachments").ToString().Contains("UploadOrder") Then
-                strOption = dtEntryId.DefaultView(0)("CheckedAttachments").ToString().Replace("UploadOrder", "*")
-                firstChildString = strOption.Split("*")(1)
-                strOption = strOption.Split("*")(0)
+                pdfList = dtEntryId.DefaultView(0)("CheckedAttachments").ToString().Replace("UploadOrder", "*")
+                uploadOrderList = pdfList.Split("*")(1)
+                pdfList = pdfList.Split("*")(0)
 
-                Dim SortOrderNameValuePairs As String() = firstChildString.Split(",")
+                Dim SortOrderNameValuePairs As String() = uploadOrderList.Split(",")
                 Dim intSortOrder As Integer
                 Dim sortOrderValue As String
                 Dim NumVal As Integer = SortOrderNameValuePairs.Length - 1
@@ -487,23 +487,23 @@ Partial Public Class frmAddIn
             End If
 
             ' Titles are comma-separated "name|<>|title" entries, and empty entries are skipped.
-            ' strOption is replaced by the text before REPORTTITLES. A repeated attachment name
+            ' pdfList is replaced by the text before REPORTTITLES. A repeated attachment name
             ' makes Hashtable.Add throw.
             If (dtEntryId.DefaultView(0)("CheckedAttachments").ToString().Contains("REPORTTITLES")) Then
                 strEnclosureTitlesList = dtEntryId.DefaultView(0)("CheckedAttachments").ToString().Replace("REPORTTITLES", "*")
-                strOption = strEnclosureTitlesList.Split("*")(0)
+                pdfList = strEnclosureTitlesList.Split("*")(0)
                 strEnclosureTitlesList = strEnclosureTitlesList.Split("*")(1)
 
                 Dim straParameters As String() = strEnclosureTitlesList.Split(",")
-                Dim strNumValues As String
+                Dim AttTitle As String
 
                 Dim intNumVal As Integer = straParameters.Length - 1
 
                 For i As Integer = 0 To intNumVal
                     If straParameters(i) <> "" Then
-                        strNumValues = straParameters(i)
-                        strNumValues = strNumValues.Replace("|<>|", "*")
-                        hash_tiltles.Add(strNumValues.Split("*")(0), strNumValues.Split("*")(1))
+                        AttTitle = straParameters(i)
+                        AttTitle = AttTitle.Replace("|<>|", "*")
+                        hash_titles.Add(AttTitle.Split("*")(0), AttTitle.Split("*")(1))
 
                     End If
                 Next
@@ -513,7 +513,7 @@ Partial Public Class frmAddIn
             ' Without saved titles, the report row is matched by the exact AttachmentList text,
             ' while upload order is matched through AttFileValidation. With saved titles, only
             ' Include is restored.
-            If hash_tiltles.Count = 0 Then
+            If hash_titles.Count = 0 Then
                 If (dtEntryId.DefaultView(0)("ReportFileName").ToString() <> "") Then
 
                     For i As Integer = 0 To dtAttachmentList.Rows.Count - 1
@@ -553,7 +553,7 @@ Partial Public Class frmAddIn
             Else
                 For i As Integer = 0 To dtAttachmentList.Rows.Count - 1
 
-                    For Each kvp As DictionaryEntry In hash_tiltles
+                    For Each kvp As DictionaryEntry In hash_titles
 
                         If kvp.Key.ToString() = AttFileValidation(dtAttachmentList.Rows(i)("AttachmentList").ToString()) Then
                             dtAttachmentList.Rows(i)("Include") = 1
@@ -565,16 +565,16 @@ Partial Public Class frmAddIn
 
             End If
 
-            Dim same As String()
+            Dim pdfNames As String()
             ' Each name before the marker is compared with AttFileValidation of the row's name,
             ' and a match sets that row's PDF flag.
-            same = strOption.Split(",")
+            pdfNames = pdfList.Split(",")
 
             'Highlight PDF
-            If same.Length > 0 Then
+            If pdfNames.Length > 0 Then
                 For i = 0 To dtAttachmentList.Rows.Count - 1
-                    For count = 0 To same.Length - 1
-                        If same(count) = AttFileValidation(dtAttachmentList.Rows(i)("AttachmentList").ToString()) Then
+                    For count = 0 To pdfNames.Length - 1
+                        If pdfNames(count) = AttFileValidation(dtAttachmentList.Rows(i)("AttachmentList").ToString()) Then
                             dtAttachmentList.Rows(i)("PDF") = "True"
                         End If
                     Next

@@ -396,7 +396,7 @@ Partial Public Class frmAddIn192
             If e.Row > -1 And e.Row < oDatatable.Rows.Count Then
                 ' This is read before the reset loop below sets every row to "N", so it must stay
                 ' above that loop to tell a select from a deselect.
-                Dim selectedIndex As String = oDatatable.Rows(e.Row)("Report").ToString()
+                Dim strType As String = oDatatable.Rows(e.Row)("Report").ToString()
 
                 ' With body option 3 or higher and the same row as the previous acted-on click,
                 ' the existing Report marks are kept. The deselect branch below is skipped as
@@ -407,7 +407,7 @@ Partial Public Class frmAddIn192
                     Next
                 End If
 
-                If selectedIndex = "N" Then
+                If strType = "N" Then
                     oDatatable.Rows(e.Row)("Report") = "Y"
                     ' A row marked as the report is always included. The Boolean column stores 1
                     ' as True.

@@ -38,21 +38,21 @@ Partial Public Class frmAddIn192
             GetReportDocument(QueueSubDir)
             GetReportDocument(strtempSubDir)
             CallUpdateStatus("Uploading Email Body", Color.Black)
-            Dim directoryUploaded As Boolean = False
+            Dim IsFileUploaded As Boolean = False
             ' A selected report file is sent in place of the email body; the body is skipped when
             ' UploadEmailBody is 1.
             If SelectedReportFileName <> "" Then
                 UpdateMsg = "PutFile(): " & QueueSubDir & "\" & SelectedReportFileName
                 objFTP.PutFile(QueueSubDir & "\" & SelectedReportFileName, strFTPEntryIDPath & "/" & SelectedReportFileName)
-                directoryUploaded = True
+                IsFileUploaded = True
             Else
                 If UploadEmailBody <> 1 Then
                     UpdateMsg = "PutFile(): " & QueueSubDir & "\" & strEmailBodyFormat
                     objFTP.PutFile(QueueSubDir & "\" & strEmailBodyFormat, strFTPEntryIDPath & "/" & strEmailBodyFormat)
-                    directoryUploaded = True
+                    IsFileUploaded = True
                 End If
             End If
-            If Not directoryUploaded Then objFTP.ListDir(objFTP.RemotePath)
+            If Not IsFileUploaded Then objFTP.ListDir(objFTP.RemotePath)
         Catch ex As Exception
             CallUpdateStatus(ex.Message, Color.Red)
             WriteLog(vbCrLf & Now & vbCrLf & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace, "")
@@ -116,7 +116,7 @@ Partial Public Class frmAddIn192
                 ' returns with state 6, so the attachment rows wait until EmailImagesBK is empty.
                 If UploadEmailBody <> 1 And EmailImagesBK.Count <> 0 Then
                     If UploadOption <> 4 Then
-                        Dim patt As String
+                        Dim strAttFilePath As String
                         Dim extension As String
                         Dim filename As String
                         Dim de As DictionaryEntry
@@ -130,26 +130,26 @@ Partial Public Class frmAddIn192
                                 End If
                             Next
                         End If
-                        patt = AttFileValidation(EmailImagesBK(0).ToString)
-                        filename = IO.Path.GetFileNameWithoutExtension(patt)
+                        strAttFilePath = AttFileValidation(EmailImagesBK(0).ToString)
+                        filename = IO.Path.GetFileNameWithoutExtension(strAttFilePath)
                         ''changes to add timestamp for embedded images
                         filename = filename & "_EmbeddedImage" & Format(Now(), "ddMMMyy_hhmmssms")
-                        extension = IO.Path.GetExtension(patt)
-                        patt = filename & extension
-                        strAttachmentName = IO.Path.Combine(strAttachmentPath, patt)
-                        strFTPAttachmentName = strFTPAttachmentPath & "/" & patt
+                        extension = IO.Path.GetExtension(strAttFilePath)
+                        strAttFilePath = filename & extension
+                        strAttachmentName = IO.Path.Combine(strAttachmentPath, strAttFilePath)
+                        strFTPAttachmentName = strFTPAttachmentPath & "/" & strAttFilePath
                         ' The image is taken from the message's attachments by its name as held in
                         ' EmailImagesBK.
                         CType(Mailitem, Microsoft.Office.Interop.Outlook._MailItem).Attachments.Item(EmailImagesBK(0).ToString).SaveAsFile(strAttachmentName)
                         UpdateMsg = "PutFile(): " & strAttachmentName
                         objFTP.PutFile(strAttachmentName, strFTPAttachmentName)
-                        WriteLog("Embedded image " & EmailImagesBK(0).ToString & " uploaded to FTP with filename " & patt, "")
+                        WriteLog("Embedded image " & EmailImagesBK(0).ToString & " uploaded to FTP with filename " & strAttFilePath, "")
                         If flag = True Then
                             flag = False
                         Else
                             ' EmailImages maps the image's original attachment name to the file
                             ' name it was uploaded under.
-                            EmailImages.Add(EmailImagesBK(0), patt)
+                            EmailImages.Add(EmailImagesBK(0), strAttFilePath)
                         End If
                         ' Removing the front entry moves the queue on, so the next call handles
                         ' the next image.
@@ -157,7 +157,7 @@ Partial Public Class frmAddIn192
                         state = 6
                         Exit Sub
                     Else
-                        Dim patt As String
+                        Dim strAttFilePath As String
                         Dim extension As String
                         Dim filename As String
                         Dim de As DictionaryEntry
@@ -169,25 +169,25 @@ Partial Public Class frmAddIn192
                                 End If
                             Next
                         End If
-                        patt = AttFileValidation(EmailImagesBK(0).ToString)
-                        filename = IO.Path.GetFileNameWithoutExtension(patt)
+                        strAttFilePath = AttFileValidation(EmailImagesBK(0).ToString)
+                        filename = IO.Path.GetFileNameWithoutExtension(strAttFilePath)
                         ''changes to add timestamp for embedded images
                         filename = filename & "_EmbeddedImage" & Format(Now(), "ddMMMyy_hhmmssms")
-                        extension = IO.Path.GetExtension(patt)
-                        patt = filename & extension
-                        strAttachmentName = IO.Path.Combine(strAttachmentPath.Replace("\Attachments", ""), patt)
+                        extension = IO.Path.GetExtension(strAttFilePath)
+                        strAttFilePath = filename & extension
+                        strAttachmentName = IO.Path.Combine(strAttachmentPath.Replace("\Attachments", ""), strAttFilePath)
                         ' This reassigns the field, so every later call also uses the path without
                         ' "\Attachments".
                         strFTPAttachmentPath = strFTPAttachmentPath.Replace("\Attachments", "")
-                        strFTPAttachmentName = strFTPAttachmentPath & "/" & patt
+                        strFTPAttachmentName = strFTPAttachmentPath & "/" & strAttFilePath
                         CType(Mailitem, Microsoft.Office.Interop.Outlook._MailItem).Attachments.Item(EmailImagesBK(0).ToString).SaveAsFile(strAttachmentName)
                         UpdateMsg = "PutFile(): " & strAttachmentName
                         objFTP.PutFile(strAttachmentName, strFTPAttachmentName)
-                        WriteLog("Embedded image " & EmailImagesBK(0).ToString & " uploaded to FTP with filename " & patt, "")
+                        WriteLog("Embedded image " & EmailImagesBK(0).ToString & " uploaded to FTP with filename " & strAttFilePath, "")
                         If flag = True Then
                             flag = False
                         Else
-                            EmailImages.Add(EmailImagesBK(0), patt)
+                            EmailImages.Add(EmailImagesBK(0), strAttFilePath)
                         End If
                         EmailImagesBK.RemoveAt(0)
                         state = 6
@@ -332,7 +332,7 @@ Partial Public Class frmAddIn192
                                     WriteLog("QueueSubDir = " & QueueSubDir, "")
                                     GetReportDocument(QueueSubDir)
                                     WriteLog("objFTP.PutFile() going to start for REPORT.", "")
-                                    Dim directoryUploaded As Boolean = False
+                                    Dim IsFileUploaded As Boolean = False
                                     If SelectedReportFileName <> "" Then
                                         WriteLog("SelectedReportFileName: " & SelectedReportFileName, "")
                                         WriteLog("strFTPEntryIDPath: " & strFTPEntryIDPath, "")
@@ -341,12 +341,12 @@ Partial Public Class frmAddIn192
                                         If File.Exists(QueueSubDir & "\" & strEmailBodyFormat) Then
                                             UpdateMsg = "PutFile(): " & QueueSubDir & "\" & strEmailBodyFormat
                                             objFTP.PutFile(QueueSubDir & "\" & strEmailBodyFormat, strFTPEntryIDPath & "/" & strEmailBodyFormat)
-                                            directoryUploaded = True
+                                            IsFileUploaded = True
                                             WriteLog("objFTP.PutFile() succeded: " & QueueSubDir & "\" & strEmailBodyFormat, "")
                                         End If
                                         UpdateMsg = "PutFile(): " & QueueSubDir & "\" & SelectedReportFileName
                                         objFTP.PutFile(QueueSubDir & "\" & SelectedReportFileName, strFTPEntryIDPath & "/" & SelectedReportFileName)
-                                        directoryUploaded = True
+                                        IsFileUploaded = True
                                         WriteLog("objFTP.PutFile() succeded: " & QueueSubDir & "\" & SelectedReportFileName, "")
                                     Else
                                         WriteLog("strFTPEntryIDPath: " & strFTPEntryIDPath, "")
@@ -356,14 +356,14 @@ Partial Public Class frmAddIn192
                                         ' sent here.
                                         If Not (UploadOption = 4 And UploadEmailBody = 1) Then
                                             objFTP.PutFile(QueueSubDir & "\" & strEmailBodyFormat, strFTPEntryIDPath & "/" & strEmailBodyFormat)
-                                            directoryUploaded = True
+                                            IsFileUploaded = True
                                         End If
 
                                         WriteLog("objFTP.PutFile() succeded: " & QueueSubDir & "\" & strEmailBodyFormat, "")
                                     End If
                                     ' When no file was sent, a listing of the current remote path
                                     ' is issued instead, and Exit Try skips the status message.
-                                    If Not directoryUploaded Then
+                                    If Not IsFileUploaded Then
                                         objFTP.ListDir(objFTP.RemotePath)
                                         Exit Try
                                     End If
@@ -400,30 +400,30 @@ Partial Public Class frmAddIn192
                 Try
                     WriteLog("QueueSubDir = " & QueueSubDir, "")
                     GetReportDocument(QueueSubDir)
-                    Dim directoryUploaded As Boolean = False
+                    Dim IsFileUploaded As Boolean = False
                     If SelectedReportFileName <> "" Then
                         WriteLog("SelectedReportFileName: " & SelectedReportFileName, "")
                         WriteLog("strFTPEntryIDPath: " & strFTPEntryIDPath, "")
                         If File.Exists(QueueSubDir & "\" & strEmailBodyFormat) Then
                             UpdateMsg = "PutFile(): " & QueueSubDir & "\" & strEmailBodyFormat
                             objFTP.PutFile(QueueSubDir & "\" & strEmailBodyFormat, strFTPEntryIDPath & "/" & strEmailBodyFormat)
-                            directoryUploaded = True
+                            IsFileUploaded = True
                             WriteLog("objFTP.PutFile() succeded: " & QueueSubDir & "\" & strEmailBodyFormat, "")
                         End If
                         UpdateMsg = "PutFile(): " & QueueSubDir & "\" & SelectedReportFileName
                         objFTP.PutFile(QueueSubDir & "\" & SelectedReportFileName, strFTPEntryIDPath & "/" & SelectedReportFileName)
-                        directoryUploaded = True
+                        IsFileUploaded = True
                         WriteLog("objFTP.PutFile() succeded: " & QueueSubDir & "\" & SelectedReportFileName, "")
                     Else
                         WriteLog("strFTPEntryIDPath: " & strFTPEntryIDPath, "")
                         UpdateMsg = "PutFile(): " & QueueSubDir & "\" & strEmailBodyFormat
                         objFTP.PutFile(QueueSubDir & "\" & strEmailBodyFormat, strFTPEntryIDPath & "/" & strEmailBodyFormat)
-                        directoryUploaded = True
+                        IsFileUploaded = True
                         WriteLog("objFTP.PutFile() succeded: " & QueueSubDir & "\" & strEmailBodyFormat, "")
                     End If
                     ' The listing is issued only when no file was sent, so this path still runs
                     ' one FTP command.
-                    If Not directoryUploaded Then
+                    If Not IsFileUploaded Then
                         objFTP.ListDir(objFTP.RemotePath)
                     Else
                         CallUpdateStatus("Uploading Email Body", Color.Black)

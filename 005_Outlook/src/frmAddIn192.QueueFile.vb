@@ -528,12 +528,12 @@ Partial Public Class frmAddIn192
             ' A name that is only an extension, such as ".pdf", has an empty base, so the loop
             ' does not run and the extension alone is returned.
             For i = 1 To Len(mfile)
-                Dim variable As String = Mid(mfile, i, 1)
-                Dim variable1 As String = Mid(mfile, i + 1, Len(mfile))
+                Dim c As String = Mid(mfile, i, 1)
+                Dim d As String = Mid(mfile, i + 1, Len(mfile))
                 ' Like "#" matches one digit. Under the default binary comparison the letter
                 ' ranges cover only ASCII letters, so accented letters become "_".
-                If variable Like "[A-Z]" Or variable Like "[a-z]" Or variable Like " " Or variable Like "-" Or variable Like "#" Then
-                    FN = FN & variable
+                If c Like "[A-Z]" Or c Like "[a-z]" Or c Like " " Or c Like "-" Or c Like "#" Then
+                    FN = FN & c
                 Else
                     FN = FN & "_"
                     flagspl = True

@@ -47,18 +47,18 @@ Partial Public Class frmAddIn192
             Dim ReportDate As DateTime = Convert.ToDateTime(ReportDateString)
 
 
-            Dim AttachmentSize As Integer = 0
+            Dim AttachmentCount As Integer = 0
 
             ' For mail items, attachments referenced from the HTML body as "cid:" plus their file
             ' name are inline and are not counted. For report items, every attachment counts.
             If (IsMailItem) Then
                 For Each atter As Microsoft.Office.Interop.Outlook.Attachment In DirectCast(Mailitem, Microsoft.Office.Interop.Outlook._MailItem).Attachments
                     If Not DirectCast(Mailitem, Microsoft.Office.Interop.Outlook._MailItem).HTMLBody.Contains("cid:" & atter.FileName) Then
-                        AttachmentSize += 1
+                        AttachmentCount += 1
                     End If
                 Next
             Else
-                AttachmentSize = DirectCast(ReportItem, Microsoft.Office.Interop.Outlook._ReportItem).Attachments.Count
+                AttachmentCount = DirectCast(ReportItem, Microsoft.Office.Interop.Outlook._ReportItem).Attachments.Count
             End If
             ' The web service takes this flag as a string, so a missing value is sent as "False".
             If SelectedReportFileChecked Is Nothing Then
@@ -99,7 +99,7 @@ Partial Public Class frmAddIn192
                 End If
                 ' With no countable attachments, an empty string is sent instead of
                 ' OptionSelected.
-                If AttachmentSize > 0 Then
+                If AttachmentCount > 0 Then
                     If strEmailBodyOption = "REPORT (PDF)" Then
 
                         ResultRet = web.UploadAttachmentValdevan(Helper.CompanyID, Helper.Username, Helper.Password, InputDirPath, OutputDirPath, OptionSelected, Helper.AcId, FileClaimField, FileClaimValue, RetReportTypeName, "UPLOAD EMAIL BODY AS PDF", SelectedReportFileName, SelectedReportFileChecked, CheckedAttachments, ReportDate, strEmailBodyFormat)
@@ -149,7 +149,7 @@ Partial Public Class frmAddIn192
 
             Else
 
-                If AttachmentSize > 0 Then
+                If AttachmentCount > 0 Then
                     If strEmailBodyOption = "REPORT (PDF)" Then
 
                         checkstatus = web.UploadAttachment(Helper.CompanyID, Helper.Username, Helper.Password, InputDirPath, OutputDirPath, OptionSelected, Helper.AcId, FileClaimField, FileClaimValue, strReportEnclosureTitle, "UPLOAD EMAIL BODY AS PDF", SelectedReportFileName, SelectedReportFileChecked, CheckedAttachments, ReportDate, strEmailBodyFormat)
@@ -467,12 +467,12 @@ Partial Public Class frmAddIn192
         Dim QueueFilePath As String = Helper.GetPath() & "/" & Helper.Username & "Queue.xml"
 
         ds = New DataSet
-        Dim uploadAttach() As String
-        Dim includeAttachement As String = ""
-        Dim uploadOrder As String = ""
+        Dim SortOrderNameValuePairs() As String
+        Dim uploadOrderList As String = ""
+        Dim pdfList As String = ""
 
-        Dim hash As New Hashtable
-        Dim hash2 As New Hashtable
+        Dim hash_order As New Hashtable
+        Dim hash_titles As New Hashtable
 
         ds.ReadXml(QueueFilePath)
         dtDetails = New DataTable
@@ -529,18 +529,18 @@ Partial Public Class frmAddIn192
 
         If (dtDetails.DefaultView.Count > 0) Then
             ' Format is "order list" + "UploadOrder" + ",name_sort,name_sort". For example,
-            ' "a.pdf,b.docUploadOrder,a.pdf_1,b.doc_2" gives uploadOrder "a.pdf,b.doc" and maps 1
+            ' "a.pdf,b.docUploadOrder,a.pdf_1,b.doc_2" gives pdfList "a.pdf,b.doc" and maps 1
             ' to a.pdf and 2 to b.doc.
             If dtDetails.DefaultView(0)("CheckedAttachments").ToString.Contains("UploadOrder") Then
-                uploadOrder = dtDetails.DefaultView(0)("CheckedAttachments").ToString.Replace("UploadOrder", "*")
+                pdfList = dtDetails.DefaultView(0)("CheckedAttachments").ToString.Replace("UploadOrder", "*")
 
-                includeAttachement = uploadOrder.Split("*")(1)
-                uploadOrder = uploadOrder.Split("*")(0)
+                uploadOrderList = pdfList.Split("*")(1)
+                pdfList = pdfList.Split("*")(0)
 
-                uploadAttach = includeAttachement.Split(",")
-                Dim countAtt As Integer = uploadAttach.Length - 1
+                SortOrderNameValuePairs = uploadOrderList.Split(",")
+                Dim countAtt As Integer = SortOrderNameValuePairs.Length - 1
                 Dim SortOrder As Integer
-                Dim x As String
+                Dim sortOrderValue As String
 
                 ' Starts at 1 because the list after the marker begins with a comma, so element 0
                 ' is empty.
@@ -548,12 +548,12 @@ Partial Public Class frmAddIn192
 
                     ' LastIndexOf lets names contain underscores. A non-numeric suffix throws when
                     ' it is converted to the Integer SortOrder.
-                    SortOrder = uploadAttach(i).Substring(uploadAttach(i).LastIndexOf("_") + 1, uploadAttach(i).Length - uploadAttach(i).LastIndexOf("_") - 1)
-                    x = uploadAttach(i).Substring(0, uploadAttach(i).LastIndexOf("_"))
+                    SortOrder = SortOrderNameValuePairs(i).Substring(SortOrderNameValuePairs(i).LastIndexOf("_") + 1, SortOrderNameValuePairs(i).Length - SortOrderNameValuePairs(i).LastIndexOf("_") - 1)
+                    sortOrderValue = SortOrderNameValuePairs(i).Substring(0, SortOrderNameValuePairs(i).LastIndexOf("_"))
 
                     ' For duplicate sort orders, the first name wins.
-                    If hash.Contains(SortOrder) = False Then
-                        hash.Add(SortOrder, x)
+                    If hash_order.Contains(SortOrder) = False Then
+                        hash_order.Add(SortOrder, sortOrderValue)
 
                     End If
 
@@ -563,9 +563,9 @@ Partial Public Class frmAddIn192
 
                 ' Entries look like "name|<>|title". Hashtable.Add throws on a repeated name, and
                 ' an entry without "|<>|" has no element 1 and throws. The text before the marker
-                ' replaces uploadOrder.
+                ' replaces pdfList.
                 Dim titleAtt As String = dtDetails.DefaultView(0)("CheckedAttachments").ToString.Replace("REPORTTITLES", "*")
-                uploadOrder = titleAtt.Split("*")(0)
+                pdfList = titleAtt.Split("*")(0)
                 titleAtt = titleAtt.Split("*")(1)
 
                 Dim title() As String = titleAtt.Split(",")
@@ -573,7 +573,7 @@ Partial Public Class frmAddIn192
                     If title(i) <> "" Then
                         Dim AttTitle As String = title(i)
                         AttTitle = AttTitle.Replace("|<>|", "*")
-                        hash2.Add(AttTitle.Split("*")(0), AttTitle.Split("*")(1))
+                        hash_titles.Add(AttTitle.Split("*")(0), AttTitle.Split("*")(1))
                     End If
 
                 Next
@@ -581,8 +581,8 @@ Partial Public Class frmAddIn192
 
 
             ' Without report titles, the report row is restored from ReportFileName and sort
-            ' orders from hash. With titles, only Include is set and SortOrder is not restored.
-            If hash2.Count = 0 Then
+            ' orders from hash_order. With titles, only Include is set and SortOrder is not restored.
+            If hash_titles.Count = 0 Then
                 If dtDetails.DefaultView(0)("ReportFileName").ToString <> "" Then
                     For i = 0 To dtAttachmentList.Rows.Count - 1
                         If dtDetails.DefaultView(0)("ReportFileName").ToString = dtAttachmentList.Rows(i)("AttachmentList").ToString Then
@@ -591,7 +591,7 @@ Partial Public Class frmAddIn192
 
                             If dtDetails.DefaultView(0)("SelectedReportFileChecked").ToString = "True" Then dtAttachmentList.Rows(i)("PDF") = "True"
                         End If
-                        For Each de As DictionaryEntry In hash
+                        For Each de As DictionaryEntry In hash_order
 
                             If de.Value.ToString() = AttFileValidation(dtAttachmentList.Rows(i)("AttachmentList").ToString) Then
                                 dtAttachmentList.Rows(i)("Include") = 1
@@ -602,7 +602,7 @@ Partial Public Class frmAddIn192
                 Else
 
                     For i = 0 To dtAttachmentList.Rows.Count - 1
-                        For Each de As DictionaryEntry In hash
+                        For Each de As DictionaryEntry In hash_order
 
                             If de.Value.ToString() = AttFileValidation(dtAttachmentList.Rows(i)("AttachmentList").ToString) Then
                                 dtAttachmentList.Rows(i)("Include") = 1
@@ -614,7 +614,7 @@ Partial Public Class frmAddIn192
             Else
                 For i = 0 To dtAttachmentList.Rows.Count - 1
 
-                    For Each de As DictionaryEntry In hash2
+                    For Each de As DictionaryEntry In hash_titles
 
                         If de.Key.ToString = AttFileValidation(dtAttachmentList.Rows(i)("AttachmentList").ToString) Then
                             dtAttachmentList.Rows(i)("Include") = 1
@@ -626,12 +626,12 @@ Partial Public Class frmAddIn192
 
 
             ' Every name in the order list gets its PDF box ticked.
-            Dim attachUploadOrder() As String = uploadOrder.Split(",")
+            Dim pdfNames() As String = pdfList.Split(",")
 
-            If attachUploadOrder.Length > 0 Then
+            If pdfNames.Length > 0 Then
                 For i = 0 To dtAttachmentList.Rows.Count - 1
-                    For j = 0 To attachUploadOrder.Length - 1
-                        If attachUploadOrder(j) = AttFileValidation(dtAttachmentList.Rows(i)("AttachmentList").ToString) Then
+                    For j = 0 To pdfNames.Length - 1
+                        If pdfNames(j) = AttFileValidation(dtAttachmentList.Rows(i)("AttachmentList").ToString) Then
                             dtAttachmentList.Rows(i)("PDF") = "True"
                         End If
                     Next
