@@ -5,7 +5,7 @@ namespace SampleCustomizedDataGrid
 {
     public class ButtonColumnStyle : DataGridColumnStyle
     {
-        private ButtonColumnEventHandler f;
+        private ButtonColumnEventHandler cellButtonClicked;
         private Bitmap _button;
         private Bitmap _buttonPressed;
         private int _columnNum;
@@ -17,11 +17,11 @@ namespace SampleCustomizedDataGrid
         {
             add
             {
-                this.f += value;
+                this.cellButtonClicked += value;
             }
             remove
             {
-                this.f -= value;
+                this.cellButtonClicked -= value;
             }
         }
 
@@ -168,17 +168,17 @@ namespace SampleCustomizedDataGrid
             {
                 DataGrid grid = this.DataGridTableStyle.DataGrid;
                 DataGrid.HitTestInfo hti = grid.HitTest(new Point(e.X, e.Y));
-                bool flag1 = hti.Column == _columnNum && hti.Row > -1;
+                bool onButtonCell = hti.Column == _columnNum && hti.Row > -1;
                 _pressedRow = -1;
                 Rectangle bounds = new Rectangle(0, 0, 0, 0);
-                if (flag1)
+                if (onButtonCell)
                 {
                     bounds = grid.GetCellBounds(hti.Row, hti.Column);
                     Graphics g = System.Drawing.Graphics.FromHwnd(grid.Handle);
                     DrawButton(g, _button, bounds, hti.Row);
                     g.Dispose();
-                    if (f != null)
-                        f(new ButtonColumnEventArgs(hti.Row, hti.Column));
+                    if (cellButtonClicked != null)
+                        cellButtonClicked(new ButtonColumnEventArgs(hti.Row, hti.Column));
                 }                
             }
             catch
@@ -195,9 +195,9 @@ namespace SampleCustomizedDataGrid
             {
                 DataGrid grid = this.DataGridTableStyle.DataGrid;
                 DataGrid.HitTestInfo hti = grid.HitTest(new Point(e.X, e.Y));
-                bool flag1 = hti.Column == _columnNum && hti.Row > -1;
+                bool onButtonCell = hti.Column == _columnNum && hti.Row > -1;
                 Rectangle bounds = new Rectangle(0, 0, 0, 0);
-                if (flag1)
+                if (onButtonCell)
                 {
                     bounds = grid.GetCellBounds(hti.Row, hti.Column);
                     Graphics g = System.Drawing.Graphics.FromHwnd(grid.Handle);
@@ -218,8 +218,8 @@ namespace SampleCustomizedDataGrid
             {
                 DataGrid grid = this.DataGridTableStyle.DataGrid;
                      DataGrid.HitTestInfo hti = grid.HitTest(new Point(e.X, e.Y));
-                bool flag1 = hti.Column == _columnNum && hti.Row > -1;
-                if (flag1)
+                bool onButtonCell = hti.Column == _columnNum && hti.Row > -1;
+                if (onButtonCell)
                 {//begin if
                     grid.Parent.Cursor = Cursors.Hand;
                 }//end if

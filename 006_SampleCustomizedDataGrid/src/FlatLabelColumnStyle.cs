@@ -207,18 +207,18 @@ namespace SampleCustomizedDataGrid
             else
                 myFont = new Font("Arial", 6);
             NullText = "";
-            string rowStatus = "";
+            string displayText = "";
             try
             {//begin try
                 if (IsDateFormat && str != "")
                 {
-                    rowStatus = Convert.ToDateTime(str).ToString("MM/dd/yyyy");
-                    g.DrawString(rowStatus, myFont, Brushes.Black, Bounds);
+                    displayText = Convert.ToDateTime(str).ToString("MM/dd/yyyy");
+                    g.DrawString(displayText, myFont, Brushes.Black, Bounds);
                 }
                 else if (IsDateTimeFormat && str != "")
                 {
-                    rowStatus = Convert.ToDateTime(str).ToString("MM/dd/yyyy hh:mm tt");
-                    g.DrawString(rowStatus, myFont, Brushes.Black, Bounds);
+                    displayText = Convert.ToDateTime(str).ToString("MM/dd/yyyy hh:mm tt");
+                    g.DrawString(displayText, myFont, Brushes.Black, Bounds);
                 }
                 else if (IsCurrencyFormat && str != "")
                 {
@@ -226,19 +226,19 @@ namespace SampleCustomizedDataGrid
                         str = NullText;
                     else
                     {
-                        rowStatus = String.Format("{0:C}", Convert.ToDouble(str)) + "     ";
-                        g.DrawString(rowStatus, myFont, Brushes.Black, Bounds);
+                        displayText = String.Format("{0:C}", Convert.ToDouble(str)) + "     ";
+                        g.DrawString(displayText, myFont, Brushes.Black, Bounds);
                     }
 
                 }
                 else if (IsRoundFormat && str != "")
                 {
-                    rowStatus = Convert.ToString(Math.Round(Convert.ToDecimal(str), 0));
-                    g.DrawString(rowStatus, myFont, Brushes.Black, Bounds);
+                    displayText = Convert.ToString(Math.Round(Convert.ToDecimal(str), 0));
+                    g.DrawString(displayText, myFont, Brushes.Black, Bounds);
                 }
                 else
                 {
-                    rowStatus = str;
+                    displayText = str;
                 }
                 g.FillRectangle(Brushes.White, Bounds);
                 StringFormat sf = new StringFormat();
@@ -247,14 +247,14 @@ namespace SampleCustomizedDataGrid
 
                 if (VerticallyAlign) sf.LineAlignment = StringAlignment.Center;
 
-                SizeF textSize = g.MeasureString(rowStatus, myFont);
+                SizeF textSize = g.MeasureString(displayText, myFont);
 
                 if (textSize.Width > Bounds.Width && !ShowSymmetric)
                 {
                     textSize = g.MeasureString("...", myFont);
                     Rectangle newbounds = Bounds;
                     newbounds.Width -= Convert.ToInt16(textSize.Width);
-                    g.DrawString(rowStatus, myFont, Brushes.Black, newbounds, sf);
+                    g.DrawString(displayText, myFont, Brushes.Black, newbounds, sf);
                     Rectangle r = new Rectangle();
                     r.X = newbounds.Left + newbounds.Width - 7;
                     r.Y = newbounds.Y;
@@ -267,7 +267,7 @@ namespace SampleCustomizedDataGrid
                     StringFormat sf1 = new StringFormat(StringFormatFlags.MeasureTrailingSpaces);
                     sf1.Alignment = AlignData;
                     if (VerticallyAlign) sf1.LineAlignment = StringAlignment.Center;
-                    g.DrawString(rowStatus, myFont, Brushes.Black, Bounds, sf1);
+                    g.DrawString(displayText, myFont, Brushes.Black, Bounds, sf1);
                 }
                 if (showline)
                 {
@@ -278,9 +278,9 @@ namespace SampleCustomizedDataGrid
                 }
 
             }//end try
-            catch (Exception f)
+            catch (Exception ex)
             {
-                System.Diagnostics.Debug.WriteLine(f.ToString());
+                System.Diagnostics.Debug.WriteLine(ex.ToString());
                 g.FillRectangle(Brushes.White, Bounds);
                 g.DrawString(str, myFont, Brushes.Black, Bounds);
             }
@@ -350,14 +350,14 @@ namespace SampleCustomizedDataGrid
             Rectangle r = new Rectangle(cellBounds.X + 4, cellBounds.Y + 8, this.ControlSize.Width, this.ControlSize.Height);
             return r;
         }
-        private LinkLabel ll;
+        private LinkLabel lnkRunTime;
         private void DataGrid_MouseMove(object sender, MouseEventArgs e)
         {
 
 
             try
             {
-                DataGridTableStyle.DataGrid.Controls.Remove(ll);
+                DataGridTableStyle.DataGrid.Controls.Remove(lnkRunTime);
             }
             catch
             { }
@@ -366,36 +366,36 @@ namespace SampleCustomizedDataGrid
             if (hti.Type == System.Windows.Forms.DataGrid.HitTestType.Cell)
             {
                 Rectangle r = this.DataGridTableStyle.DataGrid.GetCellBounds(hti.Row, hti.Column);
-                ll = new LinkLabel();
-                if (!DataGridTableStyle.DataGrid.Controls.Contains(ll))
+                lnkRunTime = new LinkLabel();
+                if (!DataGridTableStyle.DataGrid.Controls.Contains(lnkRunTime))
                 {
-                    ll.Left = r.X;
-                    ll.Top = r.Y;
-                    ll.Width = r.Width;
-                    ll.Height = r.Height;
-                    ll.Text = DataGridTableStyle.DataGrid[hti.Row, hti.Column].ToString();
-                    ll.MouseDown += new MouseEventHandler(link_MouseDown);
-                    ll.Tag = hti.Row + ";" + hti.Column;
-                    ll.Name = "lnkRunTime";
-                    DataGridTableStyle.DataGrid.Controls.Add(ll);
+                    lnkRunTime.Left = r.X;
+                    lnkRunTime.Top = r.Y;
+                    lnkRunTime.Width = r.Width;
+                    lnkRunTime.Height = r.Height;
+                    lnkRunTime.Text = DataGridTableStyle.DataGrid[hti.Row, hti.Column].ToString();
+                    lnkRunTime.MouseDown += new MouseEventHandler(link_MouseDown);
+                    lnkRunTime.Tag = hti.Row + ";" + hti.Column;
+                    lnkRunTime.Name = "lnkRunTime";
+                    DataGridTableStyle.DataGrid.Controls.Add(lnkRunTime);
                 }
             }
         }
 
         private void link_MouseDown(object sender, MouseEventArgs e)
         {
-            string s;
-            string[] x;
+            string tag;
+            string[] tagParts;
             long rowNum = 0;
             long colNum = 0;
             DataGrid_MouseDown(sender, e);
-            s = ((System.Windows.Forms.LinkLabel)sender).Tag.ToString();
+            tag = ((System.Windows.Forms.LinkLabel)sender).Tag.ToString();
             char[] charSeparators = new char[] { ';' };
-            x = s.Split(charSeparators);
-            rowNum = Convert.ToInt64(x[0]);
-            colNum = Convert.ToInt64(x[1]);
+            tagParts = tag.Split(charSeparators);
+            rowNum = Convert.ToInt64(tagParts[0]);
+            colNum = Convert.ToInt64(tagParts[1]);
             System.Windows.Forms.DataGrid.HitTestInfo hti = DataGridTableStyle.DataGrid.HitTest(e.X, e.Y);
-            DataGridTableStyle.DataGrid.Controls.Remove(ll);
+            DataGridTableStyle.DataGrid.Controls.Remove(lnkRunTime);
             this.DataGridTableStyle.DataGrid.CurrentRowIndex = Convert.ToInt32(rowNum);
         }
     }
