@@ -691,12 +691,12 @@ namespace AlnoNo {
 		public string OutputByteStream {
 			get {
 				IntPtr buffer;
-				int address;
-				buffer = (IntPtr) ToolkitWrapper.APTK_GetOutputFileMemory(m_Toolkit, out address);
-				if (buffer == (IntPtr) 0) {
+				int length;
+				buffer = ToolkitWrapper.APTK_GetOutputFileMemory(m_Toolkit, out length);
+				if (buffer == IntPtr.Zero) {
 					return "";
 				} else {
-					String sRet = Marshal.PtrToStringAnsi(buffer, address);
+					String sRet = Marshal.PtrToStringAnsi(buffer, length);
 					ToolkitWrapper.APTK_FreeMemory(m_Toolkit, buffer);
 					return sRet;
 				}
@@ -1178,13 +1178,13 @@ namespace AlnoNo {
 		public byte[] BinaryImage() {
 			Encoding enc = System.Text.Encoding.Default;
 			IntPtr buffer;
-			int address;
-			buffer = (IntPtr) ToolkitWrapper.APTK_GetOutputFileMemory(m_Toolkit, out address);
-			if (buffer == (IntPtr) 0) {
+			int length;
+			buffer = ToolkitWrapper.APTK_GetOutputFileMemory(m_Toolkit, out length);
+			if (buffer == IntPtr.Zero) {
 				return enc.GetBytes("");
 			} else {
-				byte [] bRet = new byte[address];
-				Marshal.Copy(buffer, bRet, 0, address);
+				byte [] bRet = new byte[length];
+				Marshal.Copy(buffer, bRet, 0, length);
 				ToolkitWrapper.APTK_FreeMemory(m_Toolkit, buffer);
 				return bRet;
 			}
