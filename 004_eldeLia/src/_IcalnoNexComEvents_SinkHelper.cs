@@ -57,21 +57,21 @@ namespace eldeLia
             return;
         }
         
-        public void HostFingerprint(string fingerprint, ref bool @continue)
+        public void HostFingerprint(string fingerprint, ref bool accept)
         {
             if (m_HostFingerprintDelegate != null)
             {
-                m_HostFingerprintDelegate(fingerprint, ref @continue);
+                m_HostFingerprintDelegate(fingerprint, ref accept);
                 return;
             }
             return;
         }
 
-        public void HostCertificate(ICertificate Certificate, int certLen, string fingerprint, ref bool @continue)
+        public void HostCertificate(ICertificate Certificate, int errorCode, string errorText, ref bool accept)
         {
             if (m_HostCertificateDelegate != null)
             {
-                m_HostCertificateDelegate(Certificate, certLen, fingerprint, ref @continue);
+                m_HostCertificateDelegate(Certificate, errorCode, errorText, ref accept);
                 return;
             }
             return;
@@ -107,11 +107,11 @@ namespace eldeLia
             return;
         }
 
-        public void Attributes(int sizeLo, int sizeHi, int existing, int attrib, DateTime timeModified, DateTime timeCreated)
+        public void Attributes(int size, int uid, int gid, int permissions, DateTime accessTime, DateTime modificationTime)
         {
             if (m_AttributesDelegate != null)
             {
-                m_AttributesDelegate(sizeLo, sizeHi, existing, attrib, timeModified, timeCreated);
+                m_AttributesDelegate(size, uid, gid, permissions, accessTime, modificationTime);
                 return;
             }
             return;
@@ -127,11 +127,11 @@ namespace eldeLia
             return;
         }
 
-        public void FTPReply(string proto, short code, string message)
+        public void FTPReply(string command, short code, string replyText)
         {
             if (m_FTPReplyDelegate != null)
             {
-                m_FTPReplyDelegate(proto, code, message);
+                m_FTPReplyDelegate(command, code, replyText);
                 return;
             }
             return;
@@ -157,21 +157,21 @@ namespace eldeLia
             return;
         }
 
-        public void LoopItem(ref string fullPath, ref string leaf, DirItemTypes type, ref bool cancel)
+        public void LoopItem(ref string localFile, ref string remoteFile, DirItemTypes type, ref bool skip)
         {
             if (m_LoopItemDelegate != null)
             {
-                m_LoopItemDelegate(ref fullPath, ref leaf, type, ref cancel);
+                m_LoopItemDelegate(ref localFile, ref remoteFile, type, ref skip);
                 return;
             }
             return;
         }
 
-        public void LoopError(string fullPath, string leaf, DirItemTypes type, ref int status, string errMsg)
+        public void LoopError(string localFile, string remoteFile, DirItemTypes type, ref int errorCode, string errorText)
         {
             if (m_LoopErrorDelegate != null)
             {
-                m_LoopErrorDelegate(fullPath, leaf, type, ref status, errMsg);
+                m_LoopErrorDelegate(localFile, remoteFile, type, ref errorCode, errorText);
                 return;
             }
             return;
@@ -186,11 +186,11 @@ namespace eldeLia
             }
             return;
         }
-        public void Attributes64(int sizeLo, int sizeHi, int existing, int attrib, int unixAttrib, DateTime timeModified, DateTime timeCreated)
+        public void Attributes64(int sizeLo, int sizeHi, int uid, int gid, int permissions, DateTime accessTime, DateTime modificationTime)
         {
             if (m_Attributes64Delegate != null)
             {
-                m_Attributes64Delegate(sizeLo, sizeHi, existing, attrib, unixAttrib, timeModified, timeCreated);
+                m_Attributes64Delegate(sizeLo, sizeHi, uid, gid, permissions, accessTime, modificationTime);
                 return;
             }
             return;
