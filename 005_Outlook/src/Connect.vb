@@ -135,9 +135,9 @@ Partial Public Class Connect
     End Sub
 
     Sub AppExit(ByVal sender As Object, ByVal e As System.EventArgs)
-        ' Runs OnDisconnection only if it has not run yet. 0 is passed as the disconnect mode.
+        ' Runs OnDisconnection only if it has not run yet, as a host shutdown.
         If flagOnDisconnect = False Then
-            OnDisconnection(0, Nothing)
+            OnDisconnection(ext_DisconnectMode.ext_dm_HostShutdown, Nothing)
 
         End If
     End Sub
@@ -219,7 +219,7 @@ Partial Public Class Connect
         ' switch sets count to 0, so the first selection change after it always disables both
         ' buttons and sets count to 1. Only a later change with one or more items selected
         ' enables them again.
-        If CType(applicationObject.ActiveExplorer, Microsoft.Office.Interop.Outlook._Explorer).Selection.Count > 0 AndAlso count <> 0 Then
+        If applicationObject.ActiveExplorer.Selection.Count > 0 AndAlso count <> 0 Then
             buttonOne.Enabled = True
             btnViewQueue.Enabled = True
         Else

@@ -30,14 +30,14 @@ Partial Public Class frmAddIn
             Helper.WriteLog("Entered in CheckForBundleableDisallowAttachment" & vbCrLf, "")
             If web Is Nothing Then
                 web = New Outlook.Outlookservice.OutlookWebServices
-                web.Url = Convert.ToString(Helper.GetConfigValueFromKey("WebServiceURL"))
+                web.Url = Helper.GetConfigValueFromKey("WebServiceURL")
             End If
             Select Case intType
                 Case 1
                     'Get Bundleable Attachment Types from webservice and then check with the given value
                     Helper.WriteLog("Web service URL - " & web.Url, "")
                     strTypes = web.GetBundlableAttachmentTypes()
-                    Helper.WriteLog("Type - " & Convert.ToString(strTypes) & vbCrLf, "")
+                    Helper.WriteLog("Type - " & strTypes & vbCrLf, "")
                     arrTypes = GetTypes(strTypes)
                     ' A null type list skips the check, so nothing is flagged for this case.
                     If Not arrTypes Is Nothing Then
@@ -79,7 +79,7 @@ Partial Public Class frmAddIn
                     'Case of DisAllowAttachmentTypes and BundlableAttachmentTypes
                     Helper.WriteLog("Web service URL - " & web.Url, "")
                     strTypes = web.GetDisAllowAttachmentTypes()
-                    Helper.WriteLog("Type - " & Convert.ToString(strTypes) & vbCrLf, "")
+                    Helper.WriteLog("Type - " & strTypes & vbCrLf, "")
                     arrTypes = GetTypes(strTypes)
                     If Not arrTypes Is Nothing Then
 
@@ -113,7 +113,7 @@ Partial Public Class frmAddIn
                         MessageBox.Show("Following are the attachments which are not allowed to be uploaded, please uncheck them." & vbCrLf & strAttachmentList, "Error", MessageBoxButtons.OK)
                     Else
                         strTypes = web.GetBundlableAttachmentTypes()
-                        Helper.WriteLog("Type - " & Convert.ToString(strTypes) & vbCrLf, "")
+                        Helper.WriteLog("Type - " & strTypes & vbCrLf, "")
                         arrTypes = GetTypes(strTypes)
                         If Not arrTypes Is Nothing Then
                             Dim i As Integer
@@ -150,7 +150,7 @@ Partial Public Class frmAddIn
             End Select
 
         Catch ex As Exception
-            Helper.WriteLog("Error in CheckForBundleableDisallowAttachment - " & Convert.ToString(ex.Message), "")
+            Helper.WriteLog("Error in CheckForBundleableDisallowAttachment - " & ex.Message, "")
             blnReturn = True
         End Try
         Return blnReturn
@@ -191,7 +191,7 @@ Partial Public Class frmAddIn
             If Not objFTP Is Nothing Then
                 ' A previous client is disconnected and disposed first, so handlers on the old
                 ' instance stop firing for this upload.
-                If objFTP.State <> 0 Then
+                If objFTP.State <> States.Disconnected Then
                     objFTP.Disconnect()
                 End If
                 objFTP.Dispose()
@@ -206,7 +206,7 @@ Partial Public Class frmAddIn
             ' ones are used as they are.
             If Helper.FTPHost = "" AndAlso Helper.FTPUserId = "" AndAlso Helper.FTPPassword = "" AndAlso Helper.FTPLicenceKey = "" Then
                 web = New Outlook.Outlookservice.OutlookWebServices
-                web.Url = Convert.ToString(Helper.GetConfigValueFromKey("WebServiceURL"))
+                web.Url = Helper.GetConfigValueFromKey("WebServiceURL")
                 web.Proxy = Helper.proxyObject ' Changed for proxy change
                 dsFTPSettings = web.GetFTPConnectionSettings(Helper.Username, Helper.Password)
                 If Not dsFTPSettings Is Nothing Then
@@ -435,7 +435,7 @@ Partial Public Class frmAddIn
         ' Cleared on every completed command, whatever its result.
         flag = False
         Try
-            If Args.Error <> 0 Then
+            If Args.Error <> ErrorCodes.Ok Then
                 Helper.WriteLog(" Error during FTP Upload: " & Args.Description & " " & Now, "")
                 CallUpdateStatus("Error during FTP Upload " & Args.Description, Color.Red)
             End If
@@ -537,7 +537,7 @@ Partial Public Class frmAddIn
                     name = Items(itemIndex).Name
                     ' Only items of Type 0 are collected and matched against the account folder
                     ' name.
-                    If (Items(itemIndex).Type = 0) Then
+                    If (Items(itemIndex).Type = DirItemTypes.Directory) Then
                         arrDirectories.Add(Items(itemIndex).Name)
                         If (Items(itemIndex).Name = ClientFolder) Then
                             ClientFolderFound = True

@@ -124,7 +124,7 @@ Partial Public Class frmAddIn
 
             Dim strIncludeEmailBodyIDs As String
             web = New Outlook.Outlookservice.OutlookWebServices
-            web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+            web.Url = GetConfigValueFromKey("WebServiceURL")
             web.Proxy = proxyObject
 
             ' The service returns a comma-separated ID list. "0" or an empty string means the

@@ -43,7 +43,7 @@ Partial Public Class frmAddIn
             Dim ds As New DataSet()
             web = New Outlookservice.OutlookWebServices()
             ' The service URL is read from the configuration on every search.
-            web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+            web.Url = GetConfigValueFromKey("WebServiceURL")
             web.Proxy = proxyObject
             ' The option text must match one of these two strings exactly. Any other text leaves
             ' the DataSet empty, which falls through to the no-match branch with no message.

@@ -602,7 +602,7 @@ Partial Public Class frmAddIn
             Application.DoEvents()
             Dim ds As New DataSet
             web = New Outlookservice.OutlookWebServices
-            web.Url = Convert.ToString(Helper.GetConfigValueFromKey("WebServiceURL"))
+            web.Url = Helper.GetConfigValueFromKey("WebServiceURL")
             web.Proxy = Helper.proxyObject
             ToolStripStatusLabel1.ForeColor = Color.Black
             ToolStripStatusLabel1.Text = "Refreshing Claim/File List"

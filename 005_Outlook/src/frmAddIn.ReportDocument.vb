@@ -19,7 +19,7 @@ Partial Public Class frmAddIn
             Dim dv As DataView
             Dim strXPath As String = ""
             web = New Outlookservice.OutlookWebServices
-            web.Url = Convert.ToString(Helper.GetConfigValueFromKey("WebServiceURL"))
+            web.Url = Helper.GetConfigValueFromKey("WebServiceURL")
             web.Proxy = Helper.proxyObject
             'Service call to get File#/Claim# List
             If cmbOptions.Text = "File#" Then

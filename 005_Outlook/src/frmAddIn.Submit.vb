@@ -8,7 +8,7 @@ Partial Public Class frmAddIn
         ' Control.MousePosition is in screen pixels, not grid coordinates, so the 344 threshold
         ' depends on where the form sits on screen. Only column 0 (the Report tick) and column 2
         ' (open attachment) react to a double-click.
-        If dgAttachments.CurrentCell.ColumnNumber = 0 And CInt(Control.MousePosition.Y) > 344 Then
+        If dgAttachments.CurrentCell.ColumnNumber = 0 And Control.MousePosition.Y > 344 Then
             ' For rows already marked as a report, the pending edit in column 0 is aborted
             ' (shouldAbort = True), so the tick cannot be changed by double-clicking.
             If dtAttachmentList.Rows(dgAttachments.CurrentRowIndex).Item("Report") = "Y" Then
@@ -16,7 +16,7 @@ Partial Public Class frmAddIn
             End If
         End If
 
-        If dgAttachments.CurrentCell.ColumnNumber = 2 And CInt(Control.MousePosition.Y) > 344 Then
+        If dgAttachments.CurrentCell.ColumnNumber = 2 And Control.MousePosition.Y > 344 Then
             If dtAttachmentList.Rows.Count > 0 Then
                 Dim dtPath As String
                 Try
@@ -580,7 +580,7 @@ Partial Public Class frmAddIn
             Application.DoEvents()
             Dim dt As New DataTable
             web = New Outlookservice.OutlookWebServices
-            web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+            web.Url = GetConfigValueFromKey("WebServiceURL")
             web.Proxy = proxyObject
 
             ToolStripStatusLabel1.ForeColor = Color.Black

@@ -25,7 +25,7 @@ Partial Public Class frmAddIn
             Helper.SecurityManager1.DisableCDOWarnings = True
             Me.web = New Outlookservice.OutlookWebServices
 
-            Me.web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+            Me.web.Url = GetConfigValueFromKey("WebServiceURL")
 
             Me.web.Proxy = Helper.proxyObject
             WriteLog("Connection to the webservice successful. " & Now)
@@ -200,11 +200,11 @@ Partial Public Class frmAddIn
         Try
 
             web = New Outlookservice.OutlookWebServices
-            web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+            web.Url = GetConfigValueFromKey("WebServiceURL")
             web.Proxy = Helper.proxyObject
 
             Dim drEntryid As DataRow = dtEntryId.NewRow
-            drEntryid(0) = Convert.ToString(OutputDirPath)
+            drEntryid(0) = OutputDirPath
             dtEntryId.Rows.Add(drEntryid)
             ds.Tables.Add(dtEntryId)
             If UploadCompleted Then

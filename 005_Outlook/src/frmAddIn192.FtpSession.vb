@@ -29,7 +29,7 @@ Partial Public Class frmAddIn192
             Helper.WriteLog("Entered in CheckForBundleableDisallowAttachment" & vbNewLine, "")
             If web Is Nothing Then
                 web = New Outlookservice.OutlookWebServices
-                web.Url = Convert.ToString(Helper.GetConfigValueFromKey("WebServiceURL"))
+                web.Url = Helper.GetConfigValueFromKey("WebServiceURL")
             End If
             Select Case intType
                 Case 1
@@ -200,7 +200,7 @@ Partial Public Class frmAddIn192
             ' another request.
             If Helper.FTPHost = "" AndAlso Helper.FTPUserId = "" AndAlso Helper.FTPPassword = "" AndAlso Helper.FTPLicenceKey = "" Then
                 web = New Outlookservice.OutlookWebServices
-                web.Url = Convert.ToString(Helper.GetConfigValueFromKey("WebServiceURL"))
+                web.Url = Helper.GetConfigValueFromKey("WebServiceURL")
                 web.Proxy = Helper.proxyObject
                 dsFTPSettings = web.GetFTPConnectionSettings(Helper.Username, Helper.Password)
                 ' If the service returns no table or no rows, the FTP fields stay unset. The check
@@ -403,7 +403,7 @@ Partial Public Class frmAddIn192
         flag = False
         Try
             ' A failed operation is logged and shown, but the step machine below still advances.
-            If Not Args.[Error] = 0 Then
+            If Not Args.[Error] = ErrorCodes.Ok Then
                 Helper.WriteLog(" Error during FTP Upload: " & Args.[Description] & " " & Now, "")
                 CallUpdateStatus("Error during FTP Upload " & Args.[Description], Color.Red)
             End If

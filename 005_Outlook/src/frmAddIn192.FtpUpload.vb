@@ -140,7 +140,7 @@ Partial Public Class frmAddIn192
                         strFTPAttachmentName = strFTPAttachmentPath & "/" & strAttFilePath
                         ' The image is taken from the message's attachments by its name as held in
                         ' EmailImagesBK.
-                        CType(Mailitem, Microsoft.Office.Interop.Outlook._MailItem).Attachments.Item(EmailImagesBK(0).ToString).SaveAsFile(strAttachmentName)
+                        Mailitem.Attachments.Item(EmailImagesBK(0).ToString).SaveAsFile(strAttachmentName)
                         UpdateMsg = "PutFile(): " & strAttachmentName
                         objFTP.PutFile(strAttachmentName, strFTPAttachmentName)
                         WriteLog("Embedded image " & EmailImagesBK(0).ToString & " uploaded to FTP with filename " & strAttFilePath, "")
@@ -180,7 +180,7 @@ Partial Public Class frmAddIn192
                         ' "\Attachments".
                         strFTPAttachmentPath = strFTPAttachmentPath.Replace("\Attachments", "")
                         strFTPAttachmentName = strFTPAttachmentPath & "/" & strAttFilePath
-                        CType(Mailitem, Microsoft.Office.Interop.Outlook._MailItem).Attachments.Item(EmailImagesBK(0).ToString).SaveAsFile(strAttachmentName)
+                        Mailitem.Attachments.Item(EmailImagesBK(0).ToString).SaveAsFile(strAttachmentName)
                         UpdateMsg = "PutFile(): " & strAttachmentName
                         objFTP.PutFile(strAttachmentName, strFTPAttachmentName)
                         WriteLog("Embedded image " & EmailImagesBK(0).ToString & " uploaded to FTP with filename " & strAttFilePath, "")
@@ -234,7 +234,7 @@ Partial Public Class frmAddIn192
                                     If Mailitem.Attachments.Item(dtAttachmentList.Rows(I).Item("Mailindex").ToString) Is Nothing Then
                                         WriteLog("Mailitem.Attachments.Item(" & dtAttachmentList.Rows(I).Item("AttachmentList").ToString & ") is nothing.", "")
                                     Else
-                                        CType(Mailitem, Microsoft.Office.Interop.Outlook._MailItem).Attachments.Item(dtAttachmentList.Rows(I).Item("Mailindex").ToString).SaveAsFile(strAttachmentName)
+                                        Mailitem.Attachments.Item(dtAttachmentList.Rows(I).Item("Mailindex").ToString).SaveAsFile(strAttachmentName)
                                         WriteLog("Mailitem attachment saved sucessfully:" & strAttachmentName, "")
                                     End If
                                 Else
@@ -242,7 +242,7 @@ Partial Public Class frmAddIn192
                                     If ReportItem Is Nothing Then WriteLog("ReportItem is nothing.", "")
                                     If ReportItem.Attachments Is Nothing Then WriteLog("ReportItem.Attachments is nothing.", "")
                                     If ReportItem.Attachments.Item(I + 1) Is Nothing Then WriteLog("ReportItem.Attachments.Item is nothing.", "")
-                                    CType(ReportItem, Microsoft.Office.Interop.Outlook._ReportItem).Attachments.Item(dtAttachmentList.Rows(I).Item("Mailindex").ToString).SaveAsFile(strAttachmentName)
+                                    ReportItem.Attachments.Item(dtAttachmentList.Rows(I).Item("Mailindex").ToString).SaveAsFile(strAttachmentName)
                                     WriteLog("Mailitem attachment saved sucessfully:" & strAttachmentName, "")
                                 End If
                             End If
@@ -288,7 +288,7 @@ Partial Public Class frmAddIn192
                                     If Mailitem.Attachments.Item(dtAttachmentList.Rows(I).Item("Mailindex").ToString) Is Nothing Then
                                         WriteLog("Mailitem.Attachments.Item(" & dtAttachmentList.Rows(I).Item("AttachmentList").ToString & ") is nothing.", "")
                                     Else
-                                        CType(Mailitem, Microsoft.Office.Interop.Outlook._MailItem).Attachments.Item(dtAttachmentList.Rows(I).Item("Mailindex").ToString).SaveAsFile(strAttachmentName)
+                                        Mailitem.Attachments.Item(dtAttachmentList.Rows(I).Item("Mailindex").ToString).SaveAsFile(strAttachmentName)
                                         WriteLog("Mailitem attachment saved sucessfully:" & strAttachmentName, "")
                                     End If
                                 Else
@@ -296,7 +296,7 @@ Partial Public Class frmAddIn192
                                     If ReportItem Is Nothing Then WriteLog("ReportItem is nothing.", "")
                                     If ReportItem.Attachments Is Nothing Then WriteLog("ReportItem.Attachments is nothing.", "")
                                     If ReportItem.Attachments.Item(I + 1) Is Nothing Then WriteLog("ReportItem.Attachments.Item is nothing.", "")
-                                    CType(ReportItem, Microsoft.Office.Interop.Outlook._ReportItem).Attachments.Item(dtAttachmentList.Rows(I).Item("Mailindex").ToString).SaveAsFile(strAttachmentName)
+                                    ReportItem.Attachments.Item(dtAttachmentList.Rows(I).Item("Mailindex").ToString).SaveAsFile(strAttachmentName)
                                     WriteLog("Mailitem attachment saved sucessfully:" & strAttachmentName, "")
                                 End If
                             End If

@@ -49,7 +49,7 @@ Partial Public Class frmAddIn192
             web = New Outlookservice.OutlookWebServices
             ' The service URL is read from configuration on every search, so a changed setting
             ' takes effect on the next search.
-            web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+            web.Url = GetConfigValueFromKey("WebServiceURL")
             web.Proxy = Helper.proxyObject
             ' These texts must match the combo items exactly. The service is given its own field
             ' label rather than the combo text.

@@ -560,7 +560,7 @@ Partial Public Class frmAddIn192
             Application.DoEvents()
             Dim FileClaimList As New DataSet
             web = New Outlookservice.OutlookWebServices
-            web.Url = Convert.ToString(Helper.GetConfigValueFromKey("WebServiceURL"))
+            web.Url = Helper.GetConfigValueFromKey("WebServiceURL")
             web.Proxy = Helper.proxyObject
 
             ToolStripStatusLabel1.ForeColor = Drawing.Color.Black

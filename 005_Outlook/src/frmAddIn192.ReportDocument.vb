@@ -19,7 +19,7 @@ Partial Public Class frmAddIn192
             Dim dv As DataView
             Dim strXMLData As String = ""
             web = New Outlookservice.OutlookWebServices()
-            web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+            web.Url = GetConfigValueFromKey("WebServiceURL")
             web.Proxy = proxyObject
             ' Only "File#" and "Claim#" trigger a lookup. The Boolean argument is False for a file
             ' number and True for a claim number. Any other option leaves ds with no tables, which

@@ -553,7 +553,7 @@ ByVal e As System.EventArgs) Handles BtnGetEnsuredName.Click
             web = New Outlookservice.OutlookWebServices
 
 
-            web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+            web.Url = GetConfigValueFromKey("WebServiceURL")
             web.Proxy = proxyObject
 
             ToolStripStatusLabel1.ForeColor = Color.Black

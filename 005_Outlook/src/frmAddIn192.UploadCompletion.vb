@@ -22,7 +22,7 @@ Partial Public Class frmAddIn192
 
 
             web = New Outlookservice.OutlookWebServices()
-            web.Url = Convert.ToString(Helper.GetConfigValueFromKey("WebServiceURL"))
+            web.Url = Helper.GetConfigValueFromKey("WebServiceURL")
             web.Proxy = Helper.proxyObject
 
 
@@ -52,13 +52,13 @@ Partial Public Class frmAddIn192
             ' For mail items, attachments referenced from the HTML body as "cid:" plus their file
             ' name are inline and are not counted. For report items, every attachment counts.
             If (IsMailItem) Then
-                For Each atter As Microsoft.Office.Interop.Outlook.Attachment In DirectCast(Mailitem, Microsoft.Office.Interop.Outlook._MailItem).Attachments
-                    If Not DirectCast(Mailitem, Microsoft.Office.Interop.Outlook._MailItem).HTMLBody.Contains("cid:" & atter.FileName) Then
+                For Each atter As Microsoft.Office.Interop.Outlook.Attachment In Mailitem.Attachments
+                    If Not Mailitem.HTMLBody.Contains("cid:" & atter.FileName) Then
                         AttachmentCount += 1
                     End If
                 Next
             Else
-                AttachmentCount = DirectCast(ReportItem, Microsoft.Office.Interop.Outlook._ReportItem).Attachments.Count
+                AttachmentCount = ReportItem.Attachments.Count
             End If
             ' The web service takes this flag as a string, so a missing value is sent as "False".
             If SelectedReportFileChecked Is Nothing Then
@@ -241,12 +241,12 @@ Partial Public Class frmAddIn192
     Private Sub CompleteUpload(ByVal OutputDirPath As String)
         Try
             web = New Outlookservice.OutlookWebServices()
-            web.Url = Convert.ToString(Helper.GetConfigValueFromKey("WebServiceURL"))
+            web.Url = Helper.GetConfigValueFromKey("WebServiceURL")
             web.Proxy = Helper.proxyObject
 
 
             Dim dRow As DataRow = dtEntryId.NewRow
-            dRow(0) = Convert.ToString(OutputDirPath)
+            dRow(0) = OutputDirPath
             dtEntryId.Rows.Add(dRow)
             ' Tables.Add throws if dtEntryId already belongs to a DataSet. Each call also appends
             ' another row to dtEntryId.

@@ -226,7 +226,7 @@ Public Class frmLogin
             Helper.WriteLog("Connecting to the web serivce for user validation..." & Now(), "")
 
             web = New Outlookservice.OutlookWebServices
-            web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+            web.Url = GetConfigValueFromKey("WebServiceURL")
             web.Proxy = Helper.proxyObject
 
             Helper.WriteLog("Validating User..." & Now(), "")
@@ -358,7 +358,7 @@ Public Class frmLogin
         Try
 
             web = New Outlookservice.OutlookWebServices
-            web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+            web.Url = GetConfigValueFromKey("WebServiceURL")
             web.Proxy = Helper.proxyObject
             web = Nothing
 

@@ -218,7 +218,7 @@ Public Class frmLogin192
         Try
             Helper.WriteLog("Connecting to the web serivce for user validation..." + Now(), "")
             web = New OutlookWebServices()
-            web.Url = Convert.ToString(Helper.GetConfigValueFromKey("WebServiceURL"))
+            web.Url = Helper.GetConfigValueFromKey("WebServiceURL")
             web.Proxy = Helper.proxyObject
             Helper.WriteLog("Validating User..." + Now(), "")
             ' The update date comes from the first row of the update details. An empty table
@@ -361,7 +361,7 @@ Public Class frmLogin192
     Private Sub SetWebservceUrl()
         Try
             web = New OutlookWebServices()
-            web.Url = Convert.ToString(Helper.GetConfigValueFromKey("WebServiceURL"))
+            web.Url = Helper.GetConfigValueFromKey("WebServiceURL")
             web.Proxy = Helper.proxyObject
             web = Nothing
 

@@ -143,7 +143,7 @@ Public Class frmQueue
             strQueueFilePath = Dirpath & "\" & Username & "Queue.xml"
             Me.IsValdevan = True
             web = New Outlook.Outlookservice.OutlookWebServices()
-            web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+            web.Url = GetConfigValueFromKey("WebServiceURL")
             web.Proxy = proxyObject
 
             ' Fetched before the queue is loaded, because LoadGrid's columns depend on IsValdevan.
@@ -839,7 +839,7 @@ Public Class frmQueue
             ' are then cached in those shared values and reused on later reconnects.
             If FTPHost = "" AndAlso FTPUserId = "" AndAlso FTPPassword = "" AndAlso FTPLicenceKey = "" Then
                 web = New Outlookservice.OutlookWebServices
-                web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+                web.Url = GetConfigValueFromKey("WebServiceURL")
                 web.Proxy = proxyObject
                 dsFTPSettings = web.GetFTPConnectionSettings(Username, Password)
 
@@ -1112,7 +1112,7 @@ Public Class frmQueue
                     objFTP = Nothing
                     ds.Tables.Add(dtEntryId)
                     web = New Outlook.Outlookservice.OutlookWebServices()
-                    web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+                    web.Url = GetConfigValueFromKey("WebServiceURL")
                     web.Proxy = proxyObject
                     If (web.DeleteSourceDirectories(ds)) Then
                         WriteLog("Directory Deletion completed." & Now)
@@ -1415,7 +1415,7 @@ Public Class frmQueue
                     objFTP = Nothing
                     ds.Tables.Add(dtEntryId)
                     web = New Outlook.Outlookservice.OutlookWebServices()
-                    web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+                    web.Url = GetConfigValueFromKey("WebServiceURL")
                     web.Proxy = proxyObject
 
                     ' Remote source folders are deleted only when the report call succeeded. A
@@ -1538,7 +1538,7 @@ Public Class frmQueue
     Private Sub UploadToWebService()
         Try
             web = New Outlook.Outlookservice.OutlookWebServices()
-            web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+            web.Url = GetConfigValueFromKey("WebServiceURL")
             web.Proxy = proxyObject
             CallUpdateStatus("Connection to the webservice successfull. ", Color.Black)
             ' Uses the same first-backslash stripping as dtEntryId, so the service receives

@@ -146,7 +146,7 @@ Public Class frmQueue192
             path = Dirpath & "\" & Username & "Queue.xml"
             IsValdevan = True
             web = New Outlookservice.OutlookWebServices
-            web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+            web.Url = GetConfigValueFromKey("WebServiceURL")
             web.Proxy = proxyObject
             Dim temp As String
             temp = web.GetValdevanIDs
@@ -833,7 +833,7 @@ Public Class frmQueue192
             ' The FTPDirectoryExists probe expects failures, so its errors are not logged.
             ' "Already exists" errors are ignored for every operation.
             If UpdateMsg <> "FTPDirectoryExists" Then
-                If Args.Error <> 0 Then
+                If Args.Error <> WeOnlyDo.Client.ErrorCodes.Ok Then
                     If Not Args.Description.Contains("Cannot create a file when that file already exists") Then ' Checks whether file already exists or not
                         WriteLog("Error during FTP operation " & UpdateMsg & " Error: " & Args.Description & " " & Now, "")
                         CallUpdateStatus("Error during FTP operation " & UpdateMsg, Color.Red)
@@ -942,7 +942,7 @@ Public Class frmQueue192
             If FTPHost = "" AndAlso FTPUserId = "" AndAlso _
                        FTPPassword = "" AndAlso FTPLicenceKey = "" Then
                 web = New Outlookservice.OutlookWebServices
-                web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+                web.Url = GetConfigValueFromKey("WebServiceURL")
                 web.Proxy = proxyObject
                 dsFTPSettings = web.GetFTPConnectionSettings(Username, Password)
                 If (Not dsFTPSettings Is Nothing AndAlso dsFTPSettings.Tables.Count > 0 AndAlso dsFTPSettings.Tables(0).Rows.Count > 0) Then
@@ -1236,7 +1236,7 @@ Public Class frmQueue192
                     objFTP = Nothing
                     ds.Tables.Add(dtEntryId)
                     web = New Outlookservice.OutlookWebServices
-                    web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+                    web.Url = GetConfigValueFromKey("WebServiceURL")
                     web.Proxy = proxyObject
                     If web.DeleteSourceDirectories(ds) Then
                         WriteLog("Directory Deletion completed." & Now, "")
@@ -1547,7 +1547,7 @@ Public Class frmQueue192
                     objFTP = Nothing
                     ds.Tables.Add(dtEntryId)
                     web = New Outlookservice.OutlookWebServices
-                    web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+                    web.Url = GetConfigValueFromKey("WebServiceURL")
                     web.Proxy = proxyObject
                     ' Server-side source folders are cleaned up only when the report call
                     ' succeeded.
@@ -1679,7 +1679,7 @@ Public Class frmQueue192
     Private Sub UploadToWebService()
         Try
             web = New Outlookservice.OutlookWebServices
-            web.Url = Convert.ToString(GetConfigValueFromKey("WebServiceURL"))
+            web.Url = GetConfigValueFromKey("WebServiceURL")
             web.Proxy = proxyObject
             CallUpdateStatus("Connection to the webservice successfull. ", Color.Black)
             ' Drops everything up to the first backslash. For example,
