@@ -7,12 +7,12 @@ Partial Public Class Connect
     ''' </summary>
     Private Sub AddMenuBar()
         menuBar = explorer.CommandBars("Standard")
-        buttonOne = menuBar.Controls.Add(Type:=MsoControlType.msoControlButton, Temporary:=True)
-        buttonOne.Caption = "Upload"
-        buttonOne.Style = MsoButtonStyle.msoButtonCaption
-        buttonOne.Tag = menuTag
-        buttonOne.Enabled = False
-        AddHandler buttonOne.Click, AddressOf ButtonOne_Click
+        btnUpload = menuBar.Controls.Add(Type:=MsoControlType.msoControlButton, Temporary:=True)
+        btnUpload.Caption = "Upload"
+        btnUpload.Style = MsoButtonStyle.msoButtonCaption
+        btnUpload.Tag = menuTag
+        btnUpload.Enabled = False
+        AddHandler btnUpload.Click, AddressOf btnUpload_Click
         btnViewQueue = menuBar.Controls.Add(Type:=MsoControlType.msoControlButton, Temporary:=True)
         btnViewQueue.Caption = "View Queue"
         btnViewQueue.Style = MsoButtonStyle.msoButtonCaption

@@ -48,7 +48,7 @@ Partial Public Class Connect
     End Property
     Dim menuBar As CommandBar
     Dim newMenuBar As CommandBarPopup
-    Dim buttonOne As CommandBarButton
+    Dim btnUpload As CommandBarButton
     Dim btnViewQueue As CommandBarButton
     Dim menuTag As String = "A unique tag"
     Dim menuViewQueueTag As String = "View Queue"
@@ -153,7 +153,7 @@ Partial Public Class Connect
             btnViewQueue.Delete(True)
         End If
     End Sub
-    Public Sub ButtonOne_Click(ByVal buttonControl As CommandBarButton, ByRef Cancel As Boolean)
+    Public Sub btnUpload_Click(ByVal buttonControl As CommandBarButton, ByRef Cancel As Boolean)
         ' Login is shown only when both values are empty. If just one is empty, the form
         ' checks below run instead.
         If Helper.Username = "" AndAlso Helper.Password = "" Then
@@ -220,11 +220,11 @@ Partial Public Class Connect
         ' buttons and sets count to 1. Only a later change with one or more items selected
         ' enables them again.
         If applicationObject.ActiveExplorer.Selection.Count > 0 AndAlso count <> 0 Then
-            buttonOne.Enabled = True
+            btnUpload.Enabled = True
             btnViewQueue.Enabled = True
         Else
             count = 1
-            buttonOne.Enabled = False
+            btnUpload.Enabled = False
             btnViewQueue.Enabled = False
         End If
     End Sub

@@ -33,7 +33,7 @@ Partial Public Class frmAddIn
         End Property
     End Class
     Private Delegate Sub DlgUploadToWebService()
-    Public Delegate Sub GetDataFromNameListForm(ByVal str1 As String, ByVal str2 As String, ByVal str3 As String)
+    Public Delegate Sub GetDataFromNameListForm(ByVal fileNo As String, ByVal insuredName As String, ByVal claimantName As String)
     Private Delegate Sub dlgUpdate_UI(ByVal str As String, ByVal color As Color)
     Public Delegate Sub ViewQueueFromAddinForm(ByVal flag As Boolean)
     Private Sub GetMatches()
@@ -94,13 +94,13 @@ Partial Public Class frmAddIn
     ''' item1 goes into the file box, which is then locked, and item2 and item3 fill the insured and
     ''' claimant labels.
     ''' </summary>
-    Private Sub CallbackFn(ByVal item1 As String, ByVal item2 As String, ByVal item3 As String)
+    Private Sub CallbackFn(ByVal fileNo As String, ByVal insuredName As String, ByVal claimantName As String)
 
         cmbOptions.SelectedIndex = 0
         BtnGetEnsuredName.Text = "Confirm Insured/Claimant"
-        txtFile.Text = item1
-        lblInsuredName.Text = item2
-        lblClaimantName.Text = item3
+        txtFile.Text = fileNo
+        lblInsuredName.Text = insuredName
+        lblClaimantName.Text = claimantName
         txtFile.ReadOnly = True
         BtnGetEnsuredName.Enabled = False
         btnAddToQueue.Enabled = True

@@ -90,17 +90,17 @@ Partial Public Class frmAddIn192
         End Try
     End Sub
 
-    Delegate Sub GetDataFromNameListForm(ByVal str1 As String, ByVal str2 As String, ByVal str3 As String)
+    Delegate Sub GetDataFromNameListForm(ByVal fileNo As String, ByVal insuredName As String, ByVal claimantName As String)
     ''' <summary>
     ''' Puts the form into confirm mode with the chosen file. The button caption set here is what
     ''' txtFile_KeyUp checks to decide between confirming and searching again.
     ''' </summary>
-    Private Sub CallbackFn(ByVal item1 As String, ByVal item2 As String, ByVal item3 As String)
+    Private Sub CallbackFn(ByVal fileNo As String, ByVal insuredName As String, ByVal claimantName As String)
         cmbOptions.SelectedIndex = 0
         BtnGetEnsuredName.Text = "Confirm Insured/Claimant"
-        txtFile.Text = item1
-        lblInsuredName.Text = item2
-        lblClaimantName.Text = item3
+        txtFile.Text = fileNo
+        lblInsuredName.Text = insuredName
+        lblClaimantName.Text = claimantName
         ' The file box is locked so the confirmed value cannot be edited before it is used.
         txtFile.ReadOnly = True
         BtnGetEnsuredName.Enabled = False
