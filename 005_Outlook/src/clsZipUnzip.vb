@@ -130,7 +130,7 @@ Public Class clsZipUnzip
         End Try
     End Sub
 
-    Public Sub AddEntryToUNZipFile(ByVal loZipFile As String)
+    Public Sub ListZipEntries(ByVal loZipFile As String)
 
         Dim stream As New ZipInputStream(File.OpenRead(loZipFile))
 

@@ -1363,25 +1363,25 @@ Public Class frmQueue
                     CallUpdateStatus("Uploding Email Body", Color.Black)
                     System.Threading.Thread.Sleep(1000)
 
-                    Dim blIsUploadFile1 As Boolean = False
+                    Dim IsFileUploaded As Boolean = False
 
                     If arrReportFileName(itemCount).ToString <> "" Then
                         UpdateMsg = "PutFile(): " & Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\" & arrReportFileName(itemCount).ToString
                         objFTP.PutFile(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\" & arrReportFileName(itemCount).ToString, strFTPEntryIDPath)
-                        blIsUploadFile1 = True
+                        IsFileUploaded = True
                     ElseIf arrEmailBody(itemCount).ToString = "Do not include" And arrUploadOption(itemCount).ToString = "Upload all attachments as their own Reports" Then
                         'DO NOT UPLOAD EMAIL BODY
                     ElseIf File.Exists(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\" & "EmailBody.txt") Then
                         UpdateMsg = "PutFile(): " & Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\" & "EmailBody.txt"
                         objFTP.PutFile(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\" & "EmailBody.txt", strFTPEntryIDPath)
                         strEmailBodyFormat = "EmailBody.txt"
-                        blIsUploadFile1 = True
+                        IsFileUploaded = True
 
                     ElseIf File.Exists(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\" & "EmailBody.html") Then
                         UpdateMsg = "PutFile(): " & Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\" & "EmailBody.html"
                         objFTP.PutFile(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\" & "EmailBody.html", strFTPEntryIDPath)
                         strEmailBodyFormat = "EmailBody.html"
-                        blIsUploadFile1 = True
+                        IsFileUploaded = True
                     End If
 
                     Action = "Create Directory"
@@ -1394,7 +1394,7 @@ Public Class frmQueue
 
                     ' Only the case that uploaded nothing needs this listing. A PutFile already
                     ' raises its own DoneEvent.
-                    If Not blIsUploadFile1 Then
+                    If Not IsFileUploaded Then
                         objFTP.ListDir(objFTP.RemotePath)
                     End If
 
@@ -1562,7 +1562,7 @@ Public Class frmQueue
 
                 Dim strIPAddress As String
                 Dim blsucc As Boolean = False
-                Dim intInsert As Integer = 0
+                Dim EmailLogID As Integer = 0
 
                 strIPAddress = Helper.GetIPAddress
 
@@ -1570,22 +1570,22 @@ Public Class frmQueue
                 ' other value sends the text option.
                 If stEmailbodyOption.ToUpper() = "REPORT (PDF)" Then
 
-                    intInsert = web.UploadAttachmentValdevan(CompanyID, Username, Password, stAttachmentFTPPath, stFTPEntryId, stUploadOption, AcId, FileClaimfield, FileClaimValue, stReportTitle, "UPLOAD EMAIL BODY AS PDF", arrReportFileName(itemCount).ToString, arrSelectedReportFileChecked(itemCount).ToString, arrCheckedAttachments(itemCount).ToString, dteReportDate, strEmailBodyFormat)
+                    EmailLogID = web.UploadAttachmentValdevan(CompanyID, Username, Password, stAttachmentFTPPath, stFTPEntryId, stUploadOption, AcId, FileClaimfield, FileClaimValue, stReportTitle, "UPLOAD EMAIL BODY AS PDF", arrReportFileName(itemCount).ToString, arrSelectedReportFileChecked(itemCount).ToString, arrCheckedAttachments(itemCount).ToString, dteReportDate, strEmailBodyFormat)
 
                 Else
 
-                    intInsert = web.UploadAttachmentValdevan(CompanyID, Username, Password, stAttachmentFTPPath, stFTPEntryId, stUploadOption, AcId, FileClaimfield, FileClaimValue, stReportTitle, "UPLOAD EMAIL BODY AS TEXT", arrReportFileName(itemCount).ToString, arrSelectedReportFileChecked(itemCount).ToString, arrCheckedAttachments(itemCount).ToString, dteReportDate, strEmailBodyFormat)
+                    EmailLogID = web.UploadAttachmentValdevan(CompanyID, Username, Password, stAttachmentFTPPath, stFTPEntryId, stUploadOption, AcId, FileClaimfield, FileClaimValue, stReportTitle, "UPLOAD EMAIL BODY AS TEXT", arrReportFileName(itemCount).ToString, arrSelectedReportFileChecked(itemCount).ToString, arrCheckedAttachments(itemCount).ToString, dteReportDate, strEmailBodyFormat)
 
                 End If
 
                 ' A positive id from the upload call triggers Valdevan_InsertUpdate and also
                 ' counts as success.
-                If (intInsert > 0) Then
-                    blsucc = web.Valdevan_InsertUpdate(CompanyID, Username, Password, AcId, FileClaimfield, FileClaimValue, strReportTypeID, strAdjusterEmailFlag, intInsert, strIPAddress)
+                If (EmailLogID > 0) Then
+                    blsucc = web.Valdevan_InsertUpdate(CompanyID, Username, Password, AcId, FileClaimfield, FileClaimValue, strReportTypeID, strAdjusterEmailFlag, EmailLogID, strIPAddress)
 
                 End If
 
-                If intInsert > 0 Then
+                If EmailLogID > 0 Then
                     WriteLog("Upload attachment with option is completed. " & Now)
                     flagCurrentUploadSuccess = True
                 Else

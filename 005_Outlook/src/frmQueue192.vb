@@ -1490,11 +1490,11 @@ Public Class frmQueue192
                 Case "Upload file"
                     CallUpdateStatus("Uploding Email Body", Color.Black)
                     System.Threading.Thread.Sleep(1000)
-                    Dim blReportFileVal As Boolean = False
+                    Dim IsFileUploaded As Boolean = False
                     If arrReportFileName(itemCount).ToString <> "" Then
                         UpdateMsg = "PutFile(): " & Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\" & arrReportFileName(itemCount).ToString()
                         objFTP.PutFile(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\" & arrReportFileName(itemCount).ToString(), strFTPEntryIDPath)
-                        blReportFileVal = True
+                        IsFileUploaded = True
                     Else
                         ' No body file is sent when the body is excluded and every attachment
                         ' becomes its own report.
@@ -1503,12 +1503,12 @@ Public Class frmQueue192
                                 UpdateMsg = "PutFile(): " & Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\EmailBody.txt"
                                 objFTP.PutFile(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\EmailBody.txt", strFTPEntryIDPath)
                                 strEmailBodyFormat = "EmailBody.txt"
-                                blReportFileVal = True
+                                IsFileUploaded = True
                             ElseIf IO.File.Exists(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\EmailBody.html") Then
                                 UpdateMsg = "PutFile(): " & Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\EmailBody.html"
                                 objFTP.PutFile(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\EmailBody.html", strFTPEntryIDPath)
                                 strEmailBodyFormat = "EmailBody.html"
-                                blReportFileVal = True
+                                IsFileUploaded = True
                             End If
                         End If
                     End If
@@ -1527,7 +1527,7 @@ Public Class frmQueue192
                     ' When nothing was put to the server in this step, no DoneEvent would follow,
                     ' so a directory listing is sent only to get a DoneEvent that re-enters Upload
                     ' and carries the chain on to the web service step.
-                    If Not blReportFileVal Then
+                    If Not IsFileUploaded Then
                         objFTP.ListDir(objFTP.RemotePath)
                     End If
 
@@ -1687,7 +1687,7 @@ Public Class frmQueue192
             Dim AttachmentPath As String = strFTPAttachmentPath.Substring(strFTPAttachmentPath.IndexOf("\") + 1) ' Removes the root path from the FTP path
             Dim UploadStatus As Boolean
             Dim EntryIDPath As String = strFTPEntryIDPath.Substring(strFTPEntryIDPath.IndexOf("\") + 1) ' Removes the root path from the FTP path
-            Dim FlagVal As Integer
+            Dim EmailLogID As Integer
             Dim strIp As String
             UploadStatus = False
             ' An empty or unparsable ReportDate throws here. The catch then leaves
@@ -1700,21 +1700,21 @@ Public Class frmQueue192
             If IsValdevan Then
                 Dim blnIsValdevanUpload As Boolean
                 blnIsValdevanUpload = False
-                FlagVal = 0
+                EmailLogID = 0
                 strIp = GetIPAddress()
                 ' Only the option text "REPORT (PDF)", in any case, selects PDF. Every other value
                 ' is sent as text.
                 If stEmailbodyOption.ToUpper() = "REPORT (PDF)" Then
-                    FlagVal = web.UploadAttachmentValdevan(CompanyID, Username, Password, AttachmentPath, EntryIDPath, stUploadOption, AcId, FileClaimfield, FileClaimValue, stReportTitle, "UPLOAD EMAIL BODY AS PDF", arrReportFileName(itemCount).ToString(), arrSelectedReportFileChecked(itemCount).ToString(), arrCheckedAttachments(itemCount).ToString(), dateReportDate, strEmailBodyFormat)
+                    EmailLogID = web.UploadAttachmentValdevan(CompanyID, Username, Password, AttachmentPath, EntryIDPath, stUploadOption, AcId, FileClaimfield, FileClaimValue, stReportTitle, "UPLOAD EMAIL BODY AS PDF", arrReportFileName(itemCount).ToString(), arrSelectedReportFileChecked(itemCount).ToString(), arrCheckedAttachments(itemCount).ToString(), dateReportDate, strEmailBodyFormat)
                 Else
-                    FlagVal = web.UploadAttachmentValdevan(CompanyID, Username, Password, AttachmentPath, EntryIDPath, stUploadOption, AcId, FileClaimfield, FileClaimValue, stReportTitle, "UPLOAD EMAIL BODY AS TEXT", arrReportFileName(itemCount).ToString(), arrSelectedReportFileChecked(itemCount).ToString(), arrCheckedAttachments(itemCount).ToString(), dateReportDate, strEmailBodyFormat)
+                    EmailLogID = web.UploadAttachmentValdevan(CompanyID, Username, Password, AttachmentPath, EntryIDPath, stUploadOption, AcId, FileClaimfield, FileClaimValue, stReportTitle, "UPLOAD EMAIL BODY AS TEXT", arrReportFileName(itemCount).ToString(), arrSelectedReportFileChecked(itemCount).ToString(), arrCheckedAttachments(itemCount).ToString(), dateReportDate, strEmailBodyFormat)
                 End If
                 ' A positive id returned by the upload counts as success and is passed on to
                 ' Valdevan_InsertUpdate. Zero or less counts as failure.
-                If FlagVal > 0 Then
-                    blnIsValdevanUpload = web.Valdevan_InsertUpdate(CompanyID, Username, Password, AcId, FileClaimfield, FileClaimValue, strReportTypeID, strAdjusterEmailFlag, FlagVal, strIp)
+                If EmailLogID > 0 Then
+                    blnIsValdevanUpload = web.Valdevan_InsertUpdate(CompanyID, Username, Password, AcId, FileClaimfield, FileClaimValue, strReportTypeID, strAdjusterEmailFlag, EmailLogID, strIp)
                 End If
-                If FlagVal > 0 Then
+                If EmailLogID > 0 Then
                     WriteLog("Upload attachment with option is completed. " & Now, "")
                     flagCurrentUploadSuccess = True
                 Else
