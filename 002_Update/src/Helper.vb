@@ -5,6 +5,9 @@ Public Class Helper
     <DllImport("user32.dll")> _
     Public Shared Function GetDC(ByVal hWnd As HandleRef) As IntPtr
     End Function
+    <DllImport("user32.dll")> _
+    Private Shared Function ReleaseDC(ByVal hWnd As HandleRef, ByVal hDC As IntPtr) As Integer
+    End Function
     Private Shared mSystemDPI As String = ""
     Private Shared mPublicDocumentFolder As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonDocuments)
     Private Shared mAddInInstallFolder As String = System.IO.Path.GetDirectoryName((System.Reflection.Assembly.GetExecutingAssembly().Location))
@@ -42,8 +45,13 @@ Public Class Helper
 
     Private Shared Function GetDPI() As String
         Dim lIntPtr As IntPtr = GetDC(Nothing)
-        Dim lgraphics As Graphics = Graphics.FromHdc(lIntPtr)
-        Dim dpi As String = lgraphics.DpiX.ToString
-        Return dpi
+        Try
+            Using lgraphics As Graphics = Graphics.FromHdc(lIntPtr)
+                Dim dpi As String = lgraphics.DpiX.ToString
+                Return dpi
+            End Using
+        Finally
+            ReleaseDC(Nothing, lIntPtr)
+        End Try
     End Function
 End Class
