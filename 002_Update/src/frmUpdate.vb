@@ -29,7 +29,7 @@ Public Class frmUpdate
                 lblStatus.Visible = True
                 lblStatus.Text = "Downloading file........"
 
-                My.Computer.Network.DownloadFile(strURL, strDestination, "", "", False, 100, True)
+                My.Computer.Network.DownloadFile(strURL, strDestination, "", "", False, 100000, True)
 
                 If Not System.IO.Directory.Exists(strConfigFileDest) Then
                     System.IO.Directory.CreateDirectory(strConfigFileDest)
@@ -49,7 +49,7 @@ Public Class frmUpdate
 
                 If System.IO.File.Exists(strDestination) Then
                     lblStatus.Text = "Extracting the files........"
-                    UnZipFile(strDestination, True)
+                    If Not UnZipFile(strDestination, True) Then Exit Sub
                 End If
                 lblStatus.Text = "Installing new version........"
                 Dim oProcess1 As New Process()
@@ -102,6 +102,7 @@ Public Class frmUpdate
 
             oFastZip.ExtractZip(pZipFilePath, IO.Path.GetDirectoryName(pZipFilePath), "")
             oFastZip = Nothing
+            blnFlag = True
 
             If deleteZipFile Then
                 Try
@@ -112,7 +113,7 @@ Public Class frmUpdate
             End If
             Return blnFlag
         Catch ex As System.Exception
-            System.Console.WriteLine(ex.Message)
+            MessageBox.Show(ex.Message, "Update", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return blnFlag
         Finally
             oFastZip = Nothing
@@ -141,7 +142,7 @@ Public Class frmUpdate
             If doc2.ChildNodes.Item(1).ChildNodes.Item(0).Name = "appSettings" Then
                 For i = 0 To doc2.ChildNodes.Item(1).ChildNodes.Item(0).ChildNodes.Count - 1
                     key = doc2.ChildNodes.Item(1).ChildNodes.Item(0).ChildNodes.Item(i)
-                    If doc.ChildNodes.Item(1).ChildNodes.Item(0).OuterXml.IndexOf(key.Name) = -1 Then
+                    If key.Attributes IsNot Nothing AndAlso key.Attributes("key") IsNot Nothing AndAlso Not HasKey(doc.ChildNodes.Item(1).ChildNodes.Item(0), key.Attributes("key").Value) Then
                         key2 = doc.ImportNode(key, True)
                         doc.ChildNodes.Item(1).ChildNodes.Item(0).AppendChild(key2)
                         blnFlag = True
@@ -160,9 +161,19 @@ Public Class frmUpdate
             End If
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Update", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Finally
             doc = Nothing
             doc2 = Nothing
         End Try
     End Sub
+
+    Private Function HasKey(ByVal settings As Xml.XmlNode, ByVal keyName As String) As Boolean
+        For Each node As Xml.XmlNode In settings.ChildNodes
+            If node.Attributes IsNot Nothing AndAlso node.Attributes("key") IsNot Nothing AndAlso node.Attributes("key").Value = keyName Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
 End Class
