@@ -90,10 +90,11 @@ Partial Public Class Connect
         Helper.FileClaimList = Nothing
         flagOnDisconnect = True
         Helper.WriteLog(vbNewLine & Now & vbNewLine & "OnDisconnection", "")
-        ' The updater runs from a copy in the public documents folder, not from the install
-        ' folder.
+        ' The updater runs from a copy in a new folder under the user's temp folder, not from
+        ' the install folder, with a copy of the add-in's config, which it reads beside itself.
         If mIsUpdate = True Then
-            Dim tempPath As String = Helper.PublicDocumentFolder
+            Dim tempPath As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+            IO.Directory.CreateDirectory(tempPath)
             Dim pro As Process
             Helper.WriteLog(vbNewLine & Now & vbNewLine & "IsUpdate='True'", "")
             ' File.Copy without overwrite throws if the target exists, so old copies are
@@ -108,6 +109,7 @@ Partial Public Class Connect
             'copy files if exists in temp folder
             IO.File.Copy(Path.Combine(My.Application.Info.DirectoryPath, "Update.exe"), Path.Combine(tempPath, "Update.exe"))
             IO.File.Copy(Path.Combine(My.Application.Info.DirectoryPath, "ICSharpCode.SharpZipLib.dll"), Path.Combine(tempPath, "ICSharpCode.SharpZipLib.dll"))
+            IO.File.Copy(Path.Combine(My.Application.Info.DirectoryPath, "Outlook.dll.config"), Path.Combine(tempPath, "Outlook.dll.config"))
             Helper.WriteLog(vbNewLine & Now & vbNewLine & "files copied on temp location", "")
             pro = New Process
             pro.StartInfo.FileName = Path.Combine(tempPath, "Update.exe")

@@ -30,8 +30,8 @@ Public Class AddinUpdateTests
         Return WaitFor(Function(f) f.GetType() Is If(dpi = "192", GetType(frmUpdate192), GetType(frmUpdate)))
     End Function
 
-    ''' <summary>Arguments after the program of the running process that started this file, Nothing if none.</summary>
-    Private Shared Function RunningWithArguments(program As String, ByRef pid As Integer) As String()
+    ''' <summary>Program and arguments of a running process whose program is a file under the folder with this name, Nothing if none.</summary>
+    Private Shared Function RunningFrom(folder As String, program As String, ByRef pid As Integer) As String()
         For Each procDir As String In Directory.GetDirectories("/proc")
             If Not Integer.TryParse(Path.GetFileName(procDir), pid) Then Continue For
             Dim args As String()
@@ -40,8 +40,8 @@ Public Class AddinUpdateTests
             Catch ex As IOException
                 Continue For
             End Try
-            Dim at = Array.IndexOf(args, program)
-            If at >= 0 Then Return args.Skip(at + 1).ToArray()
+            Dim at = Array.FindIndex(args, Function(a) a.StartsWith(folder) AndAlso Path.GetFileName(a) = program)
+            If at >= 0 Then Return args.Skip(at).ToArray()
         Next
         Return Nothing
     End Function
@@ -54,19 +54,22 @@ Public Class AddinUpdateTests
         Ui(Sub() Ctl(Of Button)(dialog, "btnNext").PerformClick())
         Assert.True(Connect.IsUpdate)
 
-        ' Outlook closes: the host disconnects the add-in, which starts the copied updater.
-        Dim updater = Path.Combine(Helper.PublicDocumentFolder, "Update.exe")
+        ' Outlook closes: the host disconnects the add-in, which starts the updater copied into a
+        ' new folder of the user's temp folder, beside the add-in's config that it reads.
         Dim custom As Array = Nothing
         Call New Connect().OnDisconnection(Extensibility.ext_DisconnectMode.ext_dm_HostShutdown, custom)
         Dim pid As Integer, args As String() = Nothing
         For i = 1 To 100
-            args = RunningWithArguments(updater, pid)
+            args = RunningFrom(Path.GetTempPath(), "Update.exe", pid)
             If args IsNot Nothing Then Exit For
             Threading.Thread.Sleep(100)
         Next
         Assert.NotNull(args)
         Diagnostics.Process.GetProcessById(pid).Kill()
-        Assert.Equal({"http://127.0.0.1:5080/updates/OutlookAddin.zip", "2099-12-31", dpi}, args)
+        Assert.Equal({"http://127.0.0.1:5080/updates/OutlookAddin.zip", "2099-12-31", dpi}, args.Skip(1))
+        Assert.True(File.Exists(Path.Combine(Path.GetDirectoryName(args(0)), "Outlook.dll.config")))
+        ' Not the copy in the public documents folder, which every user of the machine may write to.
+        Assert.NotEqual(Path.Combine(Helper.PublicDocumentFolder, "Update.exe"), args(0))
         Assert.False(Connect.IsUpdate)
     End Sub
 
