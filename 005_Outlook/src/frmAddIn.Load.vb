@@ -62,7 +62,7 @@ Partial Public Class frmAddIn
             ' Only the first selected item is used; Selection.Item is 1-based. The list order here
             ' must match the order in the queue and selection branches, because later code picks
             ' entries by index 0 to 4.
-            If TypeOf app.ActiveExplorer.Selection.Item(1) Is MailItem Then
+            If app.ActiveExplorer IsNot Nothing AndAlso app.ActiveExplorer.Selection.Count > 0 AndAlso TypeOf app.ActiveExplorer.Selection.Item(1) Is MailItem Then
                 item1 = DirectCast(app.ActiveExplorer.Selection.Item(1), MailItem)
                 If item1.BodyFormat = OlBodyFormat.olFormatPlain Then
                     cmbEmailBodyOptions.Items.Add("Do not include")
@@ -704,7 +704,7 @@ Partial Public Class frmAddIn
                 ' Names are compared in upper case, so names that differ only by case count as
                 ' duplicates. j starts at 2, so the first row is never renamed. The later row of a
                 ' matching pair gets "_" and its own 1-based row number inserted before the last
-                ' dot.
+                ' dot, or at the end when the name has none.
                 For i As Integer = 1 To dtAttachmentList.Rows.Count
                     For j As Integer = 2 To dtAttachmentList.Rows.Count
                         ' Example: "a.txt", "A.TXT", "a.txt" become "a.txt", "A_2.TXT", "a_3.txt".
@@ -712,7 +712,9 @@ Partial Public Class frmAddIn
                         ' twice.
                         If dtAttachmentList.Rows(i - 1).Item("AttachmentList").ToString.ToUpper = dtAttachmentList.Rows(j - 1).Item("AttachmentList").ToString.ToUpper And Not i = j Then
                             Dim strAttachment As String = dtAttachmentList.Rows(j - 1).Item("AttachmentList").ToString
-                            dtAttachmentList.Rows(j - 1).Item("AttachmentList") = dtAttachmentList.Rows(j - 1).Item("AttachmentList").ToString.Substring(0, dtAttachmentList.Rows(j - 1).Item("AttachmentList").ToString.LastIndexOf(".")) & "_" & j & dtAttachmentList.Rows(j - 1).Item("AttachmentList").ToString.Substring(dtAttachmentList.Rows(j - 1).Item("AttachmentList").ToString.LastIndexOf("."))
+                            Dim intDot As Integer = strAttachment.LastIndexOf(".")
+                            If intDot < 0 Then intDot = strAttachment.Length
+                            dtAttachmentList.Rows(j - 1).Item("AttachmentList") = strAttachment.Substring(0, intDot) & "_" & j & strAttachment.Substring(intDot)
                             WriteLog("Attachmnet " & strAttachment & " at mailindex " & dtAttachmentList.Rows(j - 1).Item("Mailindex").ToString & " is renamed as " & dtAttachmentList.Rows(j - 1).Item("AttachmentList").ToString, "")
                         End If
                     Next

@@ -76,8 +76,10 @@ Public Class QueueTests
         Assert.Equal({"F1003"}, Column(queue, "File#"))
         ' The deleted entry's saved mail goes with it.
         Assert.Single(Directory.GetDirectories(Helper.GetPath(), "1001_*", SearchOption.AllDirectories))
-        ' A double click on the row header is "Edit": the grid gets it as a mouse double click at that point.
-        Ui(Sub()
+        ' A double click on the row header is "Edit": the grid gets it as a mouse double click at
+        ' that point. It opens the entry also when nothing is selected in the explorer any more.
+        Post(Sub()
+               Call New Microsoft.Office.Interop.Outlook.Application().ActiveExplorer().ClearSelection()
                Dim row = Grid(queue).GetRowDisplayRectangle(0, False)
                Grid(queue).GetType().GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid(queue),
                    {New MouseEventArgs(MouseButtons.Left, 2, Grid(queue).RowHeadersWidth \ 2, row.Top + row.Height \ 2, 0)})

@@ -108,11 +108,12 @@ Public Class UploadFormTests
     <InlineData("192")>
     Public Sub Load_ListsTheMailsAttachmentsWithReportTypesAndOptions(dpi As String)
         NewSession(dpi)
-        SelectMail(True, "report.pdf", "photo.jpg")
+        SelectMail(True, "report.pdf", "photo.jpg", "notes", "NOTES")
         Dim form = OpenUploadForm("mjones", "Valde2024")
         Ui(Sub()
                Dim rows = CType(Grid(form).DataSource, DataTable).Rows.Cast(Of DataRow)()
-               Assert.Equal({"report.pdf", "photo.jpg"}, rows.Select(Function(r) r("AttachmentList").ToString()).ToArray())
+               ' A name met again (in any case) gets its row number, before the extension if any.
+               Assert.Equal({"report.pdf", "photo.jpg", "notes", "NOTES_4"}, rows.Select(Function(r) r("AttachmentList").ToString()).ToArray())
                Dim styles = Grid(form).TableStyles(0).GridColumnStyles
                Assert.IsType(Of SampleCustomizedDataGrid.RadioButtonColumnStyle)(styles(1))
                Assert.IsType(Of SampleCustomizedDataGrid.FlatLabelColumnStyle)(styles(2))
