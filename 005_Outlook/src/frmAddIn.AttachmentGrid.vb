@@ -30,11 +30,13 @@ Partial Public Class frmAddIn
         ts1.GridLineStyle = DataGridLineStyle.Solid
         ts1.RowHeadersVisible = False
         ' At 192 DPI the header uses 6pt instead of 8pt. Any other DPI keeps 8pt.
-        If (Me.CreateGraphics().DpiX.ToString = "192") Then
-            ts1.HeaderFont = New Font("Microsoft Sans Serif", 6, FontStyle.Regular, GraphicsUnit.Point)
-        Else
-            ts1.HeaderFont = New Font("Microsoft Sans Serif", 8, FontStyle.Regular, GraphicsUnit.Point)
-        End If
+        Using gDpi As Graphics = Me.CreateGraphics()
+            If (gDpi.DpiX.ToString = "192") Then
+                ts1.HeaderFont = New Font("Microsoft Sans Serif", 6, FontStyle.Regular, GraphicsUnit.Point)
+            Else
+                ts1.HeaderFont = New Font("Microsoft Sans Serif", 8, FontStyle.Regular, GraphicsUnit.Point)
+            End If
+        End Using
 
         '//Add a boolean column style.
         Dim boolCol As DataGridBoolColumn = New DataGridBoolColumn()
@@ -227,7 +229,10 @@ Partial Public Class frmAddIn
 
 
     Private Sub SetControlPositionsforDPI()
-        Dim dpiV As Integer = CInt(CreateGraphics().DpiX)
+        Dim dpiV As Integer
+        Using gDpi As Graphics = CreateGraphics()
+            dpiV = CInt(gDpi.DpiX)
+        End Using
         ' Only 96, 120 and 144 DPI are adjusted. Any other value keeps the designer positions.
         Select Case dpiV
             Case 96
@@ -291,8 +296,8 @@ Partial Public Class frmAddIn
                 txtReportEnclosureTitle.Width = txtReportEnclosureTitle.Width + 17
 
                 chkAdjusterEmail.Top = lblREportEnclosureTitle.Top
-                dtpReportDate.Left = lblReportDate.Left + lblReportDate.Width + 40
                 lblReportDate.Left = BtnGetEnsuredName.Left
+                dtpReportDate.Left = lblReportDate.Left + lblReportDate.Width + 40
 
                 rdbUploadAsAttachment.Left = 287
                 rdbZipAttachment.Left = 613
