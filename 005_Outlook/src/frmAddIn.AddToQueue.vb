@@ -44,9 +44,9 @@ Partial Public Class frmAddIn
             ' Upload method index 3 takes the report branch below; every other index takes this
             ' attachment branch.
             If cmbUploadMethods.SelectedIndex <> 3 Then
-                ' In this format "hh" is the 12-hour hour and "ms" is minute then second with no
-                ' leading zeros. At 14:05:09 the time part is "02050959".
-                strFolderName = Helper.AcId & "_" & Format(Now(), "ddMMMyy_hhmmssms")
+                ' In this format "HH" is the 24-hour hour and "fff" the milliseconds, every part
+                ' padded. At 14:05:09.123 the time part is "140509123".
+                strFolderName = Helper.AcId & "_" & Format(Now(), "ddMMMyy_HHmmssfff")
                 Try
                     Helper.WriteLog("Entered in Add To Queue", "")
 
@@ -108,6 +108,8 @@ Partial Public Class frmAddIn
                         Helper.UploadEmailBody = 5
                     End If
 
+                    CheckedAttachments = ""
+                    UploadOrder = "UploadOrder"
                     For Each row As DataRow In dtAttachmentList.Rows
                         ' When several included rows are reports, the last one read wins.
                         If row.Table.Columns.Contains("Include") AndAlso row("Include").ToString() = "True" Then
@@ -147,8 +149,8 @@ Partial Public Class frmAddIn
                     Next
 
                     ' The PDF list runs straight into the upload order, e.g. ",x" &
-                    ' ",body_4,x_1,y_2". Both strings are fields that are only appended to, so a
-                    ' second click on the same open form adds to what earlier clicks built.
+                    ' "UploadOrder,body_4,x_1,y_2". Both strings are reset to their first values
+                    ' before the lists are built, so each click starts afresh.
                     CheckedAttachments = CheckedAttachments & UploadOrder
                     DirPath = Helper.GetPath()
                     path = DirPath & "\" & Helper.Username & "Queue.xml"
@@ -192,8 +194,8 @@ Partial Public Class frmAddIn
 
                     Helper.WriteLog("Mail added to the queue file." & Now(), "")
                     Helper.WriteLog("Saving Attachments..." & Now(), "")
-                    ' The queue entry is written before files are saved, so an exception here
-                    ' leaves the entry in the file while the form stays open showing the error.
+                    ' The queue entry is written before files are saved. SaveAttachments shows and
+                    ' logs its own errors, so the form then still closes with the entry queued.
                     Call SaveAttachments()
                     Helper.WriteLog("Attachments saved successfully..." & Now(), "")
                     ToolStripStatusLabel1.ForeColor = Color.Black
@@ -214,7 +216,7 @@ Partial Public Class frmAddIn
                     Helper.WriteLog(vbNewLine & Now() & vbNewLine & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace, "")
                 End Try
             Else
-                strFolderName = Helper.AcId & "_" & Format(Now(), "ddMMMyy_hhmmssms")
+                strFolderName = Helper.AcId & "_" & Format(Now(), "ddMMMyy_HHmmssfff")
                 Try
                     Helper.WriteLog("Entered in Add To Queue", "")
                     If cmbOptions.Text = "File#" Then
@@ -257,6 +259,7 @@ Partial Public Class frmAddIn
                         Helper.UploadEmailBody = 5
                     End If
 
+                    CheckedReports = ""
                     For Each dr As DataRow In dtAttachmentList.Rows
                         If dr.Table.Columns.Contains("Include") AndAlso dr("Include").ToString() = "True" Then
                             If dr.Table.Columns.Contains("Report") AndAlso dr("Report").ToString() = "Y" AndAlso cmbUploadMethods.SelectedIndex <> 3 Then
@@ -438,10 +441,9 @@ Partial Public Class frmAddIn
 
     Private Sub dgAttachments_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dgAttachments.MouseClick
 
-        ' Control.MousePosition is in screen coordinates, not relative to the grid like e.Y, so
-        ' whether this Y threshold is met depends on where the form sits on screen. And does not
-        ' short-circuit, so both sides are always evaluated.
-        If dgAttachments.CurrentCell.ColumnNumber = 0 And (System.Windows.Forms.Control.MousePosition.Y > 344) Then
+        ' The click counts only when it lands on a grid cell, found from e's position relative to
+        ' the grid. And does not short-circuit, so both sides are always evaluated.
+        If dgAttachments.CurrentCell.ColumnNumber = 0 And (dgAttachments.HitTest(e.X, e.Y).Type = DataGrid.HitTestType.Cell) Then
             If dtAttachmentList.Rows.Count > 0 Then
                 ' Indexes the table by the grid's current row, which holds only while grid rows
                 ' stay in table order.
