@@ -318,9 +318,8 @@ Partial Public Class frmAddIn
                 node = doc.SelectSingleNode("/Root/StoreId[@Value='" & strStoreId & "']")
             End If
 
-            ' The removal is written to disk before the new entry is built. If anything below
-            ' throws, the file is left without this EntryId.
-            doc.Save(path)
+            ' The file is saved only after the new entry is built. If building it fails, the file
+            ' on disk still holds the old entry.
             node = doc.SelectSingleNode("/Root/StoreId[@Value='" & strStoreId & "']")
             node = node.AppendChild(doc.CreateElement("EntryId"))
             node.Attributes.Append(doc.CreateAttribute("IdValue"))
@@ -623,6 +622,11 @@ Partial Public Class frmAddIn
             ToolStripStatusLabel1.ForeColor = Color.Red
             ToolStripStatusLabel1.Text = ex.Message & " " & "(Please email the log file by clicking on 'Email Log' button)"
             Helper.WriteLog(ControlChars.NewLine & Now & ControlChars.NewLine & ex.Message & ControlChars.NewLine & ex.Source & ControlChars.NewLine & ex.StackTrace, "")
+        Finally
+            If web IsNot Nothing Then
+                web.Dispose()
+                web = Nothing
+            End If
         End Try
     End Sub
 
