@@ -376,7 +376,7 @@ Partial Public Class frmAddIn
         Else    ' Initialize variable after loading data at replaying
             ' FromQueueForm skips validation exactly once, for the restored value set in
             ' FillGridFromQueue. If the restored index equals the current one, no
-            ' SelectedIndexChanged fires, and the flag stays set until the next change.
+            ' SelectedIndexChanged fires, and FillGridFromQueue clears the flag itself.
             FromQueueForm = False
         End If
     End Sub
@@ -452,6 +452,7 @@ Partial Public Class frmAddIn
                 cmbEmailBodyOptions.SelectedIndex = 4
             End If
         End If
+        FromQueueForm = False
 
         ' Removes the marker appended at upload time when Helper.UploadEmailBody is 5. Without
         ' this it would be taken as part of an attachment name. Only the in-memory row changes.
