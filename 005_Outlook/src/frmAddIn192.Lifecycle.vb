@@ -134,15 +134,18 @@ Partial Public Class frmAddIn192
             Helper.SecurityManager1.DisableCDOWarnings = False
             If objFTP IsNot Nothing Then 'FTP Part
                 'Only attempt to kill FTP if there's an FTP object
-                If objFTP.State <> States.Disconnected Then
-                    ' Disconnect is only called when a connection is open, but Dispose runs
-                    ' whether or not it was connected.
-                    objFTP.Disconnect()
-                End If
-                objFTP.Dispose()
-                ' Clearing the field makes a repeated closing event skip the teardown instead of
-                ' disposing the same client twice.
-                objFTP = Nothing
+                Try
+                    If objFTP.State <> States.Disconnected Then
+                        ' Disconnect is only called when a connection is open, but Dispose runs
+                        ' whether or not it was connected.
+                        objFTP.Disconnect()
+                    End If
+                Finally
+                    objFTP.Dispose()
+                    ' Clearing the field makes a repeated closing event skip the teardown instead of
+                    ' disposing the same client twice.
+                    objFTP = Nothing
+                End Try
             End If
 
         Catch ex As Exception
