@@ -38,7 +38,10 @@ Partial Public Class frmAddIn192
 
         ' Only exactly 192 DPI gets the smaller header font. Any other value, such as 144, uses 8
         ' point.
-        If Me.CreateGraphics().DpiX.ToString() = "192" Then
+        Dim dpiGraphics As System.Drawing.Graphics = Me.CreateGraphics()
+        Dim dpiX As Single = dpiGraphics.DpiX
+        dpiGraphics.Dispose()
+        If dpiX.ToString() = "192" Then
             tableStyle.HeaderFont = New System.Drawing.Font("Microsoft Sans Serif", 6.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
 
         Else
@@ -286,7 +289,9 @@ Partial Public Class frmAddIn192
     Private Sub SetControlPositionsforDPI()
 
         Dim screenDpi As Integer
-        screenDpi = CInt(Me.CreateGraphics().DpiX)
+        Using dpiGraphics As System.Drawing.Graphics = Me.CreateGraphics()
+            screenDpi = CInt(dpiGraphics.DpiX)
+        End Using
 
 
         Select Case screenDpi
@@ -364,9 +369,9 @@ Partial Public Class frmAddIn192
                 btnRefreshList.Left = 527
                 txtReportEnclosureTitle.Width = txtReportEnclosureTitle.Width + 17
                 chkAdjusterEmail.Top = lblREportEnclosureTitle.Top
-                dtpReportDate.Left = lblReportDate.Left + lblReportDate.Width + 40
 
                 lblReportDate.Left = BtnGetEnsuredName.Left
+                dtpReportDate.Left = lblReportDate.Left + lblReportDate.Width + 40
                 rdbUploadAsAttachment.Left = 287
                 rdbZipAttachment.Left = 613
                 chkIncludeEmailBodyAsAttachment.Left = 263
