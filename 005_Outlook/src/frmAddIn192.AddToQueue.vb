@@ -49,7 +49,7 @@ Partial Public Class frmAddIn192
             If cmbUploadMethods.SelectedIndex <> 3 Then '' Attachments 
                 ' Folder name is AcId, an underscore, then a timestamp. It must be set before
                 ' the queue node is written and before attachments are saved.
-                strFolderName = Helper.AcId & "_" & Format(Now(), "ddMMMyy_hhmmssms")
+                strFolderName = Helper.AcId & "_" & Format(Now(), "ddMMMyy_HHmmssfff")
                 Try
                     Helper.WriteLog("Entered in Add To Queue", "")
                     If cmbUploadMethods.SelectedIndex = 0 Then
@@ -423,9 +423,9 @@ Partial Public Class frmAddIn192
     End Sub
 
     Private Sub dgAttachments_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles dgAttachments.MouseClick
-        ' Control.MousePosition is in screen coordinates, not grid coordinates. Aborting the
-        ' edit on column 0 stops the Include check of a report row from being changed.
-        If dgAttachments.CurrentCell.ColumnNumber = 0 And (Control.MousePosition.Y > 344) Then
+        ' The click counts only on a grid cell, found from e's position relative to the grid.
+        ' Aborting the edit on column 0 stops the Include check of a report row from being changed.
+        If dgAttachments.CurrentCell.ColumnNumber = 0 And (dgAttachments.HitTest(e.X, e.Y).Type = DataGrid.HitTestType.Cell) Then
             If dtAttachmentList.Rows.Count > 0 Then
                 If dtAttachmentList.Rows(dgAttachments.CurrentRowIndex)("Report") = "Y" Then
                     dgAttachments.EndEdit(dgAttachments.TableStyles(0).GridColumnStyles(0), dgAttachments.CurrentRowIndex, True)
@@ -475,14 +475,14 @@ Partial Public Class frmAddIn192
     Private Sub dgAttachments_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgAttachments.DoubleClick
         ' Double clicking column 0 follows the same rule as the mouse click handler, so a
         ' report row's Include check cannot be changed.
-        If dgAttachments.CurrentCell.ColumnNumber = 0 And (Control.MousePosition.Y > 344) Then
-            If dtAttachmentList.Rows(dgAttachments.CurrentRowIndex)("Report") = "Y" Then
+        If dgAttachments.CurrentCell.ColumnNumber = 0 And (dgAttachments.HitTest(dgAttachments.PointToClient(Control.MousePosition)).Type = DataGrid.HitTestType.Cell) Then
+            If dtAttachmentList.Rows.Count > 0 AndAlso dtAttachmentList.Rows(dgAttachments.CurrentRowIndex)("Report") = "Y" Then
                 dgAttachments.EndEdit(dgAttachments.TableStyles(0).GridColumnStyles(0), dgAttachments.CurrentRowIndex, True)
             End If
         End If
         ' Column 2 saves the attachment under its name and opens it with the program the
         ' desktop associates with that file type.
-        If dgAttachments.CurrentCell.ColumnNumber = 2 And (Control.MousePosition.Y > 344) Then
+        If dgAttachments.CurrentCell.ColumnNumber = 2 And (dgAttachments.HitTest(dgAttachments.PointToClient(Control.MousePosition)).Type = DataGrid.HitTestType.Cell) Then
             If dtAttachmentList.Rows.Count > 0 Then
                 Try
                     Dim strFullPath As String
