@@ -289,9 +289,8 @@ Partial Public Class frmAddIn192
                 node.ParentNode.RemoveChild(node)
                 node = doc.SelectSingleNode("/Root/StoreId[@Value='" + strStoreId + "']")
             End If
-            ' The file is saved once without the old entry. If building the new entry then fails,
-            ' the file on disk no longer holds this message at all.
-            doc.Save(path)
+            ' The file is saved only after the new entry is built. If building the new entry
+            ' fails, the file on disk still holds the old entry.
             ' Re-selects StoreId in both branches so node is the store element before the new
             ' EntryId is appended.
             node = doc.SelectSingleNode("/Root/StoreId[@Value='" + strStoreId + "']")
@@ -451,9 +450,9 @@ Partial Public Class frmAddIn192
                     strAttName = AttFileValidation(EmailImagesBK(i).ToString)
 
                     Dim FN As String = System.IO.Path.GetFileNameWithoutExtension(strAttName)
-                    ' hh is a 12-hour clock, and the trailing "ms" is minute then second again,
-                    ' unpadded. At 2:05:09 PM the time part is "020509" followed by "59".
-                    FN = FN & "_EmbeddedImage" & Format(Now, "ddMMMyy_hhmmssms")
+                    ' HH is a 24-hour clock and fff gives milliseconds; the loop index keeps names
+                    ' distinct within one call.
+                    FN = FN & "_EmbeddedImage" & Format(Now, "ddMMMyy_HHmmssfff") & "_" & i.ToString
                     Dim FE As String = System.IO.Path.GetExtension(strAttName)
                     strAttName = FN + FE
 
