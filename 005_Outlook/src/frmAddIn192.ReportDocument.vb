@@ -207,9 +207,9 @@ Partial Public Class frmAddIn192
             ' matches. The lazy match stops at the first ">".
             Dim sToMatch As String = "(<head)(?s)(.*?)(>)"
             Dim finaltext As String = Nothing
-            Dim rgx As New Regex(sToMatch)
-            ' The match runs on a lowercased copy, so finaltext carries the tag text in lowercase.
-            Dim rgxMatch As Match = rgx.Match(TextToChange.ToLower())
+            Dim rgx As New Regex(sToMatch, RegexOptions.IgnoreCase)
+            ' The match ignores case, so finaltext carries the tag text as written in the file.
+            Dim rgxMatch As Match = rgx.Match(TextToChange)
             If rgxMatch.Success Then
 
                 finaltext = rgxMatch.Value + vbCrLf & "<div>" + vbCrLf & headerToWrite + vbCrLf & "<br /></div>"
