@@ -328,19 +328,22 @@ Public Class frmLogin
             If IO.File.Exists(path) Then
                 Dim fread1 As StreamReader
                 fread1 = File.OpenText(path)
+                Try
 
-                line = fread1.ReadLine
+                    line = fread1.ReadLine
 
-                ' The first line is the remember flag. The next three lines must be read in the
-                ' order btnSubmit writes them: username, password, company key.
-                If UnprotectLine(line) = "True" Then
-                    chkRememberMe.Checked = True
-                    txtUsername.Text = UnprotectLine(fread1.ReadLine)
-                    txtPassword.Text = UnprotectLine(fread1.ReadLine)
-                    txtCompanyID.Text = UnprotectLine(fread1.ReadLine)
+                    ' The first line is the remember flag. The next three lines must be read in the
+                    ' order btnSubmit writes them: username, password, company key.
+                    If UnprotectLine(line) = "True" Then
+                        chkRememberMe.Checked = True
+                        txtUsername.Text = UnprotectLine(fread1.ReadLine)
+                        txtPassword.Text = UnprotectLine(fread1.ReadLine)
+                        txtCompanyID.Text = UnprotectLine(fread1.ReadLine)
+
+                    End If
+                Finally
                     fread1.Close()
-
-                End If
+                End Try
             End If
 
             SetWebservceUrl()
@@ -543,7 +546,7 @@ Public Class frmLogin
     End Function
 
     ''' <summary>
-    ''' Characters below 128 are moved up by 128 and those above 128 down by 128, so running it
+    ''' Characters below 128 are moved up by 128 and those at or above 128 down by 128, so running it
     ''' twice returns the input. Example: "A" (65) becomes Chr(193), and Chr(193) becomes "A" again.
     ''' </summary>
     Public Function SimpleCrypt(ByVal Text As String) As String
@@ -555,7 +558,7 @@ Public Class frmLogin
             If Asc(Mid(Text, lLen, 1)) < 128 Then
                 s = Asc(Mid(Text, lLen, 1)) + 128
                 ' Do this so that Chr(0) does not stop the string!
-            ElseIf Asc(Mid(Text, lLen, 1)) > 128 Then
+            ElseIf Asc(Mid(Text, lLen, 1)) >= 128 Then
                 s = Asc(Mid(Text, lLen, 1)) - 128
             End If
             Mid(Text, lLen, 1) = Chr(CInt(s))
