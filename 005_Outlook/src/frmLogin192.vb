@@ -345,6 +345,8 @@ Public Class frmLogin192
                     txtPassword.Text = SimpleCrypt(objStream.ReadLine)
                     txtCompanyID.Text = SimpleCrypt(objStream.ReadLine)
                     objStream.Close()
+                Else
+                    objStream.Close()
                 End If
             End If
 
