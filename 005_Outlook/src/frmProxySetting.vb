@@ -21,6 +21,7 @@ Public Class frmProxySetting
 
     Private Sub btn_submit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_submit.Click
         ToolStripStatusLabel1.Text = ""
+        errProvider.Clear()
 
         If txt_server.Text.Trim = "" Then
             errProvider.SetError(txt_server, "Please enter the Proxy Server")
