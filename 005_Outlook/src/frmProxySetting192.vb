@@ -23,6 +23,7 @@ Public Class frmProxySetting192
 
     Private Sub btn_submit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_submit.Click
         ToolStripStatusLabel1.Text = ""
+        errProvider.Clear()
         If (txt_server.Text.Trim() = "") Then
             errProvider.SetError(txt_server, "Please enter the Proxy Server")
             ToolStripStatusLabel1.ForeColor = Color.Red
@@ -90,10 +91,11 @@ Public Class frmProxySetting192
             root.AppendChild(nodeProxyPassword)
 
 
-            Dim tw As New XmlTextWriter(path, System.Text.Encoding.UTF8)
-            tw.Formatting = Formatting.Indented
-            xmlDoc.Save(tw)
-            tw.Close()
+            Using tw As New XmlTextWriter(path, System.Text.Encoding.UTF8)
+                tw.Formatting = Formatting.Indented
+                xmlDoc.Save(tw)
+                tw.Close()
+            End Using
             Return True
         Catch ex As Exception
             Return False
