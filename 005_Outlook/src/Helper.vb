@@ -11,6 +11,9 @@ Public Module Helper
     <DllImport("user32.dll")> _
     Public Function GetDC(ByVal hWnd As HandleRef) As IntPtr
     End Function
+    <DllImport("user32.dll")> _
+    Private Function ReleaseDC(ByVal hWnd As HandleRef, ByVal hDC As IntPtr) As Integer
+    End Function
     Private mSystemDPI As String = ""
     Private mPublicDocumentFolder As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonDocuments)
     Private mAddInInstallFolder As String = System.IO.Path.GetDirectoryName((System.Reflection.Assembly.GetExecutingAssembly().Location))
@@ -81,8 +84,13 @@ Public Module Helper
 
     Private Function GetDPI() As String
         Dim lIntPtr As IntPtr = GetDC(Nothing)
-        Dim lgraphics As Graphics = Graphics.FromHdc(lIntPtr)
-        Return lgraphics.DpiX.ToString
+        Try
+            Using lgraphics As Graphics = Graphics.FromHdc(lIntPtr)
+                Return lgraphics.DpiX.ToString
+            End Using
+        Finally
+            ReleaseDC(Nothing, lIntPtr)
+        End Try
     End Function
 
     ''' <summary>Folder of the queue files and the proxy setting; created when missing.</summary>

@@ -85,11 +85,17 @@ Public Class frmUpdate
     End Sub
     Private Shared Function GetDPI() As String 'DPI = 96 or 192
         Dim hDC As IntPtr = GetDC(Nothing)
-        Dim myGraphics As Graphics = Graphics.FromHdc(hDC)
-        Dim dpi As String = myGraphics.DpiX.ToString()
-        GetDPI = dpi
+        Try
+            Using myGraphics As Graphics = Graphics.FromHdc(hDC)
+                Dim dpi As String = myGraphics.DpiX.ToString()
+                GetDPI = dpi
+            End Using
+        Finally
+            ReleaseDC(Nothing, hDC)
+        End Try
     End Function
     Public Declare Function GetDC Lib "user32.dll" (ByVal hWnd As System.Runtime.InteropServices.HandleRef) As IntPtr
+    Private Declare Function ReleaseDC Lib "user32.dll" (ByVal hWnd As System.Runtime.InteropServices.HandleRef, ByVal hDC As IntPtr) As Integer
 
     Private Sub chkDoNotShow_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDoNotShow.CheckedChanged
         Try

@@ -16,6 +16,9 @@ Public Class frmUpdate192
     <DllImport("user32.dll", EntryPoint:="GetDC")> _
     Public Shared Function GetDC(ByVal hWnd As HandleRef) As IntPtr
     End Function
+    <DllImport("user32.dll")> _
+    Private Shared Function ReleaseDC(ByVal hWnd As HandleRef, ByVal hDC As IntPtr) As Integer
+    End Function
 
     Public Sub New(ByVal pURL As String, ByVal pUpdateDate As String)
         InitializeComponent()
@@ -116,10 +119,15 @@ Public Class frmUpdate192
 
         ' A null window handle gives the device context of the whole screen.
         Dim hDC As System.IntPtr = GetDC(Nothing)
-        Dim myGraphics As Graphics = Graphics.FromHdc(hDC)
-        Dim sDPI As String
-        sDPI = myGraphics.DpiX.ToString
-        Return sDPI
+        Try
+            Using myGraphics As Graphics = Graphics.FromHdc(hDC)
+                Dim sDPI As String
+                sDPI = myGraphics.DpiX.ToString
+                Return sDPI
+            End Using
+        Finally
+            ReleaseDC(Nothing, hDC)
+        End Try
     End Function
 
     Private Sub chkDoNotShow_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDoNotShow.CheckedChanged

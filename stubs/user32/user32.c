@@ -1,9 +1,10 @@
-/* Stand-in for user32.dll's GetDC (the add-in's Helper.SystemDPI and frmUpdate/192.GetDPI, the
- * updater's Helper.GetDPI), which Mono lacks. Mono's System.Drawing (libgdiplus) takes a device
- * context for a GDI+ graphics handle: Graphics.FromHdc makes a new graphics on the same X window.
- * So GetDC hands back a libgdiplus graphics of the window (NULL: the screen's root window), and
- * DpiX is the screen's. Built with gcc by user32.targets into libuser32.so; mapped by
- * <dllmap dll="user32.dll" target="libuser32.so"/> in the declaring assembly's .dll.config. */
+/* Stand-in for user32.dll's GetDC and ReleaseDC (the add-in's Helper.SystemDPI and
+ * frmUpdate/192.GetDPI, the updater's Helper.GetDPI), which Mono lacks. Mono's System.Drawing
+ * (libgdiplus) takes a device context for a GDI+ graphics handle: Graphics.FromHdc makes a new
+ * graphics on the same X window. So GetDC hands back a libgdiplus graphics of the window (NULL:
+ * the screen's root window), and DpiX is the screen's; ReleaseDC deletes it. Built with gcc by
+ * user32.targets into libuser32.so; mapped by <dllmap dll="user32.dll" target="libuser32.so"/>
+ * in the declaring assembly's .dll.config. */
 
 typedef struct _XDisplay Display;
 extern Display *XOpenDisplay (const char *name);
@@ -27,4 +28,12 @@ void *GetDC (void *hwnd)
 	if (GdipCreateFromXDrawable_linux (hwnd ? (unsigned long) hwnd : XDefaultRootWindow (display), display, &graphics) != 0)
 		return 0;
 	return graphics;
+}
+
+extern int GdipDeleteGraphics (void *graphics);
+
+/* Frees the graphics that GetDC handed out; 1 when it was released, as user32 answers. */
+int ReleaseDC (void *hwnd, void *hdc)
+{
+	return hdc && GdipDeleteGraphics (hdc) == 0;
 }
