@@ -172,7 +172,7 @@ Public Class Form1_192
                 mProcess = Nothing
 
                 If IO.File.Exists(TargetFile) Then
-                    UnZipFile(TargetFile, True)
+                    If UnZipFile(TargetFile, True) Then Exit Sub
                 End If
                 Dim strMsiFilePath As String
                 strMsiFilePath = IO.Path.Combine(IO.Path.GetDirectoryName(TargetFile), strMsiFileName)
@@ -257,8 +257,8 @@ Public Class Form1_192
             Return mIsException
         Catch e As Exception
 
-
-            Console.WriteLine(e.Message)
+            mIsException = True
+            MessageBox.Show(e.Message, "Update", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             Return mIsException
         Finally

@@ -68,14 +68,26 @@ Public Class UpdaterTests
             Post(Sub() form.btnNext.PerformClick())
             Assert.Equal("Update is completed successfully...", Answer())
             WaitClosed(Function(f) f Is form)
+            Dim msiCalls = File.ReadAllLines(msiLog)
+            Assert.Equal(2, msiCalls.Length)
+            Assert.StartsWith("/x {D7515E91-9E7F-4082-92AB-A21D740EE0B2}", msiCalls(0))
+            Assert.Equal("/i " & Path.Combine(programFolder, "OutlookSetup.msi") & " /qb", msiCalls(1))
+            Assert.True(File.Exists(Path.Combine(programFolder, "OutlookSetup.msi")))
+            Assert.False(File.Exists(Path.Combine(programFolder, "OutlookAddin.zip")))
+
+            ' A package that does not unzip: the error is shown, nothing is installed and the
+            ' dialog stays open.
+            File.Delete(msiLog)
+            Dim broken = Path.Combine(PublicDocs, "broken.zip")
+            File.WriteAllText(broken, "not a zip")
+            form = StartUpdater(New Uri(broken).AbsoluteUri, FutureDate)
+            Post(Sub() form.btnNext.PerformClick())
+            Assert.NotEqual("Update is completed successfully...", Answer())
+            Assert.Single(File.ReadAllLines(msiLog))
+            Ui(Sub() form.Close())
+            WaitClosed(Function(f) f Is form)
         Finally
             Environment.CurrentDirectory = workingFolder
         End Try
-        Dim msiCalls = File.ReadAllLines(msiLog)
-        Assert.Equal(2, msiCalls.Length)
-        Assert.StartsWith("/x {D7515E91-9E7F-4082-92AB-A21D740EE0B2}", msiCalls(0))
-        Assert.Equal("/i " & Path.Combine(programFolder, "OutlookSetup.msi") & " /qb", msiCalls(1))
-        Assert.True(File.Exists(Path.Combine(programFolder, "OutlookSetup.msi")))
-        Assert.False(File.Exists(Path.Combine(programFolder, "OutlookAddin.zip")))
     End Sub
 End Class
