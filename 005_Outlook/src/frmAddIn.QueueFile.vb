@@ -129,8 +129,8 @@ Partial Public Class frmAddIn
 
             'Create ChekedAttachments Node
             Element = doc.CreateElement("CheckedAttachments")
-            ' This appends to the field itself, not just the element. The marker therefore stays
-            ' in CheckedAttachments for every later write while the form is open.
+            ' This appends to the field itself, not just the element, until the next Add to Queue
+            ' or Submit click builds the field afresh.
             If cmbEmailBodyOptions.SelectedIndex = 4 Then
                 CheckedAttachments = CheckedAttachments & "PDFATTACHMENT"
             End If

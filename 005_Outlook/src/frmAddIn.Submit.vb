@@ -5,18 +5,17 @@ Partial Public Class frmAddIn
 
     Private Sub dgAttachments_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles dgAttachments.DoubleClick
 
-        ' Control.MousePosition is in screen pixels, not grid coordinates, so the 344 threshold
-        ' depends on where the form sits on screen. Only column 0 (the Report tick) and column 2
-        ' (open attachment) react to a double-click.
-        If dgAttachments.CurrentCell.ColumnNumber = 0 And Control.MousePosition.Y > 344 Then
+        ' The double-click counts only on a grid cell, found from the mouse position relative to
+        ' the grid. Only column 0 (the Report tick) and column 2 (open attachment) react to it.
+        If dgAttachments.CurrentCell.ColumnNumber = 0 And (dgAttachments.HitTest(dgAttachments.PointToClient(Control.MousePosition)).Type = DataGrid.HitTestType.Cell) Then
             ' For rows already marked as a report, the pending edit in column 0 is aborted
             ' (shouldAbort = True), so the tick cannot be changed by double-clicking.
-            If dtAttachmentList.Rows(dgAttachments.CurrentRowIndex).Item("Report") = "Y" Then
+            If dtAttachmentList.Rows.Count > 0 AndAlso dtAttachmentList.Rows(dgAttachments.CurrentRowIndex).Item("Report") = "Y" Then
                 dgAttachments.EndEdit(dgAttachments.TableStyles(0).GridColumnStyles(0), dgAttachments.CurrentRowIndex, True)
             End If
         End If
 
-        If dgAttachments.CurrentCell.ColumnNumber = 2 And Control.MousePosition.Y > 344 Then
+        If dgAttachments.CurrentCell.ColumnNumber = 2 And (dgAttachments.HitTest(dgAttachments.PointToClient(Control.MousePosition)).Type = DataGrid.HitTestType.Cell) Then
             If dtAttachmentList.Rows.Count > 0 Then
                 Dim dtPath As String
                 Try
@@ -254,12 +253,16 @@ Partial Public Class frmAddIn
             ' Returns before any folder is created or any shared field is changed.
             If Not IsAllReportTitlesProvided() Then Exit Sub
 
+            ' The lists are built afresh on each click, from the fields' first values.
+            CheckedAttachments = ""
+            CheckedReports = ""
+            UploadOrder = "UploadOrder"
+
             If cmbUploadMethods.SelectedIndex = 3 Then ' If selected option is Upload Reports as Attachments
                 Dim dtr As DataRow
                 For Each dtr In dtAttachmentList.Rows()
                     If dtr.Table.Columns.Contains("Include") AndAlso dtr("Include").ToString = "True" AndAlso dtr.Table.Columns.Contains("PDF") AndAlso dtr("PDF").ToString = "True" Then
-                        ' Entries are appended to whatever CheckedReports already holds; it is not
-                        ' cleared in this method.
+                        ' Entries are appended to CheckedReports, emptied above.
                         CheckedReports = CheckedReports & "," & AttFileValidation(Convert.ToString(dtr("AttachmentList")))
                     End If
                 Next
@@ -416,14 +419,13 @@ Partial Public Class frmAddIn
                 Dim uploadRow As DataRow
                 For Each uploadRow In dtAttachmentList.Rows()
                     If uploadRow.Table.Columns.Contains("Include") AndAlso uploadRow("Include").ToString = "True" AndAlso uploadRow.Table.Columns.Contains("Report") AndAlso uploadRow("Report").ToString = "N" Then
-                        ' Each included non-report row adds name_SortOrder. UploadOrder is
-                        ' appended to, not reset, in this method.
+                        ' Each included non-report row adds name_SortOrder to UploadOrder.
                         UploadOrder &= "," & AttFileValidation(Convert.ToString(uploadRow("AttachmentList"))) & "_" & Convert.ToString(uploadRow("SortOrder"))
                     End If
                 Next
 
                 ' CheckedAttachments ends with the ordering list. For example, ",A" followed by
-                ' ",X_4,A_1".
+                ' "UploadOrder,X_4,A_1".
                 CheckedAttachments &= UploadOrder
                 If cmbOptions.Text = "File#" Then
                     FileClaim = 1

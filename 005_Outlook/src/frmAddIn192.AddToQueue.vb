@@ -119,6 +119,8 @@ Partial Public Class frmAddIn192
                     ' If several report rows are included, the last one wins for
                     ' SelectedReportFileName. Only non-report rows with PDF checked go into
                     ' the comma list.
+                    CheckedAttachments = ""
+                    UploadOrder = "UploadOrder"
                     For Each drow As DataRow In dtAttachmentList.Rows
                         If drow("Include").ToString() = "True" And drow("Report").ToString() = "Y" And cmbUploadMethods.SelectedIndex <> 3 Then
                             SelectedReportFileName = drow("AttachmentList").ToString()
@@ -144,9 +146,9 @@ Partial Public Class frmAddIn192
                         End If
                     Next
 
-                    ' Both fields are appended to and never reset here, so each starts with a
-                    ' comma; e.g. ",a.pdf" & ",a.pdf_1,b.doc_2" gives
-                    ' ",a.pdf,a.pdf_1,b.doc_2".
+                    ' Both fields are reset to their first values before the lists are built, so
+                    ' each click starts afresh; e.g. ",a.pdf" & "UploadOrder,a.pdf_1,b.doc_2" gives
+                    ' ",a.pdfUploadOrder,a.pdf_1,b.doc_2".
                     CheckedAttachments = CheckedAttachments & UploadOrder
                     DirPath = Helper.GetPath()
                     ' There is one queue file per user: "<Username>Queue.xml" under
@@ -218,7 +220,7 @@ Partial Public Class frmAddIn192
                 End Try
             Else '' Report
 
-                strFolderName = Helper.AcId & "_" & Format(Now(), "ddMMMyy_hhmmssms")
+                strFolderName = Helper.AcId & "_" & Format(Now(), "ddMMMyy_HHmmssfff")
                 Try
                     Helper.WriteLog("Entered in Add To Queue", "")
                     If cmbOptions.Text = "File#" Then
@@ -257,6 +259,7 @@ Partial Public Class frmAddIn192
                     ElseIf cmbEmailBodyOptions.SelectedIndex = 4 Then
                         Helper.UploadEmailBody = 5
                     End If
+                    CheckedReports = ""
                     For Each drow As DataRow In dtAttachmentList.Rows
                         If drow("Include").ToString() = "True" And drow("Report").ToString() = "Y" And cmbUploadMethods.SelectedIndex <> 3 Then
                             SelectedReportFileName = drow("AttachmentList").ToString()

@@ -201,6 +201,11 @@ ByVal e As System.EventArgs) Handles BtnGetEnsuredName.Click
                 Exit Sub
             End If
 
+            ' The lists are built afresh on each click, from the fields' first values.
+            CheckedAttachments = ""
+            CheckedReports = ""
+            UploadOrder = "UploadOrder"
+
             ' only execute this code block if the selection is not "Upload Email body only"
 
             If cmbUploadMethods.SelectedIndex <> 3 Then
@@ -218,8 +223,7 @@ ByVal e As System.EventArgs) Handles BtnGetEnsuredName.Click
                     End If
 
                     ' Each entry is added with a leading comma. Two included PDFs that are not
-                    ' reports give ",<name1>,<name2>". This field is appended to, not reset, in
-                    ' this method.
+                    ' reports give ",<name1>,<name2>".
                     For Each dr As DataRow In dtAttachmentList.Rows
                         If dr("Include").ToString = "True" And dr("PDF").ToString = "True" And dr("Report").ToString = "N" Then
                             CheckedAttachments &= "," & AttFileValidation(dr("AttachmentList").ToString)

@@ -205,9 +205,13 @@ Public Class UploadFormTests
             Dim mail = SelectMail(True, "to_open.txt")
             Dim form = OpenUploadForm("jsmith", "Demo2024")
             Confirm(form, "F1001")
-            ' The form reacts only below the grid's header (screen Y over 344).
+            ' The double-click counts on a grid cell wherever the form sits: here at the top of
+            ' the screen, where the cell's screen Y is below the old fixed threshold of 344.
             Ui(Sub()
-                   Cursor.Position = New Drawing.Point(100, 400)
+                   form.Top = 0
+                   Dim cell = Grid(form).GetCellBounds(0, 2)
+                   Cursor.Position = Grid(form).PointToScreen(New Drawing.Point(cell.X + 5, cell.Y + cell.Height \ 2))
+                   Assert.True(Cursor.Position.Y < 344)
                    Grid(form).CurrentCell = New DataGridCell(0, 2)
                    GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid(form), {EventArgs.Empty})
                End Sub)
