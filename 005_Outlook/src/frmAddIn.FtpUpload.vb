@@ -131,12 +131,11 @@ Partial Public Class frmAddIn
                         End If
                         strAttFilePath = AttFileValidation(EmailImagesBK(0).ToString)
                         strAttFileName = System.IO.Path.GetFileNameWithoutExtension(strAttFilePath)
-                        ' The stamp uses .NET custom format letters, so "ms" is minute then
-                        ' second, not milliseconds, and "hh" is a 12-hour clock with no AM/PM
-                        ' marker. At 14:07:09 the time part reads "02070979", so "logo.png"
-                        ' becomes "logo_EmbeddedImage" plus the day, month and year, then
-                        ' "_02070979.png".
-                        strAttFileName = strAttFileName & "_EmbeddedImage" & Format(Now, "ddMMMyy_hhmmssms")
+                        ' The stamp uses .NET custom format letters: "HH" is the 24-hour clock and
+                        ' "fff" the milliseconds. At 14:07:09.123 the time part reads "140709123",
+                        ' so "logo.png" becomes "logo_EmbeddedImage" plus the day, month and year,
+                        ' then "_140709123.png".
+                        strAttFileName = strAttFileName & "_EmbeddedImage" & Format(Now, "ddMMMyy_HHmmssfff")
                         strExtension = System.IO.Path.GetExtension(strAttFilePath)
                         strAttFilePath = strAttFileName & strExtension
                         strAttachmentName = System.IO.Path.Combine(strAttachmentPath, strAttFilePath)
@@ -177,7 +176,7 @@ Partial Public Class frmAddIn
                         End If
                         strAttFilePath = AttFileValidation(EmailImagesBK(0).ToString)
                         strAttFileName = System.IO.Path.GetFileNameWithoutExtension(strAttFilePath)
-                        strAttFileName = strAttFileName & "_EmbeddedImage" & Format(Now, "ddMMMyy_hhmmssms")
+                        strAttFileName = strAttFileName & "_EmbeddedImage" & Format(Now, "ddMMMyy_HHmmssfff")
                         strExtension = System.IO.Path.GetExtension(strAttFilePath)
                         strAttFilePath = strAttFileName & strExtension
                         strAttachmentName = System.IO.Path.Combine(strAttachmentPath.Replace("\Attachments", ""), strAttFilePath)

@@ -488,10 +488,9 @@ Partial Public Class frmAddIn
                 Else
                     strFileName = AttFileValidation(EmailImagesBK(i).ToString())
                     Dim imgtempfilename As String = IO.Path.GetFileNameWithoutExtension(strFileName)
-                    ' With VB Format, "hh" is the 12-hour clock and the trailing "ms" is minute
-                    ' then second again, not milliseconds. The stamp therefore resolves only to
-                    ' the second, and 1 am and 1 pm give the same hour.
-                    imgtempfilename = imgtempfilename & "_EmbeddedImage" & Format(Now(), "ddMMMyy_hhmmssms")
+                    ' HH is a 24-hour clock and fff gives milliseconds; the loop index keeps names
+                    ' distinct within one call.
+                    imgtempfilename = imgtempfilename & "_EmbeddedImage" & Format(Now(), "ddMMMyy_HHmmssfff") & "_" & i.ToString
                     Dim ext As String = IO.Path.GetExtension(strFileName)
                     strFileName = imgtempfilename & ext
 

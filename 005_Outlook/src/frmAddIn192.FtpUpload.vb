@@ -133,7 +133,7 @@ Partial Public Class frmAddIn192
                         strAttFilePath = AttFileValidation(EmailImagesBK(0).ToString)
                         filename = IO.Path.GetFileNameWithoutExtension(strAttFilePath)
                         ''changes to add timestamp for embedded images
-                        filename = filename & "_EmbeddedImage" & Format(Now(), "ddMMMyy_hhmmssms")
+                        filename = filename & "_EmbeddedImage" & Format(Now(), "ddMMMyy_HHmmssfff")
                         extension = IO.Path.GetExtension(strAttFilePath)
                         strAttFilePath = filename & extension
                         strAttachmentName = IO.Path.Combine(strAttachmentPath, strAttFilePath)
@@ -172,7 +172,7 @@ Partial Public Class frmAddIn192
                         strAttFilePath = AttFileValidation(EmailImagesBK(0).ToString)
                         filename = IO.Path.GetFileNameWithoutExtension(strAttFilePath)
                         ''changes to add timestamp for embedded images
-                        filename = filename & "_EmbeddedImage" & Format(Now(), "ddMMMyy_hhmmssms")
+                        filename = filename & "_EmbeddedImage" & Format(Now(), "ddMMMyy_HHmmssfff")
                         extension = IO.Path.GetExtension(strAttFilePath)
                         strAttFilePath = filename & extension
                         strAttachmentName = IO.Path.Combine(strAttachmentPath.Replace("\Attachments", ""), strAttFilePath)
