@@ -503,7 +503,7 @@ Partial Public Class frmAddIn192
         End If
         ' Set before the email body index is assigned so that its change handler skips validation
         ' once and clears the flag. If the restored index equals the current one, no change event
-        ' fires and the flag stays set for the next change.
+        ' fires, so the flag is also cleared below.
         FromQueueForm = True
         If dtDetails.DefaultView(0)("EmailBodyOption").ToString <> "" Then
             If dtDetails.DefaultView(0)("EmailBodyOption").ToString = "Do not include" Then
@@ -520,6 +520,7 @@ Partial Public Class frmAddIn192
 
 
         End If
+        FromQueueForm = False
 
         ' The PDFATTACHMENT marker is stripped before parsing so it does not end up in the last
         ' attachment name.
