@@ -134,13 +134,16 @@ Partial Public Class frmAddIn
             If Not objFTP Is Nothing Then
                 ' Disconnect is called only on a session that is not already disconnected. Dispose
                 ' still runs in both cases.
-                If Not objFTP.State = WeOnlyDo.Client.States.Disconnected Then
-                    objFTP.Disconnect()
-                End If
-                objFTP.Dispose()
-                ' Clearing the reference makes the Nothing check above skip the disposed object on
-                ' any later close.
-                objFTP = Nothing
+                Try
+                    If Not objFTP.State = WeOnlyDo.Client.States.Disconnected Then
+                        objFTP.Disconnect()
+                    End If
+                Finally
+                    objFTP.Dispose()
+                    ' Clearing the reference makes the Nothing check above skip the disposed object
+                    ' on any later close.
+                    objFTP = Nothing
+                End Try
             End If
             ' This turns the Outlook object-model and CDO security prompts back on once the window
             ' closes.

@@ -121,11 +121,14 @@ Public Class frmQueue
         ViewQueue = False
         Try
             If objFTP IsNot Nothing Then
-                If objFTP.State <> States.Disconnected Then
-                    objFTP.Disconnect()
-                End If
-                objFTP.Dispose()
-                objFTP = Nothing
+                Try
+                    If objFTP.State <> States.Disconnected Then
+                        objFTP.Disconnect()
+                    End If
+                Finally
+                    objFTP.Dispose()
+                    objFTP = Nothing
+                End Try
             End If
         Catch ex As Exception
 

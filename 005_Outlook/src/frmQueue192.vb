@@ -115,13 +115,16 @@ Public Class frmQueue192
         ViewQueue = False
         Try
             If Not objFTP Is Nothing Then
-                ' The connection is closed before the client is disposed. Errors are ignored so
-                ' that closing is never blocked.
-                If Not objFTP.State = WeOnlyDo.Client.States.None Then 'The connection is not closed
-                    objFTP.Disconnect()
-                End If
-                objFTP.Dispose()
-                objFTP = Nothing
+                ' The connection is closed before the client is disposed, which happens even when
+                ' closing fails. Errors are ignored so that closing is never blocked.
+                Try
+                    If Not objFTP.State = WeOnlyDo.Client.States.None Then 'The connection is not closed
+                        objFTP.Disconnect()
+                    End If
+                Finally
+                    objFTP.Dispose()
+                    objFTP = Nothing
+                End Try
             End If
         Catch ex As Exception
 
