@@ -581,6 +581,11 @@ Partial Public Class frmAddIn192
             ToolStripStatusLabel1.ForeColor = Drawing.Color.Red
             ToolStripStatusLabel1.Text = ex.Message & " (Please email the log file by clicking on 'Email Log' button)"
             Helper.WriteLog("" & vbNewLine & Now & vbNewLine & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace, "")
+        Finally
+            If web IsNot Nothing Then
+                web.Dispose()
+                web = Nothing
+            End If
         End Try
     End Sub
 #End Region
