@@ -89,10 +89,11 @@ Public Class frmProxySetting
             xel.InnerText = txt_password.Text
             xdata = xroot.AppendChild(xel)
 
-            Dim writer As New XmlTextWriter(path, System.Text.Encoding.UTF8)
-            writer.Formatting = Formatting.Indented
-            xd.Save(writer)
-            writer.Close()
+            Using writer As New XmlTextWriter(path, System.Text.Encoding.UTF8)
+                writer.Formatting = Formatting.Indented
+                xd.Save(writer)
+                writer.Close()
+            End Using
 
             Return True
 
