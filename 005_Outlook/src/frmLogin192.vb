@@ -547,9 +547,9 @@ Public Class frmLogin192
         End Try
     End Function
     ''' <summary>
-    ''' Flips each character across code 128: codes below 128 gain 128 and codes above 128 lose 128,
-    ''' so running it twice gives back the original text. For example, "A" (65) becomes Chr(193),
-    ''' and Chr(193) becomes "A" again.
+    ''' Flips each character across code 128: codes below 128 gain 128 and codes at or above 128
+    ''' lose 128, so running it twice gives back the original text. For example, "A" (65) becomes
+    ''' Chr(193), and Chr(193) becomes "A" again.
     ''' </summary>
     Public Function SimpleCrypt(ByVal Text As String) As String
         Dim Count As Integer
@@ -558,7 +558,7 @@ Public Class frmLogin192
         For Count = 1 To Len(Text)
             If Asc(Mid(Text, Count, 1)) < 128 Then
                 newChar = Asc(Mid(Text, Count, 1)) + 128
-            ElseIf Asc(Mid(Text, Count, 1)) > 128 Then
+            ElseIf Asc(Mid(Text, Count, 1)) >= 128 Then
                 newChar = Asc(Mid(Text, Count, 1)) - 128
             End If
             Mid(Text, Count, 1) = Chr(newChar)
