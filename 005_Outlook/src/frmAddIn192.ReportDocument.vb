@@ -335,11 +335,11 @@ Partial Public Class frmAddIn192
             If SelectedReportFileName <> "" Then
                 Dim FileName As String = QueueSubDir + _
                         "\" + SelectedReportFileName
-                ' The trailing backslash keeps a sibling folder from passing as the queue folder.
+                ' The trailing separator keeps a sibling folder from passing as the queue folder.
                 ' For example, with QueueSubDir "C:\Q\A", the name "..\x.pdf" resolves to
                 ' "C:\Q\x.pdf". That path does not start with "C:\Q\A\", so this throws. The
                 ' prefix "C:\Q\AB" is also rejected.
-                Dim QueueDirFullPath As String = System.IO.Path.GetFullPath(QueueSubDir).TrimEnd("\"c) + "\"
+                Dim QueueDirFullPath As String = System.IO.Path.GetFullPath(QueueSubDir).TrimEnd(System.IO.Path.DirectorySeparatorChar) + System.IO.Path.DirectorySeparatorChar
                 If Not System.IO.Path.GetFullPath(FileName).StartsWith(QueueDirFullPath, StringComparison.OrdinalIgnoreCase) Then
                     Throw New System.Exception("Invalid attachment file name: " + SelectedReportFileName)
                 End If

@@ -36,8 +36,8 @@ Public Class UploadTests
         Loop
     End Function
 
-    ''' <summary>Logs in from the host, confirms the File#, includes every attachment and submits.</summary>
-    Private Shared Function Submit(dpi As String, user As String, password As String, fileNo As String, Optional method As Integer = 1) As Form
+    ''' <summary>Logs in from the host, confirms the File#, includes every attachment (the first as the report if asked) and submits.</summary>
+    Private Shared Function Submit(dpi As String, user As String, password As String, fileNo As String, Optional method As Integer = 1, Optional report As Boolean = False) As Form
         Forms.NewSession(dpi)
         Forms.SelectMail(False, "upload_one.txt", "upload_two.txt")
         Dim form = Forms.OpenUploadForm(user, password)
@@ -47,6 +47,7 @@ Public Class UploadTests
                For Each row As DataRow In CType(Forms.Ctl(Of DataGrid)(form, "dgAttachments").DataSource, DataTable).Rows
                    row("Include") = True
                Next
+               If report Then CType(Forms.Ctl(Of DataGrid)(form, "dgAttachments").DataSource, DataTable).Rows(0)("Report") = "Y"
                Forms.Ctl(Of ComboBox)(form, "cmbUploadMethods").SelectedIndex = method
            End Sub)
         Return form
@@ -57,9 +58,10 @@ Public Class UploadTests
     <InlineData("192", "mjones", "Valde2024", "V2002", "UploadAttachmentValdevan", 1, "Attachments/upload_one.txt,Attachments/upload_two.txt,EmailBody.txt")>
     <InlineData("96", "jsmith", "Demo2024", "F1001", "UploadAttachment", 3, "upload_one.txt,upload_two.txt")>
     <InlineData("192", "jsmith", "Demo2024", "F1001", "UploadAttachment", 3, "upload_one.txt,upload_two.txt")>
-    Public Sub UploadNow_PutsTheFilesOnTheServerAndRecordsTheUpload(dpi As String, user As String, password As String, fileNo As String, operation As String, method As Integer, files As String)
+    <InlineData("192", "jsmith", "Demo2024", "F1003", "UploadAttachment", 1, "Attachments/upload_two.txt,upload_one.txt", True)>
+    Public Sub UploadNow_PutsTheFilesOnTheServerAndRecordsTheUpload(dpi As String, user As String, password As String, fileNo As String, operation As String, method As Integer, files As String, Optional report As Boolean = False)
         Dim before = Uploads(fileNo).Count
-        Dim form = Submit(dpi, user, password, fileNo, method)
+        Dim form = Submit(dpi, user, password, fileNo, method, report)
         Ui(Sub() Forms.Ctl(Of Button)(form, "btnSubmit").PerformClick())
         Assert.Equal("Upload Completed.", WaitStatus(form, Function(s) s.StartsWith("Upload ")))
         Dim record = Uploads(fileNo).Skip(before).Single()
