@@ -47,8 +47,7 @@ Public Class Helper
         Dim lIntPtr As IntPtr = GetDC(Nothing)
         Try
             Using lgraphics As Graphics = Graphics.FromHdc(lIntPtr)
-                Dim dpi As String = lgraphics.DpiX.ToString
-                Return dpi
+                Return lgraphics.DpiX.ToString
             End Using
         Finally
             ReleaseDC(Nothing, lIntPtr)

@@ -87,8 +87,7 @@ Public Class frmUpdate
         Dim hDC As IntPtr = GetDC(Nothing)
         Try
             Using myGraphics As Graphics = Graphics.FromHdc(hDC)
-                Dim dpi As String = myGraphics.DpiX.ToString()
-                GetDPI = dpi
+                Return myGraphics.DpiX.ToString()
             End Using
         Finally
             ReleaseDC(Nothing, hDC)

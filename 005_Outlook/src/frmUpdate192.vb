@@ -121,9 +121,7 @@ Public Class frmUpdate192
         Dim hDC As System.IntPtr = GetDC(Nothing)
         Try
             Using myGraphics As Graphics = Graphics.FromHdc(hDC)
-                Dim sDPI As String
-                sDPI = myGraphics.DpiX.ToString
-                Return sDPI
+                Return myGraphics.DpiX.ToString
             End Using
         Finally
             ReleaseDC(Nothing, hDC)
