@@ -82,7 +82,11 @@ Public Module Helper
         End Set
     End Property
 
-    Private Function GetDPI() As String
+    ''' <summary>
+    ''' The screen's DPI, read afresh each call (SystemDPI keeps the first reading); the update
+    ''' dialogs read it too. A null window handle gives the whole screen's device context.
+    ''' </summary>
+    Friend Function GetDPI() As String
         Dim lIntPtr As IntPtr = GetDC(Nothing)
         Try
             Using lgraphics As Graphics = Graphics.FromHdc(lIntPtr)

@@ -75,7 +75,7 @@ Public Class frmUpdate
         Connect.IsUpdate = False
         ' Only an exact "192" opens the high-DPI window. Any other value, such as 144, gets the
         ' standard one.
-        If GetDPI() = "192" Then
+        If Helper.GetDPI() = "192" Then
             Dim addInForm As New frmAddIn192
             addInForm.Show()
         Else
@@ -83,18 +83,6 @@ Public Class frmUpdate
             addInForm.Show()
         End If
     End Sub
-    Private Shared Function GetDPI() As String 'DPI = 96 or 192
-        Dim hDC As IntPtr = GetDC(Nothing)
-        Try
-            Using myGraphics As Graphics = Graphics.FromHdc(hDC)
-                Return myGraphics.DpiX.ToString()
-            End Using
-        Finally
-            ReleaseDC(Nothing, hDC)
-        End Try
-    End Function
-    Public Declare Function GetDC Lib "user32.dll" (ByVal hWnd As System.Runtime.InteropServices.HandleRef) As IntPtr
-    Private Declare Function ReleaseDC Lib "user32.dll" (ByVal hWnd As System.Runtime.InteropServices.HandleRef, ByVal hDC As IntPtr) As Integer
 
     Private Sub chkDoNotShow_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDoNotShow.CheckedChanged
         Try

@@ -13,13 +13,6 @@ Public Class frmUpdate192
     Dim strAppPath As String
     Dim strUpdateDate As String
 
-    <DllImport("user32.dll", EntryPoint:="GetDC")> _
-    Public Shared Function GetDC(ByVal hWnd As HandleRef) As IntPtr
-    End Function
-    <DllImport("user32.dll")> _
-    Private Shared Function ReleaseDC(ByVal hWnd As HandleRef, ByVal hDC As IntPtr) As Integer
-    End Function
-
     Public Sub New(ByVal pURL As String, ByVal pUpdateDate As String)
         InitializeComponent()
         strURL = pURL
@@ -104,7 +97,7 @@ Public Class frmUpdate192
         ' window.
         Connect.IsUpdate = False
         ' 192 is 2 × 96, i.e. 200% scaling; any other DPI gets the standard layout.
-        If GetDPI() = "192" Then
+        If Helper.GetDPI() = "192" Then
             Dim Frm As New frmAddIn192
             Frm.Show()
         Else
@@ -115,18 +108,7 @@ Public Class frmUpdate192
     End Sub
 
 
-    Private Shared Function GetDPI() As String
 
-        ' A null window handle gives the device context of the whole screen.
-        Dim hDC As System.IntPtr = GetDC(Nothing)
-        Try
-            Using myGraphics As Graphics = Graphics.FromHdc(hDC)
-                Return myGraphics.DpiX.ToString
-            End Using
-        Finally
-            ReleaseDC(Nothing, hDC)
-        End Try
-    End Function
 
     Private Sub chkDoNotShow_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDoNotShow.CheckedChanged
         Try

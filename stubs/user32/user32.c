@@ -1,10 +1,10 @@
-/* Stand-in for user32.dll's GetDC and ReleaseDC (the add-in's Helper.SystemDPI and
- * frmUpdate/192.GetDPI, the updater's Helper.GetDPI), which Mono lacks. Mono's System.Drawing
- * (libgdiplus) takes a device context for a GDI+ graphics handle: Graphics.FromHdc makes a new
- * graphics on the same X window. So GetDC hands back a libgdiplus graphics of the window (NULL:
- * the screen's root window), and DpiX is the screen's; ReleaseDC deletes it. Built with gcc by
- * user32.targets into libuser32.so; mapped by <dllmap dll="user32.dll" target="libuser32.so"/>
- * in the declaring assembly's .dll.config. */
+/* Stand-in for user32.dll's GetDC and ReleaseDC (the add-in's and the updater's
+ * Helper.GetDPI), which Mono lacks. Mono's System.Drawing (libgdiplus) takes a device context
+ * for a GDI+ graphics handle: Graphics.FromHdc makes a new graphics on the same X window. So
+ * GetDC hands back a libgdiplus graphics of the window (NULL: the screen's root window), and
+ * DpiX is the screen's; ReleaseDC deletes it. Built with gcc by user32.targets into
+ * libuser32.so; mapped by <dllmap dll="user32.dll" target="libuser32.so"/> in the declaring
+ * assembly's .dll.config. */
 
 typedef struct _XDisplay Display;
 extern Display *XOpenDisplay (const char *name);
