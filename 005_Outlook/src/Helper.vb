@@ -151,10 +151,24 @@ Public Module Helper
             ds.ReadXml(path)
             Dim row As DataRow = ds.Tables("ProxySetting").Rows(0)
             Dim proxy As New WebProxy(row("ProxyServer").ToString.Trim, CInt(row("ProxyPort").ToString.Trim))
-            proxy.Credentials = New NetworkCredential(row("ProxyUserName").ToString.Trim, row("ProxyPassword").ToString.Trim)
+            proxy.Credentials = New NetworkCredential(row("ProxyUserName").ToString.Trim, UnprotectProxyPassword(row("ProxyPassword").ToString.Trim))
             proxyObject = proxy
         End If
     End Sub
+
+    ''' <summary>The proxy password as ProxySetting.xml keeps it: encrypted for the current user.</summary>
+    Public Function ProtectProxyPassword(ByVal password As String) As String
+        Return Convert.ToBase64String(ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(password), Nothing, DataProtectionScope.CurrentUser))
+    End Function
+
+    ''' <summary>The password ProtectProxyPassword kept; a file saved before holds it as plain text.</summary>
+    Public Function UnprotectProxyPassword(ByVal stored As String) As String
+        Try
+            Return System.Text.Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(stored), Nothing, DataProtectionScope.CurrentUser))
+        Catch ex As Exception
+            Return stored
+        End Try
+    End Function
 
     ''' <summary>Value of an appSettings key in Outlook.dll.config beside the add-in; "" when absent.</summary>
     Public Function GetConfigValueFromKey(ByVal key As String) As String

@@ -14,7 +14,7 @@ Public Class frmProxySetting
             txt_server.Text = loadDt.Rows(0)("ProxyServer").ToString.Trim
             txt_port.Text = loadDt.Rows(0)("ProxyPort").ToString.Trim
             txt_username.Text = loadDt.Rows(0)("ProxyUserName").ToString.Trim
-            txt_password.Text = loadDt.Rows(0)("ProxyPassword").ToString.Trim
+            txt_password.Text = Helper.UnprotectProxyPassword(loadDt.Rows(0)("ProxyPassword").ToString.Trim)
         End If
 
     End Sub
@@ -86,7 +86,7 @@ Public Class frmProxySetting
             xel.InnerText = txt_username.Text
             xdata = xroot.AppendChild(xel)
             xel = xd.CreateElement("ProxyPassword")
-            xel.InnerText = txt_password.Text
+            xel.InnerText = Helper.ProtectProxyPassword(txt_password.Text)
             xdata = xroot.AppendChild(xel)
 
             Using writer As New XmlTextWriter(path, System.Text.Encoding.UTF8)

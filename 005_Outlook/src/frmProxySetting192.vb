@@ -16,7 +16,7 @@ Public Class frmProxySetting192
             txt_server.Text = xDt.Rows(0)("ProxyServer").ToString().Trim()
             txt_port.Text = xDt.Rows(0)("ProxyPort").ToString().Trim()
             txt_username.Text = xDt.Rows(0)("ProxyUserName").ToString().Trim()
-            txt_password.Text = xDt.Rows(0)("ProxyPassword").ToString().Trim()
+            txt_password.Text = Helper.UnprotectProxyPassword(xDt.Rows(0)("ProxyPassword").ToString().Trim())
         End If
 
     End Sub
@@ -87,7 +87,7 @@ Public Class frmProxySetting192
             root.AppendChild(nodeProxyUserName)
 
             nodeProxyPassword = xmlDoc.CreateElement("ProxyPassword")
-            nodeProxyPassword.InnerText = txt_password.Text
+            nodeProxyPassword.InnerText = Helper.ProtectProxyPassword(txt_password.Text)
             root.AppendChild(nodeProxyPassword)
 
 

@@ -156,6 +156,8 @@ Public Class LoginTests
             Assert.True(seen.Wait(20000))
             Assert.Contains("http://webservice.invalid:5080/OutlookWebServices.asmx", seen.Result)
             Assert.Equal("proxyuser", CType(Helper.proxyObject.Credentials, NetworkCredential).UserName)
+            Assert.Equal("proxypass", CType(Helper.proxyObject.Credentials, NetworkCredential).Password)
+            Assert.DoesNotContain("proxypass", File.ReadAllText(Path.Combine(Helper.GetPath(), "ProxySetting.xml")))
             Answer() ' the web service error
             Assert.Equal("Invalid Login Credentials!", Answer())
             Assert.True(Eventually(Function() Ctl(Of TextBox)(login, "txtUsername").Text = ""))
@@ -167,6 +169,7 @@ Public Class LoginTests
         clickLink()
         proxyForm = WaitFor(Function(f) f.Name.StartsWith("frmProxySetting"))
         Assert.Equal(port.ToString(), Ctl(Of TextBox)(proxyForm, "txt_port").Text)
+        Assert.Equal("proxypass", Ctl(Of TextBox)(proxyForm, "txt_password").Text)
         Ui(Sub()
                Ctl(Of Button)(proxyForm, "btn_remove").PerformClick()
                proxyForm.Close()
