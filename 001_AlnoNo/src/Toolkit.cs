@@ -1749,6 +1749,7 @@ namespace AlnoNo {
 		/// <param name="InputFileName">Input PDF file name.</param>
 		/// <returns>Result of opening the file.</returns>
 		public short OpenInputFile(string InputFileName) {
+			m_InFields = null; // the fields read are those of the file opened last
 			return ToolkitWrapper.APTK_GetPropertyIS(m_Toolkit, false, -1, APTK_prop_TK_I_S_OpenInputFile, InputFileName);
 		}
 

@@ -63,6 +63,8 @@ public class AlnoNoTests {
 		Assert.Equal(2, items.Count);
 		Assert.Equal("r", items.Item("Red").ExportValue);
 		Assert.Null(tk.FieldInfo("Nope", 0));
+		Assert.Equal(0, tk.OpenInputFile(Extra));
+		Assert.Equal(0, tk.GetInputFields().Count);
 	}
 
 	[Fact]
