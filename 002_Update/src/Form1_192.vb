@@ -182,6 +182,12 @@ Public Class Form1_192
                 mProcess.StartInfo.Arguments = strMsiFilePath
                 mProcess.Start()
                 mProcess.WaitForExit()
+                ' 0 is success and 3010 success that asks for a restart; any other code is a failed
+                ' or cancelled install.
+                If mProcess.ExitCode <> 0 AndAlso mProcess.ExitCode <> 3010 Then
+                    MessageBox.Show("The installer ended with code " & mProcess.ExitCode & ". The update is not installed.", "Update", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Exit Sub
+                End If
                 mProcess.Close()
                 mProcess = Nothing
                 IO.File.Delete(strLocalConfigTempPath)
@@ -220,6 +226,10 @@ Public Class Form1_192
                     Exit For
                 End If
             Next
+        Catch ex As System.ComponentModel.Win32Exception
+            ' Only MainModule throws this, and only for a process named OUTLOOK: one the updater
+            ' may not read is still Outlook running.
+            bIsOutlook = True
         Catch ex As Exception
             bIsOutlook = False
         End Try

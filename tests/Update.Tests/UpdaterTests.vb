@@ -86,6 +86,18 @@ Public Class UpdaterTests
             Assert.Single(File.ReadAllLines(msiLog))
             Ui(Sub() form.Close())
             WaitClosed(Function(f) f Is form)
+
+            ' A package without the installer: the install fails, and that is shown, not success.
+            File.Delete(Path.Combine(programFolder, "OutlookSetup.msi"))
+            Dim content = Directory.CreateDirectory(Path.Combine(PublicDocs, "nomsi")).FullName
+            File.WriteAllText(Path.Combine(content, "readme.txt"), "no installer")
+            Dim noMsi = Path.Combine(PublicDocs, "nomsi.zip")
+            Call New ICSharpCode.SharpZipLib.Zip.FastZip().CreateZip(noMsi, content, False, "")
+            form = StartUpdater(New Uri(noMsi).AbsoluteUri, FutureDate)
+            Post(Sub() form.btnNext.PerformClick())
+            Assert.StartsWith("The installer ended with code", Answer())
+            Ui(Sub() form.Close())
+            WaitClosed(Function(f) f Is form)
         Finally
             Environment.CurrentDirectory = workingFolder
         End Try
