@@ -109,6 +109,8 @@ Partial Public Class frmAddIn
                 Next
             End If
 
+        Else
+            chkIncludeEmailBodyAsAttachment.Enabled = True
         End If
 
         ' Same enabling rule as in chkIncludeEmailBodyAsAttachment_CheckedChanged. Both handlers

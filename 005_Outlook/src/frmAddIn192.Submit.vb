@@ -13,7 +13,7 @@ Partial Public Class frmAddIn192
     ''' <summary>
     ''' Checking the body-as-report option turns off and locks the body-as-attachment option. It
     ''' also resets every attachment row's Report flag to "N", so each included attachment goes back
-    ''' into the upload order. Unchecking it does not unlock the attachment option again.
+    ''' into the upload order. Unchecking it unlocks the attachment option again.
     ''' </summary>
     Private Sub chkIncludeEmailBody_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkIncludeEmailBodyAsReport.CheckedChanged
         If chkIncludeEmailBodyAsReport.Checked = True Then
@@ -29,6 +29,8 @@ Partial Public Class frmAddIn192
                     dr("Report") = "N"
                 Next
             End If
+        Else
+            chkIncludeEmailBodyAsAttachment.Enabled = True
         End If
 
         ' The header option and the text/PDF choice only apply while the body goes out in some

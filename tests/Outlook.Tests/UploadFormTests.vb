@@ -122,6 +122,12 @@ Public Class UploadFormTests
                Assert.Equal("Report (HTML)", Ctl(Of ComboBox)(form, "cmbEmailBodyOptions").Items(1))
                ' The inline image is kept out of the grid, for the body.
                Assert.Equal({"logo.png"}, CType(form.GetType().GetField("EmailImagesBK").GetValue(form), ArrayList).ToArray())
+               ' The body goes as the report or as an attachment; unticking the report frees the other.
+               Dim asReport = Ctl(Of CheckBox)(form, "chkIncludeEmailBodyAsReport"), asAttachment = Ctl(Of CheckBox)(form, "chkIncludeEmailBodyAsAttachment")
+               asReport.Checked = True
+               Assert.False(asAttachment.Enabled)
+               asReport.Checked = False
+               Assert.True(asAttachment.Enabled)
            End Sub)
     End Sub
 
