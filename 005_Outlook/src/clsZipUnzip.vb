@@ -103,15 +103,14 @@ Public Class clsZipUnzip
         Try
             For Each loFile As String In Directory.GetFiles(loDirectory)
                 ZipFile(loFile, loZipOutputStream, True)
-                ' Check if the file is nested inside a folder
-                ' if it is, then make a recursive call to the current function
-                Try
-                    For Each loFolder As String In Directory.GetDirectories(loFile)
-                        AddEntryToZipFile(loFolder, loZipOutputStream)
-                    Next
-                Catch ex As Exception
-                End Try
             Next
+            ' Each subfolder of the directory is zipped by a recursive call
+            Try
+                For Each loFolder As String In Directory.GetDirectories(loDirectory)
+                    AddEntryToZipFile(loFolder, loZipOutputStream)
+                Next
+            Catch ex As Exception
+            End Try
         Catch ex As Exception
 
         End Try
