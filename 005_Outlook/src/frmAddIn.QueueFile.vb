@@ -29,8 +29,6 @@ Partial Public Class frmAddIn
 
             'Create Fourth Node for File Number.
             Element = doc.CreateElement("FileNo")
-            ' FileNo depends on cmbOptions while ClaimNo depends on rdbClaim. The two controls are
-            ' read independently.
             If cmbOptions.Text = "File#" Then
                 Element.InnerText = txtFile.Text
             Else
@@ -40,7 +38,7 @@ Partial Public Class frmAddIn
 
             'Create Fifth Node for Claim Number.
             Element = doc.CreateElement("ClaimNo")
-            If rdbClaim.Checked = True Then
+            If cmbOptions.Text = "Claim#" Then
                 Element.InnerText = txtFile.Text
             Else
                 Element.InnerText = ""
@@ -183,7 +181,7 @@ Partial Public Class frmAddIn
 
             'Create Fifth Node for Claim Number.
             Element = doc.CreateElement("ClaimNo")
-            If rdbClaim.Checked = True Then
+            If cmbOptions.Text = "Claim#" Then
                 Element.InnerText = txtFile.Text
             Else
                 Element.InnerText = ""
@@ -336,7 +334,7 @@ Partial Public Class frmAddIn
 
             'Create Fifth Node for Claim Number.
             Element = doc.CreateElement("ClaimNo")
-            If rdbClaim.Checked = True Then
+            If cmbOptions.Text = "Claim#" Then
                 Element.InnerText = txtFile.Text
             Else
                 Element.InnerText = ""

@@ -337,9 +337,9 @@ Partial Public Class frmAddIn192
         Try
             If Me.InvokeRequired Then
                 Dim du As New dlgUpdate_UI(AddressOf UpdateStatus)
-                ' Off the form's thread, the update is started asynchronously through the delegate
-                ' with StatusUpdateCallback as its completion. The caller does not wait for it.
-                du.BeginInvoke(StatusMessage, fontcolor, AddressOf StatusUpdateCallback, du)
+                ' Off the form's thread, the update is queued to the form's thread. The caller does
+                ' not wait for it.
+                Me.BeginInvoke(du, StatusMessage, fontcolor)
             Else
                 UpdateStatus(StatusMessage, fontcolor)
             End If

@@ -26,8 +26,6 @@ Partial Public Class frmAddIn192
             node.Attributes("IdValue").Value = strEntryId.ToString.Trim
 
             Element = doc.CreateElement("FileNo")
-            ' FileNo follows cmbOptions while ClaimNo follows rdbClaim. The two are decided
-            ' independently, so both can hold txtFile.Text or both be empty.
             If cmbOptions.Text = "File#" Then
                 Element.InnerText = txtFile.Text
             Else
@@ -36,7 +34,7 @@ Partial Public Class frmAddIn192
             node.AppendChild(Element)
 
             Element = doc.CreateElement("ClaimNo")
-            If rdbClaim.Checked Then
+            If cmbOptions.Text = "Claim#" Then
                 Element.InnerText = txtFile.Text
             Else
                 Element.InnerText = ""
@@ -172,7 +170,7 @@ Partial Public Class frmAddIn192
             node.AppendChild(Element)
 
             Element = doc.CreateElement("ClaimNo")
-            If rdbClaim.Checked Then
+            If cmbOptions.Text = "Claim#" Then
                 Element.InnerText = txtFile.Text
             Else
                 Element.InnerText = ""
@@ -309,7 +307,7 @@ Partial Public Class frmAddIn192
             node.AppendChild(Element)
 
             Element = doc.CreateElement("ClaimNo")
-            If rdbClaim.Checked Then
+            If cmbOptions.Text = "Claim#" Then
                 Element.InnerText = txtFile.Text
             Else
                 Element.InnerText = ""

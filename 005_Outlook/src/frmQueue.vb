@@ -261,14 +261,17 @@ Public Class frmQueue
                 If DGQueue.Rows(i).Cells(0).Value = True Then
                     arrStore.Add(Convert.ToString(DGQueue.Rows(i).Cells("StoreID").Value))
                     arrEntry.Add(Convert.ToString(DGQueue.Rows(i).Cells("EntryID").Value))
-                    ' Claim# is used over File# when both are set. A row with neither adds nothing
-                    ' to arrFileClaimField or arrFileClaimValue.
+                    ' Claim# is used over File# when both are set. A row with neither adds empty
+                    ' values, so the lists stay in step.
                     If Convert.ToString(DGQueue.Rows(i).Cells("Claim#").Value) <> "" Then
                         arrFileClaimField.Add("CLAIM")
                         arrFileClaimValue.Add(Convert.ToString(DGQueue.Rows(i).Cells("Claim#").Value))
                     ElseIf Convert.ToString(DGQueue.Rows(i).Cells("File#").Value) <> "" Then
                         arrFileClaimField.Add("FILE")
                         arrFileClaimValue.Add(Convert.ToString(DGQueue.Rows(i).Cells("File#").Value))
+                    Else
+                        arrFileClaimField.Add("")
+                        arrFileClaimValue.Add("")
                     End If
                     ' Raw cell values are stored as they are. Upload and UploadToWebService convert them with
                     ' ToString.
@@ -760,7 +763,7 @@ Public Class frmQueue
         Try
             If InvokeRequired Then
                 Dim D As New dlgUpdate_UI(AddressOf UpdateStatus)
-                D.BeginInvoke(StatusMessage, fontcolor, AddressOf StatusUpdateCallback, D)
+                Me.BeginInvoke(D, StatusMessage, fontcolor)
             Else
                 UpdateStatus(StatusMessage, fontcolor)
             End If
@@ -783,7 +786,7 @@ Public Class frmQueue
     Private Sub UpdateControls(ByVal Enable As Boolean)
         If InvokeRequired Then
             Dim D As New dlgUpdate_Buttons(AddressOf Update_Controls)
-            D.BeginInvoke(Enable, AddressOf ButtonsCallback, D)
+            Me.BeginInvoke(D, Enable)
         Else
             Update_Controls(Enable)
         End If
@@ -802,7 +805,7 @@ Public Class frmQueue
     Private Sub CallLoadGrid(ByVal dt As DataTable)
         If InvokeRequired Then
             Dim D As New dlgLoad(AddressOf LoadGridEnd)
-            D.BeginInvoke(dt, AddressOf GridCallback, D)
+            Me.BeginInvoke(D, dt)
         Else
             LoadGridEnd(dt)
         End If
@@ -1347,6 +1350,9 @@ Public Class frmQueue
                             UpdateMsg = "PutFile(): " & Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\" & "EmailBody.html"
                             objFTP.PutFile(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\" & "EmailBody.html", strFTPEntryIDPath)
                             strEmailBodyFormat = "EmailBody.html"
+                        Else
+                            ' Nothing to send: the listing's DoneEvent moves the chain on.
+                            objFTP.ListDir(objFTP.RemotePath)
                         End If
 
                         ' The last selected item goes to Disconnect so that Complete WebService
@@ -1436,13 +1442,12 @@ Public Class frmQueue
                     dtEntryId.Rows.Clear()
                     web.Dispose()
                     web = Nothing
-                    blProcessed = True
+                    ' A failed item keeps its queue entry and its local copy, so it can be sent again.
+                    blProcessed = flagCurrentUploadSuccess
                     strTempStoreId = stStoreID
                     strTempEntryId = stEntryId
                     itemCount = itemCount + 1
-                    ' The local copy of the email folder is removed whether or not the report call
-                    ' succeeded.
-                    If Directory.Exists(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath) Then
+                    If flagCurrentUploadSuccess AndAlso Directory.Exists(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath) Then
                         Directory.Delete(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath, True)
                     End If
 
@@ -1473,9 +1478,9 @@ Public Class frmQueue
                     End If
                     blConnect = False
                     IsActionDisconnect = False
-                    ' Only the final item's queue entry is removed here. Earlier items were
-                    ' removed at their following Create Directory pass.
-                    DeleteUploadEntry(stEntryId)
+                    ' Only the final item's queue entry is removed here, if it was sent. Earlier
+                    ' items were removed at their following Create Directory pass.
+                    If flagCurrentUploadSuccess Then DeleteUploadEntry(stEntryId)
                     CallUpdateStatus("Upload completed.", Color.Black)
                     WriteLog("Upload completed.")
                     ' strFailedUploads accumulates report titles for every run while the form
@@ -1629,6 +1634,7 @@ Public Class frmQueue
             web = Nothing
 
         Catch ex As Exception
+            flagCurrentUploadSuccess = False
             CallUpdateStatus(ex.Message, Color.Red)
             WriteLog(vbCrLf & Now & vbCrLf & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
             ' Re-enabled so the user can still exit or send the log after a failure.

@@ -303,6 +303,10 @@ Public Class frmQueue192
                     ElseIf (Convert.ToString(DGQueue.Rows(i).Cells("File#").Value) <> "") Then
                         arrFileClaimField.Add("FILE")
                         arrFileClaimValue.Add(Convert.ToString(DGQueue.Rows(i).Cells("File#").Value))
+                    Else
+                        ' Neither is filled: empty values keep the lists in step.
+                        arrFileClaimField.Add("")
+                        arrFileClaimValue.Add("")
                     End If
                     arrUploadOption.Add(DGQueue.Rows(i).Cells("UploadOption").Value)
                     arrReportTitle.Add(Convert.ToString(DGQueue.Rows(i).Cells("ReportTitle").Value))
@@ -844,8 +848,8 @@ Public Class frmQueue192
                 End If
             End If
 
-            If ((objFTP.State <> WeOnlyDo.Client.States.ConnectFailed) Or (objFTP.State <> WeOnlyDo.Client.States.PortOpenFailed) Or (objFTP.State <> WeOnlyDo.Client.States.Closing) _
-            Or (objFTP.State <> WeOnlyDo.Client.States.ListFailed)) AndAlso Uploaded = False Then
+            If ((objFTP.State <> WeOnlyDo.Client.States.ConnectFailed) And (objFTP.State <> WeOnlyDo.Client.States.PortOpenFailed) And (objFTP.State <> WeOnlyDo.Client.States.Closing) _
+            And (objFTP.State <> WeOnlyDo.Client.States.ListFailed)) AndAlso Uploaded = False Then
                 Upload()
             End If
         Catch ex As Exception
@@ -857,10 +861,10 @@ Public Class frmQueue192
     Private Sub CallUpdateStatus(ByVal StatusMessage As String, ByVal fontcolor As Color)
         Try
             ' Called from FTP event handlers as well as from the UI. Off the UI thread the update
-            ' is started asynchronously, and StatusUpdateCallback is its empty completion callback.
+            ' is queued to the UI thread.
             If Me.InvokeRequired Then
                 Dim dlg As New dlgUpdate_UI(AddressOf UpdateStatus)
-                dlg.BeginInvoke(StatusMessage, fontcolor, AddressOf StatusUpdateCallback, dlg)
+                Me.BeginInvoke(dlg, StatusMessage, fontcolor)
             Else
                 UpdateStatus(StatusMessage, fontcolor)
             End If
@@ -882,7 +886,7 @@ Public Class frmQueue192
         ' Same pattern as CallUpdateStatus, for the Upload and Delete buttons only.
         If Me.InvokeRequired Then
             Dim dlg As New dlgUpdate_Buttons(AddressOf Update_Controls)
-            dlg.BeginInvoke(Enable, AddressOf ButtonsCallback, dlg)
+            Me.BeginInvoke(dlg, Enable)
         Else
             Update_Controls(Enable)
         End If
@@ -902,7 +906,7 @@ Public Class frmQueue192
     Private Sub CallLoadGrid(ByVal dt As DataTable)
         If Me.InvokeRequired Then
             Dim dlg As New dlgLoad(AddressOf LoadGridEnd)
-            dlg.BeginInvoke(dt, AddressOf GridCallback, dlg)
+            Me.BeginInvoke(dlg, dt)
 
         Else
             LoadGridEnd(dt)
@@ -1477,6 +1481,9 @@ Public Class frmQueue192
                                 UpdateMsg = "PutFile(): " & Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\EmailBody.html"
                                 objFTP.PutFile(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath & "\EmailBody.html", strFTPEntryIDPath)
                                 strEmailBodyFormat = "EmailBody.html"
+                            Else
+                                ' Nothing to send: the listing's DoneEvent moves the chain on.
+                                objFTP.ListDir(objFTP.RemotePath)
                             End If
                         End If
                         If arrStore.Count - 1 = itemCount Then
@@ -1568,18 +1575,17 @@ Public Class frmQueue192
                     dtEntryId.Rows.Clear()
                     web.Dispose()
                     web = Nothing
-                    ' The finished email is marked for removal from the queue whatever UploadToWebService
-                    ' returned. Only the server-side source cleanup above depends on
-                    ' flagCurrentUploadSuccess.
-                    blProcessed = True
+                    ' Only an email that was filed is marked for removal from the queue. A failed
+                    ' one keeps its entry and its local files, so it can be sent again.
+                    blProcessed = flagCurrentUploadSuccess
                     strTempStoreId = stStoreID
                     strTempEntryId = stEntryId
                     ' Moves to the next selected email. The next Upload call reads every parallel
                     ' list at this new index.
                     itemCount = itemCount + 1
-                    ' The local copy of the email's files is deleted as soon as its round
+                    ' The local copy of a filed email's files is deleted as soon as its round
                     ' finishes.
-                    If Directory.Exists(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath) Then
+                    If flagCurrentUploadSuccess AndAlso Directory.Exists(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath) Then
                         Directory.Delete(Dirpath & "\" & Helper.GetStroreLocationNew(stStoreID) & "\" & strPath, True)
                     End If
                     ' A new client is created and connected for the next email. Its connect and
@@ -1611,9 +1617,10 @@ Public Class frmQueue192
                     End If
                     blConnect = False
                     IsActionDisconnect = False
-                    ' Removes only the last email. Earlier ones were removed one round late in
-                    ' "Create Directory". Only rows still checked in the grid are matched.
-                    DeleteUploadEntry(stEntryId)
+                    ' Removes only the last email, if it was filed. Earlier ones were removed one
+                    ' round late in "Create Directory". Only rows still checked in the grid are
+                    ' matched.
+                    If flagCurrentUploadSuccess Then DeleteUploadEntry(stEntryId)
                     CallUpdateStatus("Upload completed.", Color.Black)
                     WriteLog("Upload completed.", "")
 
@@ -1693,8 +1700,8 @@ Public Class frmQueue192
             Dim EmailLogID As Integer
             Dim strIp As String
             UploadStatus = False
-            ' An empty or unparsable ReportDate throws here. The catch then leaves
-            ' flagCurrentUploadSuccess at the value from the previous email.
+            ' An empty or unparsable ReportDate throws here. The catch then marks the email as
+            ' failed.
             Dim dateReportDate As DateTime = Convert.ToDateTime(arrReportDate(itemCount).ToString())
             ' An empty flag is written back to the list as "False" before it is sent.
             If arrSelectedReportFileChecked(itemCount).ToString() = "" Then
@@ -1755,6 +1762,7 @@ Public Class frmQueue192
             web.Dispose()
             web = Nothing
         Catch ex As Exception
+            flagCurrentUploadSuccess = False
             CallUpdateStatus(ex.Message, Color.Red)
             WriteLog(vbCrLf & Now & vbCrLf & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace, "")
             btnExit.Enabled = True

@@ -14,13 +14,14 @@ Public Class QueueTests
         CloseAll()
     End Sub
 
-    ''' <summary>Queues one new mail per File# (with the report type of that index) and opens the queue form.</summary>
+    ''' <summary>Queues one new mail per File# or Claim# (C...), with the report type of that index, and opens the queue form.</summary>
     Private Shared Function OpenQueue(dpi As String, user As String, password As String, ParamArray entries As (FileNo As String, ReportType As Integer)()) As Form
         Forms.NewSession(dpi)
         For Each entry In entries
             Forms.SelectMail(False, "q_" & entry.FileNo & ".txt")
             Dim form = Forms.OpenUploadForm(user, password)
             Ui(Sub()
+                   If entry.FileNo.StartsWith("C") Then Forms.Ctl(Of ComboBox)(form, "cmbOptions").SelectedIndex = 1
                    Forms.Ctl(Of TextBox)(form, "txtFile").Text = entry.FileNo
                    Forms.Ctl(Of Button)(form, "BtnGetEnsuredName").PerformClick()
                    CType(Forms.Ctl(Of DataGrid)(form, "dgAttachments").DataSource, DataTable).Rows(0)("Include") = True
@@ -102,6 +103,23 @@ Public Class QueueTests
         Assert.Equal({"Attachments/q_" & fileNo & ".txt", "EmailBody.txt"}, record.Elements("file").Select(Function(f) f.Value).OrderBy(Function(f) f).ToArray())
         Assert.False(Directory.Exists(Path.Combine(UploadTests.FtpRoot, record.Attribute("Folder").Value)))
         WaitRows(queue)
+    End Sub
+
+    ''' <summary>
+    ''' An entry queued by Claim# keeps it. A row with neither number, as an older queue file can
+    ''' hold, is refused by the service, and stays queued with its saved mail.
+    ''' </summary>
+    <Theory>
+    <InlineData("96")>
+    <InlineData("192")>
+    Public Sub UploadSelected_KeepsAnEntryTheServiceRefuses(dpi As String)
+        Dim queue = OpenQueue(dpi, "jsmith", "Demo2024", ("C5501", 0))
+        Assert.Equal({"C5501"}, Column(queue, "Claim#"))
+        Ui(Sub() Grid(queue).Rows(0).Cells("Claim#").Value = "")
+        SelectAndClick(queue, "btnUpload", "")
+        UploadTests.WaitStatus(queue, Function(s) s.StartsWith("Upload completed"))
+        Assert.True(LoginTests.Eventually(Function() Column(queue, "Claim#").SequenceEqual({"C5501"})))
+        Assert.Single(Directory.GetDirectories(Helper.GetPath(), "1001_*", SearchOption.AllDirectories))
     End Sub
 
     ''' <summary>A second upload in the same window sends its own entry's report type.</summary>
