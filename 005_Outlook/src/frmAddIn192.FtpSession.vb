@@ -348,10 +348,6 @@ Partial Public Class frmAddIn192
         End Try
     End Sub
 
-    Private Sub StatusUpdateCallback(ByVal ar As IAsyncResult)
-
-    End Sub
-
     Private Sub UpdateStatus(ByVal str As String, ByVal color As Color)
         ToolStripStatusLabel1.ForeColor = color
         ToolStripStatusLabel1.Text = str

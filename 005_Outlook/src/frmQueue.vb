@@ -777,10 +777,6 @@ Public Class frmQueue
         ToolStripStatusLabel1.Text = strMessage
     End Sub
 
-    Private Sub StatusUpdateCallback(ByVal ar As IAsyncResult)
-
-    End Sub
-
     Private Delegate Sub dlgUpdate_UI(ByVal strMessage As String, ByVal statusColor As Color) ' For updating the status message
 
     Private Sub UpdateControls(ByVal Enable As Boolean)
@@ -797,9 +793,6 @@ Public Class frmQueue
         btnDelete.Enabled = Enable
     End Sub
 
-    Private Sub ButtonsCallback(ByVal ar As IAsyncResult)
-
-    End Sub
     Private Delegate Sub dlgUpdate_Buttons(ByVal enable As Boolean)
 
     Private Sub CallLoadGrid(ByVal dt As DataTable)
@@ -816,9 +809,6 @@ Public Class frmQueue
     End Sub
 
 
-    Private Sub GridCallback(ByVal ar As IAsyncResult)
-
-    End Sub
     Private Delegate Sub dlgLoad(ByVal dt As DataTable)
 #End Region
 

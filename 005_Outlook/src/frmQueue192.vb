@@ -879,9 +879,6 @@ Public Class frmQueue192
 
     End Sub
 
-    Private Sub StatusUpdateCallback(ByVal ar As IAsyncResult)
-    End Sub
-
     Private Sub UpdateControls(ByVal Enable As Boolean)
         ' Same pattern as CallUpdateStatus, for the Upload and Delete buttons only.
         If Me.InvokeRequired Then
@@ -896,9 +893,6 @@ Public Class frmQueue192
 
         btnUpload.Enabled = Enable
         btnDelete.Enabled = Enable
-    End Sub
-
-    Private Sub ButtonsCallback(ByVal ar As IAsyncResult)
     End Sub
 
     Private Delegate Sub dlgLoad(ByVal dt As DataTable)
@@ -916,9 +910,6 @@ Public Class frmQueue192
     Private Sub LoadGridEnd(ByVal dt As DataTable)
         DGQueue.DataSource = dt
         Application.DoEvents()
-    End Sub
-
-    Private Sub GridCallback(ByVal ar As IAsyncResult)
     End Sub
 
 #End Region
